@@ -1,0 +1,5 @@
+using System.Windows;
+namespace VelsaTo.Update {
+    public partial class App : Application {
+    }
+}

@@ -1,0 +1,3 @@
+Public Class FCGridBox
+
+End Class

@@ -1,0 +1,12 @@
+Option Strict Off
+Option Explicit On
+Imports symbol.GlobalVars
+Imports ZALRETO.comboEX
+Imports System.Data.SqlClient
+Partial Public Class SolvaBexI
+    Inherits System.Windows.Forms.Form
+#Region " Windows 窗体设计器生成的代码 "
+
+#End Region
+
+End Class

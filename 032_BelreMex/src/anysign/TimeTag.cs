@@ -1,0 +1,37 @@
+using System;
+namespace BelreMex.anysign
+{
+	[Serializable]
+	public class TimeTag
+	{
+		private const long serialVersionUID = 2228304657456887645L;
+
+		/// <summary>
+		/// In .NET custom formats "hh" is the 12-hour clock, and this pattern has no AM/PM marker.
+		/// So 14:05 renders as "02时05分".
+		/// </summary>
+		private string Format = "yyyy年MM月dd日 hh时mm分";
+
+		private string Pos = "2";
+
+		public string getFormat()
+		{
+			return this.Format;
+		}
+
+		public string getPos()
+		{
+			return this.Pos;
+		}
+
+		public void setFormat(string format)
+		{
+			this.Format = format;
+		}
+
+		public void setPos(string pos)
+		{
+			this.Pos = pos;
+		}
+	}
+}
