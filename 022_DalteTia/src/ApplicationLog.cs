@@ -16,6 +16,7 @@ namespace DalteTia {
             // The timestamp is joined to the message with no separator, in the current culture's
             // date format.
             this.aTextWriterTraceListener.WriteLine(DateTime.Now + strMessage);
+            this.aTextWriterTraceListener.Flush();
         }
 
         public void OutputLog(string strModule, Exception e) {
@@ -24,6 +25,7 @@ namespace DalteTia {
             try {
                 string str = "错误信息： " + e + "\r\n\r\n" + "模块名称： " + strModule + "\r\n" + "方法名称： " + e.TargetSite.Name + "\r\n\r\n";
                 this.aTextWriterTraceListener.WriteLine(str);
+                this.aTextWriterTraceListener.Flush();
             } catch {
             }
         }

@@ -14,22 +14,26 @@ namespace DalteTia
             }
             else if (objSQL is string)
             {
+                ApplicationLog.Instance.OutputLog((string)objSQL);
             }
             else if (objSQL is string[])
             {
                 for (int i = 0; i <= ((string[])objSQL).Length - 1; i++)
                 {
+                    ApplicationLog.Instance.OutputLog(((string[])objSQL)[i]);
                 }
             }
         }
 
         public static void OutputLog(ref string msg, object objSQL = null)
         {
+            OutputLog(msg);
             OutputLog(objSQL);
         }
 
         public static void OutputLog(ref Exception ex, object objSQL = null)
         {
+            OutputLog(ex == null ? null : ex.ToString());
             OutputLog(objSQL);
         }
 
@@ -37,7 +41,7 @@ namespace DalteTia
         {
             try
             {
-                string msg = "错误信息： " + e + "\r\n\r\n" + "模块名称： " + strModule + "\r\n" + "方法名称： " + e.TargetSite.Name + "\r\n\r\n";
+                ApplicationLog.Instance.OutputLog(strModule, e);
             }
             catch
             {
