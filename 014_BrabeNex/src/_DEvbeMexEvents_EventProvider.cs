@@ -31,7 +31,7 @@ namespace BrabeNex {
         {
             // Runs the finalizer's cleanup now, and suppressing finalization afterwards stops it
             // from running a second time.
-            this.Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             GC.SuppressFinalize(this);
         }
     }
