@@ -1,7 +1,7 @@
 using System;
 using System.Runtime.InteropServices;
 
-namespace TinyTerminalServiceApi
+namespace TinyTerminalServiceApi.AutoBiopsyFace
 {
     /// <summary>
     /// 活体检测

@@ -10,6 +10,8 @@ namespace TinyTerminalServiceApi
         /// </summary>
         TypeError = -2,
         Error = -1,
-        HasResult = 1
+        HasResult = 1,
+        Success = HasResult,
+        Failure = Error
     }
 }

@@ -11,7 +11,7 @@ using Spire.Pdf;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 
-using AutoBiopsyFace;
+using TinyTerminalServiceApi.AutoBiopsyFace;
 using TinyTerminalServiceApi.DataInfo;
 using TinyTerminalServiceApi.DataMode;
 using System.Threading.Tasks;

@@ -5,6 +5,7 @@ namespace TinyTerminalServiceApi.DataMode
     {
         //身份证读取器
         IdCard,
+        IDCard = IdCard,
         //指纹仪
         Fingerprint,
         //识别盒

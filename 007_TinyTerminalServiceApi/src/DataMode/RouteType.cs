@@ -19,7 +19,11 @@ namespace TinyTerminalServiceApi.DataMode
         //服务评价界面
         ServiceEvaluation,
         //信息展示界面
-        InfoShow
+        InfoShow,
+        DocCamera,
+        MobileCamera,
+        IDContrast,
+        SDKBinocularCameraIDContrast
     }
 
     public static class RouteTypeToString
@@ -40,6 +44,10 @@ namespace TinyTerminalServiceApi.DataMode
                 case RouteType.Pdf: return "/PDF";
                 case RouteType.ServiceEvaluation: return "/ServiceEvaluation";
                 case RouteType.InfoShow: return "/InfoShow";
+                case RouteType.DocCamera: return "/DocCamera";
+                case RouteType.MobileCamera: return "/MobileCamera";
+                case RouteType.IDContrast: return "/IDContrast";
+                case RouteType.SDKBinocularCameraIDContrast: return "/SDKBinocularCameraIDContrast";
 
                 case RouteType.Loading:
                 default: return "/Loading";
@@ -63,6 +71,10 @@ namespace TinyTerminalServiceApi.DataMode
                 case "/PDF": return RouteType.Pdf;
                 case "/ServiceEvaluation": return RouteType.ServiceEvaluation;
                 case "/InfoShow": return RouteType.InfoShow;
+                case "/DocCamera": return RouteType.DocCamera;
+                case "/MobileCamera": return RouteType.MobileCamera;
+                case "/IDContrast": return RouteType.IDContrast;
+                case "/SDKBinocularCameraIDContrast": return RouteType.SDKBinocularCameraIDContrast;
 
                 case "/Loading":
                 default: return RouteType.Loading;
