@@ -40,7 +40,7 @@ namespace BelreMex
          */
         public Boolean checkAnyWriteBatchSizeLimit(int batchSize)
         {
-            // int.Parse throws if the config item is missing or not numeric. A batch equal to the
+            // int.Parse throws if the config item is not numeric. A batch equal to the
             // limit passes.
             int maxAnyWriteBatchSize = int.Parse(SysConfigSingle.getInstance().getSysConfigInfo("maxAnyWriteBatchSize"));
             return batchSize > maxAnyWriteBatchSize;

@@ -237,7 +237,7 @@ namespace BelreMex
 
         public void setImageBty(byte[] imageBty)
         {
-            this.pdfBty = imageBty;
+            this.imageBty = imageBty;
         }
 
         public void setIsUserStorage(bool isUserStorage)

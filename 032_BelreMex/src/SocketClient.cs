@@ -29,11 +29,17 @@ namespace BelreMex
         }
         /// <summary>
         /// Throws FormatException if ip is not a literal IP address, since IPAddress.Parse does no
-        /// DNS lookup.
+        /// DNS lookup, and TimeoutException if no connection is made within timeout.
         /// </summary>
         public void connect()
         {
-            tcpClient.Connect(IPAddress.Parse(ip), port);
+            IAsyncResult connecting = tcpClient.BeginConnect(IPAddress.Parse(ip), port, null, null);
+            if (!connecting.AsyncWaitHandle.WaitOne(timeout))
+            {
+                tcpClient.Close();
+                throw new TimeoutException("No connection to " + ip + ":" + port + " within " + timeout + " ms.");
+            }
+            tcpClient.EndConnect(connecting);
             tcpClient.ReceiveTimeout = respTimeout;
         }
 

@@ -89,12 +89,9 @@ namespace BelreMex
                         }
                     }
                 }
-
-                // When the file is open but has no such key, the result is an empty string and the
-                // built-in defaults below are not used.
-                return value;
+                // A key the file lacks falls back to the built-in defaults below.
             }
-            else if (key.Equals("maxFileSize"))
+            if (key.Equals("maxFileSize"))
             {
                 return "100";
             }
