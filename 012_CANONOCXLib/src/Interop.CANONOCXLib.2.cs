@@ -17,6 +17,15 @@ namespace CANONOCXLib
     [TypeLibType(TypeLibTypeFlags.FHidden | TypeLibTypeFlags.FDispatchable)]
     public interface _DCanonOcx
     {
+        [DispId(1)] short LangID { get; set; }
+        [DispId(2)] int CtrlID { get; set; }
+        [DispId(3)] bool ShowCross { get; set; }
+        [DispId(4)] bool EnableCrop { get; set; }
+        [DispId(5)] bool EnableResizeCrop { get; set; }
+        [DispId(6)] bool EnableMoveCrop { get; set; }
+        [DispId(7)] bool ShowCropMask { get; set; }
+        /// <summary>OLE colour (0x00BBGGRR).</summary>
+        [DispId(8)] uint CropRectColor { get; set; }
         /// <summary>
         /// PreserveSig means no HRESULT is translated into an exception, so failures show up only
         /// through the returned bool or not at all. Callers must check the result rather than rely

@@ -68,6 +68,22 @@ namespace CANONOCXLib
     [ComSourceInterfaces("CANONOCXLib._DCanonOcxEvents\0\0")]
     public class CanonOcxClass : _DCanonOcx, CanonOcx, _DCanonOcxEvents_Event
     {
+        [DispId(1)]
+        public virtual extern short LangID { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(2)]
+        public virtual extern int CtrlID { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(3)]
+        public virtual extern bool ShowCross { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(4)]
+        public virtual extern bool EnableCrop { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(5)]
+        public virtual extern bool EnableResizeCrop { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(6)]
+        public virtual extern bool EnableMoveCrop { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(7)]
+        public virtual extern bool ShowCropMask { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
+        [DispId(8)]
+        public virtual extern uint CropRectColor { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
         /// <summary>
         /// PreserveSig means failure HRESULTs are not turned into exceptions, so callers must rely
         /// on the returned bool or value to detect errors.
@@ -307,5 +323,13 @@ namespace CANONOCXLib
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [DispId(-552)]
         public virtual extern void AboutBox();
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_DblClick(_DCanonOcxEvents_DblClickEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_DblClick(_DCanonOcxEvents_DblClickEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_UpdateCrop(_DCanonOcxEvents_UpdateCropEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_UpdateCrop(_DCanonOcxEvents_UpdateCropEventHandler handler);
     }
 }
