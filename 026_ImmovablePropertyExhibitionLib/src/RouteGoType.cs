@@ -45,5 +45,8 @@ namespace ImmovablePropertyExhibitionLib
         /// 展示图
         /// </summary>
         InfoShow,
+        HOMEDIV,
+        FacialRecognition,
+        Default,
     }
 }
