@@ -651,7 +651,7 @@ Public Class FileLib
     ''' <param name="strFileName">文件名</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function IsFileExists(ByVal strFileName As String, ByVal enum1 As 路径判断条件) As Boolean
+    Public Shared Function IsFileExists(ByVal strFileName As String, Optional ByVal enum1 As 路径判断条件 = 路径判断条件.文件名) As Boolean
         ' 带扩展名文件名 and 绝对路径文件名 test only the path text, not whether anything exists.
         Select Case enum1
             Case 路径判断条件.文件名
@@ -662,6 +662,8 @@ Public Class FileLib
                 Return Path.HasExtension(strFileName)
             Case 路径判断条件.绝对路径文件名
                 Return Path.IsPathRooted(strFileName)
+            Case 路径判断条件.任意
+                Return File.Exists(strFileName) OrElse Directory.Exists(strFileName)
             Case Else
         End Select
     End Function
@@ -790,6 +792,8 @@ Public Class FileLib
         文件扩展名
         文件绝对路径
         文件根目录信息
+        文件名 = 带扩展名的文件名
+        无文件名路径 = 目录名
     End Enum
 
     Public Enum 文件属性
@@ -802,6 +806,11 @@ Public Class FileLib
         目录名
         带扩展名文件名
         绝对路径文件名
+        任意
+        文件 = 文件名
+        文件存在 = 文件名
+        绝对路径 = 文件名
+        默认 = 文件名
     End Enum
 
     Public Enum 文件日期

@@ -12,10 +12,17 @@ Public Class clsDataSource
         DataSet = 0
         DataTable = 1
         DataView = 2
+        数据集 = DataSet
+        DataSet_ = DataSet
+        数据表 = DataTable
+        dv = DataView
+        只读 = DataView
     End Enum
     Public Enum 移动方向
         上移 = 0
         下移 = 1
+        向上移 = 上移
+        向下移 = 下移
     End Enum
     ''' <summary>
     ''' 最大编号开始 fills null numbers from the max plus 1, 重新设置 renumbers from 1, and 编码表代码值 fills
@@ -25,6 +32,8 @@ Public Class clsDataSource
         最大编号开始 = 0
         重新设置 = 1
         编码表代码值 = 2
+        有序 = 重新设置
+        顺序编号 = 重新设置
     End Enum
     ''' <summary>
     ''' Column names of the code tables built by GetBMBDS and GetStrBMBDS. AddAllToBMB writes to

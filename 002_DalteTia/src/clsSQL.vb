@@ -4,6 +4,7 @@ Imports ApplicationLog
 Public Class clsSQL
     Public Enum 字段类型
         字符型
+        文本 = 字符型
         数字型
         日期型
     End Enum
