@@ -17,6 +17,8 @@ namespace DOCCAMERAOCXLib
     [ComImport, ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("DOCCAMERAOCXLib._DDoccameraOcxEvents\0\0"), TypeLibType(TypeLibTypeFlags.FCanCreate | TypeLibTypeFlags.FControl), Guid("AD1E319A-17C9-4C4E-9A58-CB19037118DD")]
     public class DoccameraOcxClass : _DDoccameraOcx, DoccameraOcx, _DDoccameraOcxEvents_Event
     {
+        [DispId(-501)]
+        public virtual extern uint BackColor { [MethodImpl(MethodImplOptions.InternalCall)] get; [MethodImpl(MethodImplOptions.InternalCall)] set; }
         /// <summary>
         /// Every member is extern with InternalCall: the runtime supplies the body and forwards the
         /// call to the COM object. The DispId, not the position in this file, is what must match
@@ -696,5 +698,17 @@ namespace DOCCAMERAOCXLib
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(0xf7)]
         [return: MarshalAs(UnmanagedType.BStr)]
         public virtual extern string GetPassportSignFrequency();
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_ShowLiveActionTipMessage(_DDoccameraOcxEvents_ShowLiveActionTipMessageEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_ShowLiveActionTipMessage(_DDoccameraOcxEvents_ShowLiveActionTipMessageEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_InitFaceMatchEvent(_DDoccameraOcxEvents_InitFaceMatchEventEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_InitFaceMatchEvent(_DDoccameraOcxEvents_InitFaceMatchEventEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void add_InitLivingBodyEvent(_DDoccameraOcxEvents_InitLivingBodyEventEventHandler handler);
+        [MethodImpl(MethodImplOptions.InternalCall)]
+        public virtual extern void remove_InitLivingBodyEvent(_DDoccameraOcxEvents_InitLivingBodyEventEventHandler handler);
     }
 }

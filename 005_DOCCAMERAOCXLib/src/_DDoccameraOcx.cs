@@ -10,6 +10,10 @@ namespace DOCCAMERAOCXLib {
     [ComImport()]
     public interface _DDoccameraOcx {
         
+        /// <summary>OLE colour (0x00BBGGRR) at the standard BackColor DispId.</summary>
+        [DispId(-501)]
+        uint BackColor { get; set; }
+        
         [DispId(1)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         bool bStopPlay();
