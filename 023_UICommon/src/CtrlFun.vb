@@ -273,8 +273,9 @@ Public Class CtrlFun
         缩小 = 1
         固定 = 2
         任何 = 3
+        全屏 = 4
     End Enum
-    Public Shared Sub SetFormZoom(ByRef frm As Form, ByVal iType As 窗体缩放)
+    Public Shared Sub SetFormZoom(ByRef frm As Form, Optional ByVal iType As 窗体缩放 = 窗体缩放.放大)
         Select Case iType
             Case 窗体缩放.任何
                 ' Earlier MinimumSize or MaximumSize limits are not cleared.
@@ -288,6 +289,8 @@ Public Class CtrlFun
                 frm.MinimumSize = frm.Size
             Case 窗体缩放.缩小
                 frm.MaximumSize = frm.Size
+            Case 窗体缩放.全屏
+                frm.WindowState = FormWindowState.Maximized
         End Select
     End Sub
 #End Region

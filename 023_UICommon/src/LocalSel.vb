@@ -28,6 +28,8 @@ Public Class LocalSel
         XML文件
         文本文件
         SQL脚本文件
+        可执行文件 = 应用程序
+        XML = XML文件
     End Enum
 
     ''' <summary>
