@@ -21,6 +21,7 @@ namespace VelsaTo.Common
         /// These values are implicit, 0 to 3 in declaration order, so reordering the members
         /// changes any stored numbers.
         /// </summary>
-        指定宽高
+        指定宽高,
+        ScaleHeight = 按宽缩放
     }
 }

@@ -135,7 +135,7 @@ namespace VelsaTo.Common.Helpers
             {
                 if (string.IsNullOrEmpty(strToken))
                     throw new ArgumentNullException("传入的token为空");
-                ApplicationUser user = JsonWebToken.DecodeToObject<ApplicationUser>(strToken, g_tokenpassword, true);
+                ApplicationUser user = new JwtDecoder(new JWT.Serializers.JsonNetSerializer(), new JwtValidator(new JWT.Serializers.JsonNetSerializer(), new UtcDateTimeProvider()), new JwtBase64UrlEncoder()).DecodeToObject<ApplicationUser>(strToken, g_tokenpassword, true);
                 return user;
             }
             catch (Exception ex)

@@ -16,6 +16,8 @@ namespace VelsaTo.Common.Helpers
         /// <param name="settings">以类型名称作为文件名</param>  
         /// <param name="folderName">文件夹名，默认为config</param>  
         /// <returns></returns>  
+        public static T Get<T>() where T : new() => Get(new T());
+
         public static T Get<T>(T settings, String folderName = "")
         {
             try

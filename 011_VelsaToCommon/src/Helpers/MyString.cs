@@ -1474,3 +1474,15 @@ namespace VelsaTo.Common.Helpers
         }
     }
 }
+
+namespace VelsaTo.Common.Helpers
+{
+    /// <summary>
+    /// MyString 的截取方法的扩展方法写法
+    /// </summary>
+    public static class MyStringExtensions
+    {
+        public static string strLeft(this string sStr, string sChar) => MyString.strLeft(sStr, sChar);
+        public static string strRight(this string sStr, string sChar) => MyString.strRight(sStr, sChar);
+    }
+}

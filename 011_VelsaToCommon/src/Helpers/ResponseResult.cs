@@ -21,3 +21,15 @@ namespace VelsaTo.Common.Helpers
         public string Result { get; set; }
     }
 }
+
+namespace VelsaTo.Common.Helpers
+{
+    /// <summary>
+    /// ResponseResult.State 的取值：HttpHelper 把失败统一为 0
+    /// </summary>
+    public static class ResponseResultState
+    {
+        public const int error = 0;
+        public const int success = 1;
+    }
+}

@@ -1,12 +1,11 @@
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using System.Collections.Generic;
 using System;
 using Newtonsoft.Json.Linq;
 using Newtonsoft.Json;
-using DalteTia.Utility;
 
 namespace VelsaTo.Common.IDCard
 {

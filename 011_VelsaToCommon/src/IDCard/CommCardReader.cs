@@ -1,6 +1,6 @@
 using AxWidControlLib;
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using System;
 using System.Windows;
 using System.Windows.Forms;

@@ -1,5 +1,5 @@
 using static VelsaTo.Common.SDK.HEBEICA.HeBeiCASDK;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using DalteTia;
 using System;
 using VelsaTo.Common.SDK.HEBEICA;

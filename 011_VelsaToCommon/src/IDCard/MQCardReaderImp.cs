@@ -1,5 +1,5 @@
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using System;

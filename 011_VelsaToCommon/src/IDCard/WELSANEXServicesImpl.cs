@@ -1,6 +1,6 @@
 using ImmovablePropertyExhibitionLib;
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 
 namespace VelsaTo.Common.IDCard
 {

@@ -3,7 +3,7 @@ using VelsaTo.Common.Models;
 using MQDomain;
 using MQSdk;
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using System;
 using System.Threading.Tasks;
 

@@ -48,6 +48,11 @@ namespace VelsaTo.Common.Models
         /// 105设备编号
         /// </summary>
         public string CS_MQ_DEVICEID { get; set; }
+        /// <summary>面签前置服务、面签屏幕服务：都在设置页填写的 CS_MQ_IP</summary>
+        [Newtonsoft.Json.JsonIgnore]
+        public string CS_MQ_QZServiceIP => CS_MQ_IP;
+        [Newtonsoft.Json.JsonIgnore]
+        public string CS_MQ_MQServiceIP => CS_MQ_IP;
 
         /// <summary>
         /// 117 MQ对象

@@ -17,5 +17,10 @@ namespace VelsaTo.Common.Models
         NETCA_网证通 = 5,
         JITCA_吉大正元 = 6,
         河北CA = 7,
+        // 其他部分对同一设备的叫法
+        文鼎创Epass2001 = epass2001,
+        湖南CA = 湖南长沙CA,
+        北京CA = BJCA,
+        网证通 = NETCA_网证通,
     }
 }

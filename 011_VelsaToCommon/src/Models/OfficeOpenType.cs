@@ -9,6 +9,7 @@ namespace VelsaTo.Common.Models
         /// 插件打开 is implicitly 0, so it is the value of any unset field.
         /// </summary>
         插件打开,
-        默认程序打开
+        默认程序打开,
+        Beside = 插件打开
     }
 }

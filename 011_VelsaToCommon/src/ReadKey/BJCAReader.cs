@@ -1,6 +1,6 @@
 using VelsaTo.Common;
 using VelsaTo.Common.Models;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using System;
 using System.Runtime.InteropServices;
 namespace VelsaTo.Common.ReadKey

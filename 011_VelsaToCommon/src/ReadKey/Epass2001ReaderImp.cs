@@ -3,7 +3,7 @@ using VelsaTo.Common.Models;
 using System;
 using System.Windows;
 using System.Windows.Forms;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 
 namespace VelsaTo.Common.ReadKey
 {

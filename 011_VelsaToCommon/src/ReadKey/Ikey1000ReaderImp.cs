@@ -5,7 +5,7 @@ using System;
 using System.Windows;
 using System.Windows.Forms;
 using System.Windows.Media.Animation;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 
 namespace VelsaTo.Common.ReadKey
 {

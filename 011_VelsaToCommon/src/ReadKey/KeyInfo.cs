@@ -35,3 +35,21 @@ namespace VelsaTo.Common.ReadKey
 
     }
 }
+
+namespace VelsaTo.Common.ReadKey
+{
+    /// <summary>
+    /// 证书的两项信息（KeyInfo.data）
+    /// </summary>
+    public class d<T1, T2>
+    {
+        public T1 Item1 { get; set; }
+        public T2 Item2 { get; set; }
+
+        public d(T1 item1, T2 item2)
+        {
+            Item1 = item1;
+            Item2 = item2;
+        }
+    }
+}

@@ -2,7 +2,7 @@ using VelsaTo.Common;
 using VelsaTo.Common.Models;
 using NetcaPkiLib;
 using System;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 
 namespace VelsaTo.Common.ReadKey
 {

@@ -13,6 +13,12 @@ namespace VelsaTo.Common.Windows
         /// Other sits far from the 1 to 3 range so new element kinds can be added below it without
         /// colliding.
         /// </summary>
-        Other = 666
+        Other = 666,
+        // 其他页面的叫法：文字、可点击的链接
+        None = Label,
+        Text = Label,
+        TEXT_INFO = Label,
+        Link = Hyperlink,
+        COLOR_INFO = Hyperlink
     }
 }

@@ -4,7 +4,7 @@ using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using System;
 
 namespace VelsaTo.Common.ReadKey.JITCA

@@ -1,0 +1,159 @@
+// Stand-in for the Hikvision HCNetSDK C# wrapper class CHCNetSDK (HCNetSDK.dll is not available here).
+// The SDK initialises, but no NVR/CVR can be reached: login fails with NET_DVR_NETWORK_FAIL_CONNECT (7).
+using System;
+using System.Runtime.InteropServices;
+
+namespace VelsaTo.Common.SDK.HIKVISION
+{
+    public class CHCNetSDK
+    {
+        public const int NET_DVR_NETWORK_FAIL_CONNECT = 7;
+        public const int NET_DVR_GET_IPPARACFG_V40 = 1062;
+        public const int NET_DVR_SET_IPPARACFG_V40 = 1063;
+        public const int MAX_CHANNUM_V30 = 64;
+
+        private static uint m_lastError;
+
+        public static bool NET_DVR_Init() { m_lastError = 0; return true; }
+
+        public static bool NET_DVR_Cleanup() => true;
+
+        /// <summary>登录设备：无设备SDK，任何地址都连接失败，返回 -1</summary>
+        public static int NET_DVR_Login_V30(string sDVRIP, int wDVRPort, string sUserName, string sPassword, ref NET_DVR_DEVICEINFO_V30 lpDeviceInfo)
+        {
+            m_lastError = NET_DVR_NETWORK_FAIL_CONNECT;
+            return -1;
+        }
+
+        public static bool NET_DVR_Logout(int iUserID) { m_lastError = NET_DVR_NETWORK_FAIL_CONNECT; return false; }
+
+        public static bool NET_DVR_GetDVRConfig(int lUserID, uint dwCommand, int lChannel, IntPtr lpOutBuffer, uint dwOutBufferSize, ref uint lpBytesReturned)
+        {
+            m_lastError = NET_DVR_NETWORK_FAIL_CONNECT;
+            return false;
+        }
+
+        public static bool NET_DVR_SetDVRConfig(int lUserID, uint dwCommand, int lChannel, IntPtr lpInBuffer, uint dwInBufferSize)
+        {
+            m_lastError = NET_DVR_NETWORK_FAIL_CONNECT;
+            return false;
+        }
+
+        public static uint NET_DVR_GetLastError() => m_lastError;
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_DEVICEINFO_V30
+        {
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 48)]
+            public byte[] sSerialNumber;
+            public byte byAlarmInPortNum;
+            public byte byAlarmOutPortNum;
+            public byte byDiskNum;
+            public byte byDVRType;
+            public byte byChanNum;
+            public byte byStartChan;
+            public byte byAudioChanNum;
+            public byte byIPChanNum;
+            public byte byStartDChan;
+            public byte byHighDChanNum;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_TIME_EX
+        {
+            public ushort wYear;
+            public byte byMonth;
+            public byte byDay;
+            public byte byHour;
+            public byte byMinute;
+            public byte bySecond;
+            public byte byRes;
+        }
+
+        [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi)]
+        public struct NET_DVR_IPADDR
+        {
+            [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 16)]
+            public string sIpV4;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 128)]
+            public byte[] byIPv6;
+        }
+
+        [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi)]
+        public struct NET_DVR_IPDEVINFO_V31
+        {
+            public byte byEnable;
+            public byte byProType;
+            public byte byEnableQuickAdd;
+            public byte byRes1;
+            [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 32)]
+            public string sUserName;
+            [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 16)]
+            public string sPassword;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 64)]
+            public byte[] byDomain;
+            public NET_DVR_IPADDR struIP;
+            public ushort wDVRPort;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 34)]
+            public byte[] byRes2;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_GET_STREAM_UNION
+        {
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 492)]
+            public byte[] byUnion;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_STREAM_MODE
+        {
+            public byte byGetStreamType;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 3)]
+            public byte[] byRes;
+            public NET_DVR_GET_STREAM_UNION uGetStream;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_IPPARACFG_V40
+        {
+            public uint dwSize;
+            public uint dwGroupNum;
+            public uint dwAChanNum;
+            public uint dwDChanNum;
+            public uint dwStartDChan;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
+            public byte[] byAnalogChanEnable;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
+            public NET_DVR_IPDEVINFO_V31[] struIPDevInfo;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
+            public NET_DVR_STREAM_MODE[] struStreamMode;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 20)]
+            public byte[] byRes2;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_CHAN_RECORD_STATUS
+        {
+            public byte byValid;
+            public byte byRecord;
+            public ushort wChannel;
+            public byte byOffLineRecord;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 3)]
+            public byte[] byRes1;
+            public uint dwRelatedHD;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 8)]
+            public byte[] byRes2;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_CHAN_GROUP_RECORD_STATUS
+        {
+            public uint dwSize;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
+            public NET_DVR_CHAN_RECORD_STATUS[] struChanStatus;
+            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 32)]
+            public byte[] byRes;
+        }
+    }
+}
