@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Net
 Imports System.Text
-Imports ApplicationLog.LogModule
+Imports DalteTia.LogModule
 
 
 '------------------------------------------------------------------

@@ -36,6 +36,14 @@ Public Class PICFileLib
             Return ms.ToArray()
         End Using
     End Function
+
+    ''' <summary>
+    ''' The image held in the bytes; Nothing for no bytes. The stream stays open with the image.
+    ''' </summary>
+    Public Shared Function Bytes2Image(ByVal bytes() As Byte) As Image
+        If bytes Is Nothing OrElse bytes.Length = 0 Then Return Nothing
+        Return Image.FromStream(New MemoryStream(bytes))
+    End Function
 End Class
 
 Public Class Bmp2Jpeg

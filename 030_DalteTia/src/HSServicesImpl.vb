@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports LogModule
+Imports DalteTia.LogModule
 
 <System.Runtime.InteropServices.ComVisibleAttribute(True)> Public Class HSServicesImpl
     Implements IIDCardService

@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices
-Imports LogModule
+Imports DalteTia.LogModule
 
 ''' <summary>
 ''' This is a COM-visible implementation of IIDCardService. Failures are reported through the

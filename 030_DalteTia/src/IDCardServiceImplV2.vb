@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.IO
-Imports LogModule
+Imports DalteTia.LogModule
 
 ''' <summary>
 ''' This follows the same contract as IDCardServiceImpl, but text and photo come from one native

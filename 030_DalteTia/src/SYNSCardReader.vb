@@ -66,7 +66,7 @@ Public Class SYNSCardReader
                 If icr = 1 Then
                     m_sInfo = "机具连接：" & icr
                     PortId = i
-                    condition = False
+                    condition = True
                     Exit For
                 End If
             Next

@@ -3,7 +3,7 @@ Imports System.Runtime.Remoting.Channels
 Imports System.Runtime.Remoting.Channels.Tcp
 Imports System.Runtime.Remoting.Channels.Http
 Imports System.Runtime.Remoting.Channels.Ipc
-Imports ApplicationLog.LogModule
+Imports DalteTia.LogModule
 Namespace Render
 Public Class NetInfo
     Private Shared m_sLastError As YWMessage
