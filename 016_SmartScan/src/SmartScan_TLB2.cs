@@ -12,6 +12,47 @@ namespace SmartScan
 	[Guid("C7E1BA61-2BC0-49F4-AE03-C4E54A177CE3"), ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 	public interface ISmartScanActiveX
 	{
+		// Properties in the order of the control's type library (Color is an OLE colour, 0x00BBGGRR).
+		[DispId(201)] bool Visible { get; set; }
+		[DispId(202)] bool AutoScroll { get; set; }
+		[DispId(203)] bool AutoSize { get; set; }
+		[DispId(204)] TxActiveFormBorderStyle AxBorderStyle { get; set; }
+		[DispId(-518)] string Caption { get; set; }
+		[DispId(-501)] uint Color { get; set; }
+		[DispId(205)] bool KeyPreview { get; set; }
+		[DispId(206)] int PixelsPerInch { get; set; }
+		[DispId(207)] TxPrintScale PrintScale { get; set; }
+		[DispId(208)] bool Scaled { get; set; }
+		[DispId(209)] bool Active { get; }
+		[DispId(210)] bool DropTarget { get; set; }
+		[DispId(211)] string HelpFile { get; set; }
+		[DispId(212)] bool ScreenSnap { get; set; }
+		[DispId(213)] int SnapBuffer { get; set; }
+		[DispId(214)] bool DoubleBuffered { get; set; }
+		[DispId(215)] bool AlignDisabled { get; }
+		[DispId(216)] int VisibleDockClientCount { get; }
+		[DispId(-514)] bool Enabled { get; set; }
+		[DispId(219)] int PageCount { get; }
+		[DispId(220)] int SelCount { get; }
+		[DispId(238)] int ViewType { get; set; }
+		[DispId(241)] int SelectedPage { get; set; }
+		[DispId(245)] double Zoom { get; set; }
+		[DispId(249)] bool ShowToolBar { get; set; }
+		[DispId(223)] int ColorDepth { get; set; }
+		[DispId(225)] int Resolution { get; set; }
+		[DispId(246)] string Ftp_host { get; set; }
+		[DispId(250)] string Ftp_password { get; set; }
+		[DispId(251)] int Ftp_port { get; set; }
+		[DispId(252)] string Ftp_username { get; set; }
+		[DispId(253)] bool Ftp_ispassivemode { get; set; }
+		[DispId(226)] string EXPORTDIRECTORY { get; set; }
+		[DispId(254)] string EXPORTFILENAME { get; set; }
+		[DispId(255)] string WEBSERVERURL { get; set; }
+		[DispId(256)] int Scan_Dpi { get; set; }
+		[DispId(257)] int Scan_Type { get; set; }
+		[DispId(258)] bool Scan_Duplex { get; set; }
+		[DispId(259)] bool Scan_DeleteBlankPage { get; set; }
+		[DispId(260)] int MaxFileSize { get; set; }
 		/// <summary>
 		/// The DispIds in this interface must stay equal to those in SmartScanActiveXClass, because
 		/// the coclass forwards dispatch calls by these numbers.
@@ -37,11 +78,13 @@ namespace SmartScan
 		/// one property and so share the number.
 		/// </summary>
 		[DispId(-512)]
-		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
-		[SpecialName]
-		[return: ComAliasName("stdole.IFontDisp")]
-		[return: MarshalAs(UnmanagedType.Interface)]
-		stdole.IFontDisp get_Font();
+		[ComAliasName("stdole.IFontDisp")]
+		stdole.IFontDisp Font
+		{
+			[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
+			[return: MarshalAs(UnmanagedType.Interface)]
+			get;
+		}
 		[MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(-512)]
 		[SpecialName]
 		void let_Font([ComAliasName("stdole.IFontDisp"), MarshalAs(UnmanagedType.Interface), In] stdole.IFontDisp Value);
