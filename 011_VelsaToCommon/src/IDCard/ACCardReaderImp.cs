@@ -107,10 +107,7 @@ namespace VelsaTo.Common.IDCard
                     if (msg2 == "00")
                     {
                         var jObj2 = JsonConvert.DeserializeObject(Response) as JObject;
-                        // Looks up the "sfzh" key, while the ID number itself is read from "IDC".
-                        // If the response has no sfzh, the file name is built from an empty
-                        // string.
-                        var phtopath = string.Format("{0}temp/photo/{1}.jpg", AppDomain.CurrentDomain.BaseDirectory, jObj2["sfzh"] ?? "");
+                        var phtopath = string.Format("{0}temp/photo/{1}.jpg", AppDomain.CurrentDomain.BaseDirectory, jObj2["IDC"] ?? "");
                         MyIO.SaveFile(phtopath, System.Convert.FromBase64String((jObj2["CARD_PHOTO"] ?? "").ToString()));
                         sfxx = new SFZXX
                         {
@@ -157,7 +154,7 @@ namespace VelsaTo.Common.IDCard
                         if (msg2 == "00")
                         {
                             var jObj2 = JsonConvert.DeserializeObject(Response) as JObject;
-                            var phtopath = string.Format("{0}temp/photo/{1}.jpg", AppDomain.CurrentDomain.BaseDirectory, jObj2["sfzh"] ?? "");
+                            var phtopath = string.Format("{0}temp/photo/{1}.jpg", AppDomain.CurrentDomain.BaseDirectory, jObj2["IDC"] ?? "");
                             MyIO.SaveFile(phtopath, System.Convert.FromBase64String((jObj2["CARD_PHOTO"] ?? "").ToString()));
                             sfxx = new SFZXX
                             {
