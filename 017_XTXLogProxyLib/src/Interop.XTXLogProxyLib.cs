@@ -61,7 +61,7 @@ namespace XTXLogProxyLib
 
 		public void Dispose()
 		{
-			this.Finalize();
+			typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
 			// Cleanup already ran above, so the collector must not finalize again.
 			GC.SuppressFinalize(this);
 		}
