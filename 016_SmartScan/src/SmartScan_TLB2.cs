@@ -12,7 +12,7 @@ namespace SmartScan
 	[Guid("C7E1BA61-2BC0-49F4-AE03-C4E54A177CE3"), ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable | TypeLibTypeFlags.FDual)]
 	public interface ISmartScanActiveX
 	{
-		// Properties in the order of the control's type library (Color is an OLE colour, 0x00BBGGRR).
+		// The properties 001's wrapper calls, in its order (Color is an OLE colour, 0x00BBGGRR).
 		[DispId(201)] bool Visible { get; set; }
 		[DispId(202)] bool AutoScroll { get; set; }
 		[DispId(203)] bool AutoSize { get; set; }
