@@ -4,7 +4,7 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.IO;
 
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using DalteTia;
 
 namespace BeldaFen
