@@ -141,7 +141,7 @@ Public Class FileLib
         If Not File.Exists(strFilePath) Then
             fsFile = New FileStream(strFilePath, IO.FileMode.CreateNew)
         Else
-            fsFile = New FileStream(strFilePath, FileMode.Open)
+            fsFile = New FileStream(strFilePath, FileMode.Truncate)
         End If
 
         If fsFile Is Nothing Then
@@ -171,7 +171,7 @@ Public Class FileLib
     ''' Writes the blocks in index order, the order BlockFile returns them in.
     ''' </summary>
     Public Shared Function WriteFile(ByVal bytes()() As Byte, ByVal strFilePath As String) As Boolean
-        Dim fsFile As FileStream = File.OpenWrite(strFilePath)
+        Dim fsFile As FileStream = File.Create(strFilePath)
         If fsFile Is Nothing Then
             Dim strLog As String = "写入文件读取文件失败!"
             OutputLog(strLog)

@@ -105,11 +105,16 @@ Public Class MessageShow
         ShowMsg(ex.Message, MsgStyle.Critical)
     End Sub
 
+    ''' <summary>Type names for the log; 消息类型 has aliases, so its own ToString may give any of them.</summary>
+    Private Shared ReadOnly m_strTypeNames() As String = {"空", "提示", "警告", "错误", "选择", "其他", "提示保存", "重试取消", "删除选择", "异常错误"}
+
     ''' <summary>
     ''' Writes one line "[type] message detail" to the application log.
     ''' </summary>
     Public Shared Sub WriteLog(ByVal sMsg As YWMessage)
-        Dim strLine As String = String.Format("[{0}] {1}", sMsg.Type, sMsg.Message)
+        Dim iType As Integer = CInt(sMsg.Type)
+        Dim strType As String = If(iType >= 0 AndAlso iType < m_strTypeNames.Length, m_strTypeNames(iType), iType.ToString())
+        Dim strLine As String = String.Format("[{0}] {1}", strType, sMsg.Message)
         If sMsg.DetailMsg IsNot Nothing AndAlso Not String.Equals(sMsg.DetailMsg.ToString(), sMsg.Message) Then
             strLine &= " " & sMsg.DetailMsg.ToString()
         End If

@@ -1186,7 +1186,8 @@ Public Class clsDataSource
             If t.IsPrimitive Then Return True
             If t Is GetType(String) OrElse t Is GetType(Decimal) OrElse t Is GetType(DateTime) OrElse t Is GetType(TimeSpan) _
                 OrElse t Is GetType(DateTimeOffset) OrElse t Is GetType(Guid) OrElse t Is GetType(DBNull) OrElse t Is GetType(Object) _
-                OrElse t Is GetType(BitArray) OrElse t Is GetType(ArrayList) OrElse t Is GetType(Hashtable) Then Return True
+                OrElse t Is GetType(BitArray) OrElse t Is GetType(ArrayList) OrElse t Is GetType(Hashtable) _
+                OrElse t Is GetType(Version) Then Return True
             ' DBNull.Value and Type references travel as System.UnitySerializationHolder,
             ' which is not a public type, so it is admitted by its full name.
             Return t.FullName = "System.UnitySerializationHolder"

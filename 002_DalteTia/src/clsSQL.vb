@@ -283,7 +283,7 @@ Public Class clsSQL
                 Case 显示结果.下一页
                     selectStr = "select * from (select * from (" & selectStr & ") t where  RowNum<=" & RowPerPg * (CurPgIndex + 1) & ") where XH>" & RowPerPg * (CurPgIndex)
                 Case 显示结果.尾页
-                    selectStr = "select * from (select * from (" & selectStr & ") t where  RowNum<=" & RowPerPg * (PgCount) & ") where XH>" & RowPerPg * (CurPgIndex - 1)
+                    selectStr = "select * from (select * from (" & selectStr & ") t where  RowNum<=" & RowPerPg * (PgCount) & ") where XH>" & RowPerPg * (PgCount - 1)
                 Case 显示结果.显示全部
                     selectStr = "select * from (" & selectStr & ") t "
                 Case 显示结果.指定页
