@@ -597,7 +597,7 @@ Public Class FCDataGrid
             dr("dm") = "N"
             dt.Rows.Add(dr)
 
-            GetZXComboStyle = New DataGridComboBoxColumn(dt, "name", "dm")
+            GetZXComboStyle = New DataGridComboBoxColumn(dt.DefaultView, "name", "dm")
 
         Catch ex As Exception
             OutputLog(ex, Nothing)

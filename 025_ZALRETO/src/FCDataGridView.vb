@@ -656,7 +656,7 @@ Public Class FCDataGridView
             dt.Rows.Add(dr)
 
 
-            Return New DataGridComboBoxColumn(dt, "name", "dm")
+            Return New DataGridComboBoxColumn(dt.DefaultView, "name", "dm")
         Catch ex As Exception
             OutputLog(ex)
             Return New System.Windows.Forms.DataGridTextBoxColumn
@@ -2065,7 +2065,7 @@ Public Class FCDataGridView
         Dim dgc As DataGridViewColumn = Me.Columns(strSortCol)
         ' SortOrder saves Ascending as 1 and Descending as 2, so "1" means ascending and anything
         ' else descending.
-        Dim enumSort As ComponentModel.ListSortDirection = CInt(IIf(strSortWay = "1", ComponentModel.ListSortDirection.Ascending, ComponentModel.ListSortDirection.Descending))
+        Dim enumSort As System.ComponentModel.ListSortDirection = CInt(IIf(strSortWay = "1", System.ComponentModel.ListSortDirection.Ascending, System.ComponentModel.ListSortDirection.Descending))
         Me.Sort(dgc, enumSort)
     End Sub
 
