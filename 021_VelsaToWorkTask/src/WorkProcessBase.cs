@@ -1,8 +1,8 @@
 using System;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using Newtonsoft.Json;
 using VelsaTo.Common.Services;
-using VelsaTo.WorkTask.Setting;
+using VelsaTo.Server.WorkTask;
 using VelsaTo.Common.Models;
 
 namespace VelsaTo.WorkTask

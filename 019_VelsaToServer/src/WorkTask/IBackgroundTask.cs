@@ -1,4 +1,4 @@
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 
 namespace VelsaTo.Server.WorkTask
 {

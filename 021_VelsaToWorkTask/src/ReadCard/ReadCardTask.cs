@@ -1,13 +1,13 @@
 using System;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using Newtonsoft.Json;
-using VelsaTo.CommonFun.IDCard;
+using VelsaTo.Common.IDCard;
 using VelsaTo.Common.Services;
-using VelsaTo.WorkTask.Setting;
-using VelsaTo.Common.Utils;
+using VelsaTo.Server.WorkTask;
+using VelsaTo.WorkTask;
 using VelsaTo.Common.Models;
 
-namespace VelsaTo.WorkTask.ReadCard
+namespace VelsaTo.Server.Task
 {
     public class ReadCardTask : WorkProcessBase
     {
@@ -33,13 +33,21 @@ namespace VelsaTo.WorkTask.ReadCard
         /// </summary>
         private DalteTia.IDCardInfo pInfo = null;
 
-        public VelsaTo.CommonFun.IDCard.IDCardInfo_JY pInfo_jy = null;
+        public VelsaTo.Common.IDCard.IDCardInfo_JY pInfo_jy = null;
 
         public ReadCardTask(string key="")
         {
             m_strTaskName = "身份证读卡";
             KeyType = key;
             m_SFZXX = new SFZXX();
+        }
+
+        /// <summary>
+        /// The server's form (read001/read003, the settings test): param says whether the photo is taken (0) or
+        /// uploaded (1); LocalServer reads it itself, the read is the same.
+        /// </summary>
+        public ReadCardTask(string key, string param) : this(key)
+        {
         }
 
         protected override bool PreDoWork(object args)

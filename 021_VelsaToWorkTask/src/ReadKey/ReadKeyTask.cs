@@ -1,13 +1,13 @@
 using System;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using Newtonsoft.Json;
-using VelsaTo.CommonFun.ReadKey;
+using VelsaTo.Common.ReadKey;
 using VelsaTo.Common.Services;
-using VelsaTo.WorkTask.Setting;
-using VelsaTo.Common.Utils;
+using VelsaTo.Server.WorkTask;
+using VelsaTo.WorkTask;
 using VelsaTo.Common.Models;
 
-namespace VelsaTo.WorkTask.ReadKey
+namespace VelsaTo.Server.Task
 {
     public class ReadKeyTask : WorkProcessBase
     {
