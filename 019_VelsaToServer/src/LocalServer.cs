@@ -4,6 +4,7 @@ using VelsaTo.Common.Models;
 using VelsaTo.Common.Services;
 using VelsaTo.Server.Project;
 using VelsaTo.Server.WorkTask;
+using VelsaTo.Server.Task;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using System;
@@ -359,7 +360,7 @@ namespace VelsaTo.Server
                                     dic["photo_card"] = MyImage.GetBase64ByPath(info.photopath);
 
                                     dic["djbh"] = Request.QueryString["djbh"];
-                                    dic["photo_compare"] = MyImage.GetBase64ByPath( info.Photo_ComparePath);
+                                    dic["photo_compare"] = info.photo_compare;
                                     dic["photo_passFlag"] = info.photo_passFlag;
                                     dic["rylx"] = string.IsNullOrEmpty(Request.QueryString["rylx"]) ? "0" : Request.QueryString["rylx"];
 
@@ -367,7 +368,7 @@ namespace VelsaTo.Server
                                     saveSFZXX_Result = HttpHelper.HttpPostToApi(url, dic);
                                     ///传给前端，用来区分是身份证和比对信息
                                     info.photo_compare = dic["photo_compare"];
-                                    result.message = info;
+                                    result.message = joResult = JObject.FromObject(info);
                                 }
                                 break;
                             }

@@ -4,7 +4,7 @@ using BelreMex.anysign;
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.Models.Project.XX_BJCA;
+using static VelsaTo.Common.Models.Project.XX_BJCA;
 using VelsaTo.Common.SDK.JY;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
@@ -46,6 +46,10 @@ namespace VelsaTo.Server.Project
         public string LastError { set; get; }
 
         private string TempDir = AppDomain.CurrentDomain.BaseDirectory + "temp/bjca_sign/upload/";
+
+        /// <summary>Where Project_XX_BJCA_Sign2 gets the PDF by djbh and saves it signed (ServerProject_CZ names its own).</summary>
+        protected virtual string GetPdfApi => ApiUrl.XX_DZQM_GetSPB;
+        protected virtual string SavePdfApi => ApiUrl.XX_DZQM_SaveSPB;
 
         private static void CheckPathInFolder(string path, string folder)
         {
@@ -249,7 +253,7 @@ namespace VelsaTo.Server.Project
                     }
 
                     // 上传到云扫描
-                    api = string.Format("http://{0}:{1}?clid={2}&imgid={3}&FilePath={4}", HostName, HostPort + ApiUrl.XX_File_Save, QueryString["clid"], QueryString["imgid"], listSignFilesOut[0].FilePath);
+                    api = HttpHelper.Origin + string.Format("{0}?clid={1}&imgid={2}&FilePath={3}", ApiUrl.XX_File_Save, QueryString["clid"], QueryString["imgid"], listSignFilesOut[0].FilePath);
                     string msg = HttpHelper.HttpPostUploadFile(api, listSignFilesOut[0].FilePath);
                     ResultObject["msg"] = msg;
                     strMsg = JsonConvert.SerializeObject(ResultObject);
@@ -318,7 +322,7 @@ namespace VelsaTo.Server.Project
 
 
 
-                api = HttpHelper.Origin + ApiUrl.XX_DZQM_GetSPB + "?djbh=" + QueryString["djbh"];
+                api = HttpHelper.Origin + GetPdfApi + "?djbh=" + QueryString["djbh"];
 
                 string downloadPath = string.Format("{0}temp/dzqz/{1}/", AppDomain.CurrentDomain.BaseDirectory, QueryString["djbh"]);
                 CheckPathInFolder(downloadPath, AppDomain.CurrentDomain.BaseDirectory + "temp/dzqz/");
@@ -344,7 +348,7 @@ namespace VelsaTo.Server.Project
                     }
 
                     // 上传到云扫描
-                    api = HttpHelper.Origin + ApiUrl.XX_DZQM_SaveSPB + "?djbh=" + QueryString["djbh"];
+                    api = HttpHelper.Origin + SavePdfApi + "?djbh=" + QueryString["djbh"];
                     string msg = HttpHelper.HttpPostUploadFile(api, listSignFilesOut[0].FilePath);
                     ResultObject["msg"] = msg;
                     strMsg = JsonConvert.SerializeObject(ResultObject);
@@ -423,13 +427,14 @@ namespace VelsaTo.Server.Project
                 JObject FingerPrint = null;
                 bool isCompleted = false;
                 int errorCode = 0;
+                GWQDll.CallBackGWQ_StartSign callback = null;
                 errorCode = GWQDll.GWQ_StartSign(
                 Marshal.StringToHGlobalAnsi(pdfPathIn),
                 Marshal.StringToHGlobalAnsi(""),
                 Marshal.StringToHGlobalAnsi("2,0,450,500"),
                 Marshal.StringToHGlobalAnsi("test"),
                 300,
-                new GWQDll.CallBackGWQ_StartSign((int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
+                callback = new GWQDll.CallBackGWQ_StartSign((int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
                 {
                     errorCode = ErrorCode;
                     if (errorCode != 0) ResultObject["msg"] = "设备返回代码 [" + ErrorCode + "]：" + GWQErrorCode.GetMsg(ErrorCode);
@@ -453,6 +458,8 @@ namespace VelsaTo.Server.Project
                     Thread.Sleep(1000);
                     timeoutCount++;
                 }
+                // The device holds the callback until it answers: keep it from being collected during the wait.
+                GC.KeepAlive(callback);
                 // On timeout the pending device operation is cancelled, so the device is not left
                 // waiting for input.
                 if (timeoutCount >= 300)

@@ -96,10 +96,9 @@ namespace VelsaTo.Server.Task
 
         protected override bool DoWork(object args)
         {
-            // Only the two face-recognition reader types take the comparison path; the cast
-            // assumes the reader is a JYServicesImpl, which holds only when the configured type
-            // matched a JY reader.
-            if (cardReaderType == CardReaderType.易桥华视金中联人脸识别 || cardReaderType == CardReaderType.捷顺金中联人脸识别)
+            // Every JY reader (the two face-recognition types, or a "JY"/"JY_COMPARE" key) takes this
+            // path, so pInfo_jy is filled whenever the server reads it.
+            if (m_pCardReader is JYServicesImpl)
             {
                 pInfo_jy = new IDCardInfo_JY();
                 if (!(m_pCardReader as JYServicesImpl).ReadIDCardInfoExt(ref pInfo_jy))

@@ -1,7 +1,6 @@
 using System;
 using VelsaTo.Common.Helpers;
-using DalteTia.DataBase;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using System.IO;
 using DalteTia;
 using VelsaTo.Server.Project.TALNOTIX;

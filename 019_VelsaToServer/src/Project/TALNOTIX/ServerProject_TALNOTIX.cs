@@ -2,15 +2,13 @@ using System;
 using VelsaTo.Common.Models;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common;
-using VelsaTo.Server.Common;
-using VelsaTo.Common.Models.AppConfigModels;
 using System.Windows;
-using DalteTia.LogModule;
-using VelsaTo.Common.Models.TALNOTIX;
+using static DalteTia.LogModule;
 using System.IO;
 using Newtonsoft.Json.Linq;
 using Newtonsoft.Json;
 using TinyTerminalServiceApi;
+using HttpHelper = VelsaTo.Common.Helpers.HttpHelper;
 
 namespace VelsaTo.Server.Project.TALNOTIX
 {

@@ -179,7 +179,7 @@ namespace VelsaTo.Server.Project.TALNOTIX
         /// <param name="outTime"></param>
         /// <param name="paramsJson"></param>
         /// <returns></returns>
-        public static ResponseResult<List<SignaturePdfData>> SignaturePDF(string pdfPath, string pdfType, int opType, int outTime, string paramsJson)
+        public static ResponseResult<List<SignaturePdfData>> SignaturePDF(string pdfPath, string pdfType, int opType, int outTime, string paramsJson = null)
         {
             return Run(() =>
             {
