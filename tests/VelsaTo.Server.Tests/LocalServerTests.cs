@@ -1,0 +1,209 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+using JWT;
+using JWT.Algorithms;
+using JWT.Serializers;
+using Newtonsoft.Json.Linq;
+using VelsaTo.Common.Helpers;
+using VelsaTo.Common.Models;
+using VelsaTo.Common.Services;
+using Xunit;
+
+namespace VelsaTo.Server.Tests
+{
+    /// <summary>
+    /// Each test starts LocalServer through its own StartServer/StopServer, on a free port saved in ServerSetting before the
+    /// server is first used, and calls it over HTTP as a web page does.
+    /// </summary>
+    public class LocalServerTests : IDisposable
+    {
+        static readonly int Port = Configure();
+        static string Url => "http://localhost:" + Port + "/selvomex/";
+
+        static int Configure()
+        {
+            int port = FreePort();
+            SettingsService.Instance.SaveSettings(new ServerSetting { Port = port.ToString(), PathName = "selvomex" });
+            // The default readers (华视 ID-card reader, ePass2001 key): neither is attached here.
+            SettingsService.Instance.SaveSettings(new DeviceConfig());
+            return port;
+        }
+
+        public LocalServerTests()
+        {
+            Assert.True(LocalServer.Instance.StartServer(), LocalServer.Instance.LastError);
+        }
+
+        public void Dispose()
+        {
+            LocalServer.Instance.StopServer();
+        }
+
+        static int FreePort()
+        {
+            var l = new TcpListener(IPAddress.Loopback, 0);
+            l.Start();
+            int p = ((IPEndPoint)l.LocalEndpoint).Port;
+            l.Stop();
+            return p;
+        }
+
+        static (int status, string body) Call(string query, string method = "GET")
+        {
+            var request = (HttpWebRequest)WebRequest.Create(Url + query);
+            request.Method = method;
+            request.Timeout = 60000;
+            HttpWebResponse response;
+            try { response = (HttpWebResponse)request.GetResponse(); }
+            catch (WebException ex) when (ex.Response is HttpWebResponse) { response = (HttpWebResponse)ex.Response; }
+            using (response)
+                return ((int)response.StatusCode, new StreamReader(response.GetResponseStream(), Encoding.UTF8).ReadToEnd());
+        }
+
+        static JObject CallJson(string query)
+        {
+            var (status, body) = Call(query);
+            Assert.Equal(200, status);
+            return JObject.Parse(body);
+        }
+
+        [Fact]
+        public void UserInfo_SavedFromToken_ReadBack_AndDeleted()
+        {
+            File.Delete(AppDomain.CurrentDomain.BaseDirectory + "/userinfo.json");
+            var user = new ApplicationUser { Id = 9, UserName = "lisi" };
+            string token = new JwtEncoder(new HMACSHA256Algorithm(), new JsonNetSerializer(), new JwtBase64UrlEncoder()).Encode(user, "YOUR_TOKEN_SECRET");
+
+            Assert.True((bool)CallJson("?cmd=saveuserinfo&token=" + token)["msg"]);
+            JObject users = JObject.Parse((string)CallJson("?cmd=getuserinfo")["user"]);
+            Assert.Equal(9, (int)users["lisi"]["Id"]);
+
+            Assert.True((bool)CallJson("?cmd=deluserinfo&parameter=lisi")["msg"]);
+            Assert.Null(JObject.Parse((string)CallJson("?cmd=getuserinfo")["user"])["lisi"]);
+        }
+
+        [Fact]
+        public void Envelope_MissingCmd_UnknownCmdAsJsonp_AndOptions()
+        {
+            JObject missing = CallJson("?origin=http://127.0.0.1:1");
+            Assert.Equal(0, (int)missing["success"]);
+            Assert.Equal("没有检测到传入的命令", (string)missing["lasterror"]);
+
+            var (status, body) = Call("?cmd=nosuch&callback=cb");
+            Assert.Equal(200, status);
+            Assert.StartsWith("cb(", body);
+            JObject unknown = JObject.Parse(body.Substring(3, body.Length - 4));
+            Assert.Equal(0, (int)unknown["success"]);
+            Assert.Contains("未能找到命令【nosuch】的处理程序", (string)unknown["lasterror"]);
+
+            Assert.Equal((200, ""), Call("", "OPTIONS"));
+        }
+
+        [Fact]
+        public void Read001AndRead002_WithNoReaderAttached_AnswerTheTaskError()
+        {
+            JObject card = CallJson("?cmd=read001&type=&param=0");
+            Assert.Equal(0, (int)card["success"]);
+            Assert.StartsWith("【身份证读卡】", (string)card["lasterror"]);
+
+            JObject key = CallJson("?cmd=read002&parameter=");
+            Assert.Equal(0, (int)key["success"]);
+            Assert.StartsWith("【加密狗读取】", (string)key["lasterror"]);
+        }
+
+        [Fact]
+        public void Project_RoutesByProcCmdToTheProjectHandler()
+        {
+            MySetting.Save(new CommonSetting { CS_MQ_IP = "127.0.0.1:8090", CS_MQ_DEVICEID = "D-1" });
+            JObject config = CallJson("?cmd=project&proc_cmd=GetMianQianConfig");
+            Assert.True((bool)config["msg"]);
+            Assert.Equal("127.0.0.1:8090", (string)config["data"]["ip"]);
+            Assert.Equal("D-1", (string)config["data"]["deviceId"]);
+
+            JObject unknown = CallJson("?cmd=project&proc_cmd=nosuch");
+            Assert.Equal(0, (int)unknown["success"]);
+            Assert.Contains("未能找到项目命令【nosuch】", (string)unknown["lasterror"]);
+        }
+
+        [Fact]
+        public void TalnotixPdfSign_FetchesThePdf_HasTheTerminalSign_AndUploadsIt()
+        {
+            byte[] pdf = Encoding.ASCII.GetBytes("%PDF-1.4 test document\n%%EOF\n");
+            string uploaded = null;
+            var terminalCalls = new List<string>();
+            using (var backEnd = new Loopback((path, body) =>
+            {
+                if (path == "/api/ClientAPI/Test") return Encoding.UTF8.GetBytes("{\"State\":1}");
+                if (path == ApiUrl.TALNOTIX_DZQM_GetPDF + "?djbh=D-7") return pdf;
+                if (path != ApiUrl.TALNOTIX_DZQM_SavePDF + "?djbh=D-7") return null;
+                uploaded = Encoding.ASCII.GetString(body);
+                return Encoding.UTF8.GetBytes("{\"success\":1}");
+            }))
+            using (var terminal = new Loopback((path, body) =>
+            {
+                lock (terminalCalls) terminalCalls.Add((string)JObject.Parse(Encoding.UTF8.GetString(body))["Type"]);
+                return Encoding.UTF8.GetBytes("{\"Result\":0,\"State\":0,\"Body\":\"/\"}");
+            }))
+            {
+                // The terminal service the client starts and the port it reads, in the program's folder (the runner's here).
+                string serviceDir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService");
+                Directory.CreateDirectory(serviceDir);
+                string exe = Path.Combine(serviceDir, "TinyTerminalService.exe");
+                File.WriteAllText(exe, "#!/bin/sh\n");
+                Process.Start("chmod", "+x \"" + exe + "\"").WaitForExit();
+                File.WriteAllText(Path.Combine(serviceDir, "config.ini"), "[HttpApi]\nPORT=" + terminal.Port + "\n");
+                try
+                {
+                    JObject result = CallJson("?cmd=talnotix_pdfsign&djbh=D-7&origin=http://127.0.0.1:" + backEnd.Port);
+                    Assert.Equal("{\"success\":1}", (string)result["msg"]);
+                    Assert.Contains("%PDF-1.4 test document", uploaded);
+                    Assert.Contains("GetRoute", terminalCalls);
+                }
+                finally
+                {
+                    Directory.Delete(serviceDir, true);
+                }
+            }
+        }
+
+        /// <summary>
+        /// An HTTP peer on 127.0.0.1: answers each request (path with query, body) with the handler's bytes, or 404 for null.
+        /// </summary>
+        sealed class Loopback : IDisposable
+        {
+            readonly HttpListener listener = new HttpListener();
+            public readonly int Port = FreePort();
+
+            public Loopback(Func<string, byte[], byte[]> handler)
+            {
+                listener.Prefixes.Add("http://127.0.0.1:" + Port + "/");
+                listener.Start();
+                new Thread(() =>
+                {
+                    try
+                    {
+                        while (true)
+                        {
+                            var ctx = listener.GetContext();
+                            var body = new MemoryStream();
+                            ctx.Request.InputStream.CopyTo(body);
+                            byte[] reply = handler(ctx.Request.Url.PathAndQuery, body.ToArray());
+                            ctx.Response.StatusCode = reply == null ? 404 : 200;
+                            if (reply != null) ctx.Response.OutputStream.Write(reply, 0, reply.Length);
+                            ctx.Response.Close();
+                        }
+                    }
+                    catch (Exception) { }
+                }) { IsBackground = true }.Start();
+            }
+
+            public void Dispose() { listener.Close(); }
+        }
+    }
+}
