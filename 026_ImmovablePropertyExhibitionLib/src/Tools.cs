@@ -65,13 +65,19 @@ namespace ImmovablePropertyExhibitionLib
             return Enumerable.Range(0, hex.Length / 2).Select(i => Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray();
         }
 
-        /// <summary>A raw RGB565 frame (2 bytes a pixel, low byte first, rows top down) as a bitmap.</summary>
+        /// <summary>A raw RGB565 frame (2 bytes a pixel, low byte first, rows top down) as a 32-bit bitmap.</summary>
         public static Bitmap ToBitmap(byte[] rgb565, int width, int height)
         {
-            var bmp = new Bitmap(width, height, PixelFormat.Format16bppRgb565);
+            var argb = new int[width * height];
+            for (int i = 0; i < argb.Length; i++)
+            {
+                int v = rgb565[i * 2] | rgb565[i * 2 + 1] << 8, r = v >> 11, g = v >> 5 & 0x3F, b = v & 0x1F;
+                argb[i] = unchecked((int)0xFF000000) | (r << 3 | r >> 2) << 16 | (g << 2 | g >> 4) << 8 | (b << 3 | b >> 2);
+            }
+            var bmp = new Bitmap(width, height, PixelFormat.Format32bppArgb);
             BitmapData data = bmp.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, bmp.PixelFormat);
             for (int y = 0; y < height; y++)
-                Marshal.Copy(rgb565, y * width * 2, data.Scan0 + y * data.Stride, width * 2);
+                Marshal.Copy(argb, y * width, data.Scan0 + y * data.Stride, width);
             bmp.UnlockBits(data);
             return bmp;
         }
