@@ -2057,12 +2057,13 @@ Public Class FCDataGridView
         Dim strFile As String = GetSortFileName()
         Dim strSortCol As String = FileLib.GetIniKey(strFile, Me.Name, SortColumnName)
         If String.IsNullOrEmpty(strSortCol) Then Exit Sub
-        If Not Me.Columns.Contains(strSortCol) Then Exit Sub
+        ' The sort is saved under the column's DataPropertyName, so the column is found by it.
+        Dim dgc As DataGridViewColumn = Me.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.DataPropertyName = strSortCol)
+        If dgc Is Nothing Then Exit Sub
 
         Dim strSortWay As String = FileLib.GetIniKey(strFile, Me.Name, SortOrderWay)
         If String.IsNullOrEmpty(strSortWay) Then Exit Sub
 
-        Dim dgc As DataGridViewColumn = Me.Columns(strSortCol)
         ' SortOrder saves Ascending as 1 and Descending as 2, so "1" means ascending and anything
         ' else descending.
         Dim enumSort As System.ComponentModel.ListSortDirection = CInt(IIf(strSortWay = "1", System.ComponentModel.ListSortDirection.Ascending, System.ComponentModel.ListSortDirection.Descending))
