@@ -59,23 +59,20 @@ namespace VelsaTo.Server.Project.TALNOTIX
         /// <returns></returns>
         public static ResponseResult Init()
         {
-            // Run checks readiness before this body, and Run is also what calls Init, so the
-            // readiness check can nest one level inside a retry loop.
-            return Run(() =>
+            // Asks the terminal directly: Run calls Init while the terminal is not ready, so going
+            // through Run here would recurse without end when it never becomes ready.
+            ResponseResult response = new ResponseResult();
+            // Only the readiness flag is reported; no other state is touched.
+            if (terminalServiceApi.IsReady())
             {
-                ResponseResult response = new ResponseResult();
-                // Only the readiness flag is reported; no other state is touched.
-                if (terminalServiceApi.IsReady())
-                {
-                    response.Status = ResponseStatus.Success;
-                }
-                else
-                {
-                    response.Status = ResponseStatus.Failure;
+                response.Status = ResponseStatus.Success;
+            }
+            else
+            {
+                response.Status = ResponseStatus.Failure;
 
-                }
-                return response;
-            });
+            }
+            return response;
         }
 
         /// <summary>
