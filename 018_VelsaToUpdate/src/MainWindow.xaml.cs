@@ -83,7 +83,11 @@ namespace VelsaTo.Update {
                     string tempPath = AppDomain.CurrentDomain.BaseDirectory + "/update/temp/" + Path.GetFileNameWithoutExtension(patchFileName);
                     ICSharpCode.SharpZipLib.Zip.FastZip FZip = new ICSharpCode.SharpZipLib.Zip.FastZip();
                     FZip.ExtractZip(patchPath, tempPath, "");
-                    CopyDirToNewDir(tempPath, AppDomain.CurrentDomain.BaseDirectory);
+                    if(!CopyDirToNewDir(tempPath, AppDomain.CurrentDomain.BaseDirectory)) {
+                        AddMsg(lastError);
+                        AddMsg("安装已终止！");
+                        break;
+                    }
                     DeleteFile(tempPath);
                     AddMsg("更新包 v" + patch.version + " 安装成功");
                     app.version = patch.version;
@@ -154,7 +158,7 @@ namespace VelsaTo.Update {
 
         public void DeleteFile(string path) {
             FileAttributes attr = File.GetAttributes(path);
-            if(attr == FileAttributes.Directory) {
+            if((attr & FileAttributes.Directory) == FileAttributes.Directory) {
                 Directory.Delete(path, true);
             } else {
                 File.Delete(path);
