@@ -53,8 +53,8 @@ namespace VelsaTo.Server.Task
         protected override bool PreDoWork(object args)
         {
             DeviceConfig devConfig = SettingsService.Instance.GetSetting<DeviceConfig>();
-            // Recorded before the key type check, so DoWork follows the configured type even when
-            // a JY key chose the reader.
+            // Recorded before the key type check: the server's read003 branches on the configured
+            // type even when a JY key chose the reader.
             cardReaderType = devConfig.CardReader;
             // The JY key types bypass the configured reader type: "JY" uses mode 0 and
             // "JY_COMPARE" mode 1.
