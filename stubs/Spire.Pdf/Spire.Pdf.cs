@@ -15,23 +15,24 @@ namespace Spire.Pdf
     public class PdfDocument
     {
         private PdfSharp.Pdf.PdfDocument doc;
-        public PdfPageCollection Pages { get; private set; }
+        public PdfPageCollection Pages { get { return new PdfPageCollection(doc); } }
 
         public void LoadFromBytes(byte[] data) { LoadFromStream(new MemoryStream(data)); }
         public void LoadFromFile(string path) { using (var s = File.OpenRead(path)) LoadFromStream(s); }
         public void LoadFromStream(Stream stream)
         {
             doc = PdfReader.Open(stream, PdfDocumentOpenMode.Modify);
-            Pages = new PdfPageCollection(doc);
         }
-        public void SaveToFile(string path) { doc.Save(path); }
-        public Stream[] SaveToStream(FileFormat format)
+        /// <summary>PDFsharp saves a document once: the saved bytes are loaded again so it can be changed and saved later.</summary>
+        private byte[] Bytes()
         {
             var ms = new MemoryStream();
             doc.Save(ms, false);
-            ms.Position = 0;
-            return new Stream[] { ms };
+            LoadFromBytes(ms.ToArray());
+            return ms.ToArray();
         }
+        public void SaveToFile(string path) { File.WriteAllBytes(path, Bytes()); }
+        public Stream[] SaveToStream(FileFormat format) { return new Stream[] { new MemoryStream(Bytes()) }; }
         /// <summary>Rendering a page needs a PDF renderer, which this stand-in does not have.</summary>
         public Image SaveAsImage(int index)
         {
