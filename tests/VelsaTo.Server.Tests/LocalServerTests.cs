@@ -132,6 +132,30 @@ namespace VelsaTo.Server.Tests
         }
 
         [Fact]
+        public void StartBmf_StartsTheProgramSetInBaseSetting_OnTheBuildCode()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "bmf-" + Guid.NewGuid().ToString("n"));
+            Directory.CreateDirectory(dir);
+            string program = Path.Combine(dir, "bmf.sh"), output = Path.Combine(dir, "out.txt");
+            try
+            {
+                SettingsService.Instance.SaveSettings(new BaseSetting { BMFStartPath = Path.Combine(dir, "none.sh") });
+                Assert.Equal("没有找到启动文件，请在助手重新设置BMF启动路径！", (string)CallJson("?cmd=startbmf&buildcode=B-1")["msg"]);
+
+                File.WriteAllText(program, "#!/bin/sh\necho \"$1\" > \"" + output + "\"\n");
+                Process.Start("chmod", "+x \"" + program + "\"").WaitForExit();
+                SettingsService.Instance.SaveSettings(new BaseSetting { BMFStartPath = program });
+                Assert.True((bool)CallJson("?cmd=startbmf&buildcode=B-1")["msg"]);
+                for (int i = 0; i < 50 && !File.Exists(output); i++) Thread.Sleep(100);
+                Assert.Equal("B-1", File.ReadAllText(output).Trim());
+            }
+            finally
+            {
+                Directory.Delete(dir, true);
+            }
+        }
+
+        [Fact]
         public void TalnotixPdfSign_FetchesThePdf_HasTheTerminalSign_AndUploadsIt()
         {
             byte[] pdf = Encoding.ASCII.GetBytes("%PDF-1.4 test document\n%%EOF\n");

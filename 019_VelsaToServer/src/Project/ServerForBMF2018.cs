@@ -34,7 +34,7 @@ namespace VelsaTo.Server.Project
                 if (string.IsNullOrEmpty(path) || !File.Exists(path))
                     error = "没有找到启动文件，请在助手重新设置BMF启动路径！";
                 else
-                    Process.Start(new ProcessStartInfo(path, "\"" + (BuildCode ?? QueryString?["buildcode"]) + "\"") { WorkingDirectory = Path.GetDirectoryName(path) })?.Dispose();
+                    Process.Start(new ProcessStartInfo(path, "\"" + (BuildCode ?? QueryString?["buildcode"]) + "\"") { UseShellExecute = false, WorkingDirectory = Path.GetDirectoryName(path) })?.Dispose();
             }
             catch (Exception ex)
             {
