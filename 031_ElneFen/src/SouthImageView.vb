@@ -948,7 +948,20 @@ Partial Public Class SouthImageView
     End Sub
 
     Private Sub SouthImageView_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
-        MsgBox("1")
+    End Sub
+
+    ''' <summary>
+    ''' Records where a press starts, as the pan in the move handler expects; in pick-up mode the left
+    ''' button takes the colour of the picture pixel under the pointer for CleanPIC.
+    ''' </summary>
+    Private Sub SouthImageViewer_MouseDowndotNet(ByVal classPtr As Integer, ByVal objID As Integer, ByVal Button As Short, ByVal Shift As Short, ByVal x As Integer, ByVal y As Integer)
+        If String.IsNullOrEmpty(Me.CurFileName) Then Return
+
+        m_iDownX = x
+        m_iDownY = y
+        If Button = PegasusImaging.WinForms.ImagXpress7.enumMouseButtons.ButtonLeft AndAlso m_MouseMoveMode = MouseMoveMode.PickUpColor Then
+            m_clrPickUp = GetColor(Me.DIBGetPixel(Me.DIBXPos, Me.DIBYPos))
+        End If
     End Sub
 
     Private Sub SouthImageViewer_MouseMovedotNet(ByVal classPtr As Integer, ByVal objID As Integer, ByVal Button As Short, ByVal Shift As Short, ByVal x As Integer, ByVal y As Integer) Handles MyBase.MouseMovedotNet
@@ -1145,7 +1158,8 @@ Partial Public Class SouthImageView
             End With
 
             Dim ir As Boolean
-            ir = SaveCurFile(strFileName)
+            ' In batch mode the PostScan handler has saved every page, and strFileName may be its pattern.
+            If m_ImageCount < 0 Then ir = SaveCurFile(strFileName)
 
             Return True
         Catch exc As Exception
@@ -1344,6 +1358,7 @@ Partial Public Class SouthImageView
             Try
                 Dim sTempPath As String = String.Format(m_sTempPathFile, m_ImageCount.ToString())
                 m_picScanner.SaveFile(m_strTempFileName)
+                FileName = m_strTempFileName
                 SaveCurFile(sTempPath)
                 m_ImageCount += 1
             Catch ex As Exception

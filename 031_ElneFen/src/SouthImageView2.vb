@@ -953,7 +953,6 @@ Partial Public Class SouthImageView2
     End Property
 
     Private Sub SouthImageView2_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseClick
-        MsgBox("1")
     End Sub
 
 #Region "取色......."
@@ -1079,6 +1078,24 @@ Partial Public Class SouthImageView2
 
 #Region "鼠标事件......"
     Dim m_iOrgX, m_iOrgY, m_iMoveX, m_iMoveY As Integer
+    ''' <summary>
+    ''' Records where a press starts: the pan reference, the first crop corner in picture pixels,
+    ''' and in pick-up mode the colour under the pointer for CleanPIC.
+    ''' </summary>
+    Private Sub SouthImageView_MouseDowndotNet(ByVal classPtr As Integer, ByVal objID As Integer, ByVal Button As Short, ByVal Shift As Short, ByVal x As Integer, ByVal y As Integer)
+        m_iOldX = x
+        m_iOldY = y
+        If Button <> 1 Then Exit Sub
+        Select Case CurMouseMoveMode
+            Case MouseMoveMode.Crop
+                m_iOrgX = DIBXPos
+                m_iOrgY = DIBYPos
+                m_iOldX = m_iOrgX
+                m_iOldY = m_iOrgY
+            Case MouseMoveMode.PickUpColor
+                m_clrPickUp = GetColor(DIBGetPixel(DIBXPos, DIBYPos))
+        End Select
+    End Sub
     Private Sub SouthImageView_MouseMovedotNet(ByVal classPtr As Integer, ByVal objID As Integer, ByVal Button As Short, ByVal Shift As Short, ByVal x As Integer, ByVal y As Integer) Handles MyBase.MouseMovedotNet
         Dim iDirOrg, iDirOld As Integer
         If String.IsNullOrEmpty(CurFileName) Then Exit Sub
