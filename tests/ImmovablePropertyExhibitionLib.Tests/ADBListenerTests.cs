@@ -19,10 +19,10 @@ namespace ImmovablePropertyExhibitionLib.Tests
     {
         static readonly List<JObject> Frames = new List<JObject>();
         static readonly List<string> BackEnd = new List<string>();
-        /// <summary>The tablet's reply "data" for the next frame; null sends no reply.</summary>
-        static string nextReply;
+        /// <summary>The tablet's reply "data" for the next frames in turn; once empty, frames get no reply.</summary>
+        static readonly Queue<string> Replies = new Queue<string>();
         static readonly Lazy<ADBListener> Connected = new Lazy<ADBListener>(Start);
-        static ADBListener Listener => Connected.Value;
+        internal static ADBListener Listener => Connected.Value;
 
         static int FreePort()
         {
@@ -66,7 +66,7 @@ namespace ImmovablePropertyExhibitionLib.Tests
                     byte[] len = ReadN(s, 4);
                     var frame = JObject.Parse(Encoding.UTF8.GetString(ReadN(s, len[0] << 24 | len[1] << 16 | len[2] << 8 | len[3])));
                     string reply;
-                    lock (Frames) { Frames.Add(frame); reply = nextReply; nextReply = null; }
+                    lock (Frames) { Frames.Add(frame); reply = Replies.Count > 0 ? Replies.Dequeue() : null; }
                     if (reply == null) continue;
                     byte[] json = Encoding.UTF8.GetBytes(new JObject { ["code"] = 1, ["data"] = reply, ["type"] = frame["type"], ["mode"] = 0 }.ToString());
                     s.WriteByte(0xFF);
@@ -77,11 +77,12 @@ namespace ImmovablePropertyExhibitionLib.Tests
             catch (IOException) { }
         }
 
-        static JObject Send(Action command, string reply = null)
+        internal static JObject Send(Action command, params string[] replies)
         {
-            lock (Frames) { Frames.Clear(); nextReply = reply; }
+            lock (Frames) { Frames.Clear(); Replies.Clear(); foreach (string r in replies) Replies.Enqueue(r); }
             command();
-            lock (Frames) return Assert.Single(Frames);
+            // One frame a reply (or the one frame of a command given no reply); the last is returned.
+            lock (Frames) { Assert.Equal(Math.Max(1, replies.Length), Frames.Count); return Frames[Frames.Count - 1]; }
         }
 
         [Fact]
@@ -119,6 +120,34 @@ namespace ImmovablePropertyExhibitionLib.Tests
 
             Send(() => result = Listener.ServiceEvaluation, "not json");
             Assert.Equal(ServiceEvaluationType.None, result);
+        }
+    }
+
+    public class PdfTests
+    {
+        [Fact]
+        public void Draw_StampsSignatureWhereTapped()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "ipel-pdf-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            try
+            {
+                var blank = new PdfSharp.Pdf.PdfDocument();
+                blank.AddPage();
+                blank.Save(Path.Combine(dir, "in.pdf"));
+                var pdf = new PDF(Path.Combine(dir, "in.pdf"));
+                var sign = new Bitmap(200, 100);
+                using (var g = Graphics.FromImage(sign)) { g.Clear(Color.White); g.FillEllipse(Brushes.Black, 10, 10, 180, 80); }
+                // The tablet answers the handshake, then notice 15 with the tap: the middle of a 1080 x 1920 screen.
+                JObject notice = ADBListenerTests.Send(() => Assert.True(ADBListenerTests.Listener.Draw(pdf, sign)), "", "{\"x\":540,\"y\":960,\"w\":1080,\"h\":1920}");
+                Assert.Equal(15, (int)JObject.Parse((string)notice["data"])["id"]);
+                pdf.Save(Path.Combine(dir, "out.pdf"));
+                var page = PdfSharp.Pdf.IO.PdfReader.Open(Path.Combine(dir, "out.pdf"), PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import).Pages[0];
+                Assert.Single(page.Resources.Elements.GetDictionary("/XObject").Elements);
+                // A 59.5 x 29.75 stamp (a tenth of the 595 pt page wide) centred on (297.5, 421) from the top: 406.125 from the bottom.
+                Assert.Contains("59.5 0 0 29.75 267.75 406.125 cm", Encoding.ASCII.GetString(page.Contents.CreateSingleContent().Stream.UnfilteredValue));
+            }
+            finally { Directory.Delete(dir, true); }
         }
     }
 
