@@ -29,9 +29,8 @@ namespace TinyTerminalServiceApi.Tests
         public TinyTerminalServiceApiTests()
         {
             Directory.CreateDirectory(ServiceDir);
-            string exe = Path.Combine(ServiceDir, "TinyTerminalService.exe");
-            File.WriteAllText(exe, "#!/bin/sh\n");
-            Process.Start("chmod", "+x \"" + exe + "\"").WaitForExit();
+            // The service program: one that exits at once.
+            Process.Start("ln", "-sf /bin/true \"" + Path.Combine(ServiceDir, "TinyTerminalService.exe") + "\"").WaitForExit();
             server.Prefixes.Add("http://127.0.0.1:" + port + "/");
             server.Start();
             new Thread(Serve) { IsBackground = true }.Start();
@@ -40,6 +39,8 @@ namespace TinyTerminalServiceApi.Tests
         public void Dispose()
         {
             server.Close();
+            // Each constructor started the service program; let those starts finish before it is removed.
+            Thread.Sleep(200);
             Directory.Delete(ServiceDir, true);
         }
 
