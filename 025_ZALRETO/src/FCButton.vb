@@ -13,6 +13,7 @@ Public Property FCButtonStyle() As ButtonStyle
             Return m_iButtonStyle
         End Get
         Set(ByVal Value As ButtonStyle)
+            m_iButtonStyle = Value
         End Set
     End Property
     ''' <summary>

@@ -36,7 +36,7 @@ Public Class FCDataGrid
 
     Private m_strLastError As String
 
-    Public ReadOnly Property LastError() As Boolean
+    Public ReadOnly Property LastError() As String
         Get
             Return m_strLastError
         End Get

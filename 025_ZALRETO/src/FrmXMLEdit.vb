@@ -128,7 +128,7 @@ Public Class FrmXMLEdit
         ' only the one shown. AcceptChanges runs only after the write returns, so a failed write
         ' leaves the edits pending.
         dtFile.WriteXml(strFileName, XmlWriteMode.WriteSchema)
-        CType(Me.dgXML.DataSource, System.Data.DataView).Table.AcceptChanges()
+        CType(Me.dgXML.DataSource, DataTable).AcceptChanges()
         Return True
     End Function
     Private Function AwakSaveWhenModify() As Boolean

@@ -91,7 +91,7 @@ Public Class Frm自定义快捷方式
     End Sub
 
     Private Sub btn删除_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn删除.Click
-        If DalteTia.MessageShow.ShowMsg("确定要删除该项吗?", DalteTia.MessageShow.MsgStyle.询问) Then
+        If DalteTia.MessageShow.ShowMsg("确定要删除该项吗?", DalteTia.MessageShow.MsgStyle.询问) = MsgBoxResult.Yes Then
             lvKJFS.DeleteItems()
         End If
     End Sub

@@ -90,6 +90,34 @@ Public Class ZalretoTests
     End Sub
 
     <Fact>
+    Public Sub ChartSumsValuesByRowAndColumnWithShares()
+        Dim dt As New DataTable
+        dt.Columns.Add("QY")
+        dt.Columns.Add("LX")
+        dt.Columns.Add("MJ")
+        dt.Rows.Add("东区", "住宅", "10")
+        dt.Rows.Add("东区", "商业", "20")
+        dt.Rows.Add("西区", "住宅", "5")
+        dt.Rows.Add("东区", "住宅", "15")
+        Using chart As New FCChart
+            chart.FCDataSource = dt.DefaultView
+            chart.FCColumnForRow = "QY"
+            chart.FCColumnForColumn = "LX"
+            chart.FCColumnForValue = "NOPE"
+            Assert.False(chart.FCChatBeLoadData())
+            Assert.Equal("需要统计对应的列不属于数据源!", chart.LastError)
+            chart.FCColumnForValue = "MJ"
+            Assert.True(chart.FCChatBeLoadData())
+            Dim result As DataTable = chart.FCGetStatResultDataTable(True)
+            ' One column a row label with the row total over all columns, then the shares.
+            Assert.Equal(45.0, CDbl(result.Rows(0)("东区")))
+            Assert.Equal(5.0, CDbl(result.Rows(0)("西区")))
+            Assert.Equal("90%", result.Rows(1)("东区"))
+            Assert.Equal("10%", result.Rows(1)("西区"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub IdNumberBoxClearsAnImpossibleNumber()
         Using frm As New Form
             Dim box As New PeoPleSFZIDTextBox
