@@ -36,7 +36,10 @@ Public Class ZalretoTests
             dgv.StyleSaveFile = True
             Assert.True(dgv.SetDGStyle(Path.Combine(dir, "dgvFW.xml"), "0001"))
             Dim xls As String = Path.Combine(dir, "fw.xls")
-            Assert.True(dgv.Exp2ExcelNoByExcel(xls, New ProgressBar))
+            ' Dg2Excel's own route after its save dialog: the progress dialog runs the export.
+            Using pf As New frm导出文件进度 With {.FileName = xls, .OpObject = dgv}
+                Assert.Equal(DialogResult.OK, pf.ShowDialog())
+            End Using
 
             Using stream As FileStream = File.OpenRead(xls)
                 Using reader As IExcelDataReader = ExcelReaderFactory.CreateBinaryReader(stream)
