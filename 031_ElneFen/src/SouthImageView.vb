@@ -20,6 +20,9 @@ Partial Public Class SouthImageView
         PickUpColor = 7
         CleanPIC = 8
         CorrectPIC = 9
+        ' Names 028's designers give the starting mode.
+        Normal = None
+        操作 = None
     End Enum
     Private m_MouseMoveMode As MouseMoveMode
 
