@@ -31,6 +31,10 @@ public class UCAxImageTests : IDisposable
     T Field<T>(object o, string name) => (T)o.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(o);
     void Click(string button) => Field<ToolStripButton>(m_view, button).PerformClick();
 
+    // A click on the picture control, which passes it on to the panel the editor listens on.
+    void ClickPicture(int x, int y) => typeof(Control).GetMethod("OnMouseClick", BindingFlags.Instance | BindingFlags.NonPublic)
+        .Invoke(Field<Control>(m_view, "m_aximg"), new object[] { new MouseEventArgs(MouseButtons.Left, 1, x, y, 0) });
+
     static Size SizeOf(string file) { using (var img = Image.FromStream(new MemoryStream(File.ReadAllBytes(file)))) return img.Size; }
 
     [Fact]
@@ -54,13 +58,25 @@ public class UCAxImageTests : IDisposable
     {
         Assert.True(m_view.OpenPic(m_file));
         Click("toolBtnClip");
-        var img = Field<Control>(m_view, "m_aximg");
-        MethodInfo onClick = typeof(Control).GetMethod("OnMouseClick", BindingFlags.Instance | BindingFlags.NonPublic);
-        onClick.Invoke(img, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0) });
-        onClick.Invoke(img, new object[] { new MouseEventArgs(MouseButtons.Left, 1, 70, 50, 0) });
+        ClickPicture(10, 10);
+        ClickPicture(70, 50);
         Click("toolBtnSave");
 
         Assert.Equal(new Size(60, 40), SizeOf(m_file));
+    }
+
+    [Fact]
+    public void DeskewByVerticalLine_TurnsAQuarter()
+    {
+        Assert.True(m_view.OpenPic(m_file));
+        Click("toolBtnRotate");
+        ClickPicture(50, 10);
+        ClickPicture(50, 60);
+        Click("toolBtnSave");
+
+        Assert.Equal(new Size(100, 200), SizeOf(m_file));
+        using (var bmp = new Bitmap(new MemoryStream(File.ReadAllBytes(m_file))))
+            Assert.Equal(Color.Red.ToArgb(), bmp.GetPixel(5, 190).ToArgb()); // a line drawn downwards turns the picture to the left
     }
 
     [Fact]
