@@ -1,6 +1,5 @@
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.Utils;
 using System;
 using System.Windows;
 using System.Windows.Controls;

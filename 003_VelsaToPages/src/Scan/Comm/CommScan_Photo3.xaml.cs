@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using DalteTia;
-using VelsaTo.ImgEdit;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Documents;

@@ -11,7 +11,6 @@ using PhotoSprite;
 using System.Data;
 using System.Windows.Input;
 using SouthCameraScan;
-using CommonFun;
 using VelsaTo.Notify;
 using VelsaTo.Common.Models;
 using VelsaTo.Common.Helpers;

@@ -16,7 +16,6 @@ using DalteTia;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using System.Windows.Input;
-using VelsaTo.Server.DAO;
 using VelsaTo.Server;
 using Cursors = System.Windows.Input.Cursors;
 

@@ -1,6 +1,5 @@
 using VelsaTo.Camera;
 using VelsaTo.Common;
-using VelsaTo.Common.Constants;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Scan.Work;

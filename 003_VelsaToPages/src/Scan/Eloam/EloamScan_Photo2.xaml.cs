@@ -3,7 +3,6 @@ using VelsaTo.Common;
 using VelsaTo.Common.Models;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Scan.Work;
-using VelsaTo.Vedio;
 using PhotoSprite;
 using SouthCameraScan;
 using DalteTia;

@@ -14,7 +14,6 @@ using System.Windows;
 using System.Windows.Input;
 using System.IO;
 using VelsaTo.Notify;
-using VelsaTo.Pages.Datas.Inquire;
 using VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces;
 using Xceed.Wpf.AvalonDock.Controls;
 using System.Runtime.CompilerServices;

@@ -1,7 +1,6 @@
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.Models.Comm;
 using VelsaTo.Pages.Scan.Comm;
 using VelsaTo.Pages.Scan.CSMQ;
 using VelsaTo.Pages.Scan.DocCamera;

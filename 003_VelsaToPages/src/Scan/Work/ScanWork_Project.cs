@@ -19,11 +19,16 @@ namespace VelsaTo.Pages.Scan.Work
                 m_strErrorMsg = "当前类型页面已经打开！";
                 return false;
             }
-            else
+            m_view = GetPageControl();
+            if (m_view == null)
             {
-                return true;
+                m_strErrorMsg = "没有找到项目[" + QueryString["project"] + "]类型[" + QueryString["type"] + "]对应的页面";
+                return false;
             }
+            return true;
         }
+
+        private System.Windows.Controls.UserControl m_view = null;
 
         private System.Windows.Controls.UserControl GetPageControl()
         {
@@ -60,7 +65,16 @@ namespace VelsaTo.Pages.Scan.Work
                             return GetView_XX();
                     }
                 default:
-                    return GetView_TALNOTIX();
+                    // 设备类型不是 TALNOTIX/XX 时按项目选页面
+                    switch (this.QueryString["project"]?.ToUpper())
+                    {
+                        case "ST":
+                            return GetView_ST();
+                        case "XX":
+                            return GetView_XX();
+                        default:
+                            return GetView_TALNOTIX();
+                    }
             }
         }
 
@@ -170,7 +184,7 @@ namespace VelsaTo.Pages.Scan.Work
 
         public override System.Windows.Controls.ContentControl UIForm()
         {
-            return GetPageControl();
+            return m_view;
         }
 
 

@@ -8,7 +8,7 @@ using BelreMex;
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.Models.Project.XX_BJCA;
+using static VelsaTo.Common.Models.Project.XX_BJCA;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Tools;
 using VelsaTo.Pages.Upload.Work;
