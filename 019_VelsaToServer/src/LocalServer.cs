@@ -29,6 +29,7 @@ namespace VelsaTo.Server
             var _SetServer = SettingsService.Instance.GetSetting<ServerSetting>();
             m_strPathName = _SetServer.PathName;
             m_strPort = _SetServer.Port;
+            ReadCardTask.TerminalCardReader = () => new Project.TALNOTIX.HLSTIDCardServicesImpl();
         }
 
         private LocalServer()

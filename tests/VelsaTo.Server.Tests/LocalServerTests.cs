@@ -160,7 +160,6 @@ namespace VelsaTo.Server.Tests
         {
             byte[] pdf = Encoding.ASCII.GetBytes("%PDF-1.4 test document\n%%EOF\n");
             string uploaded = null;
-            var terminalCalls = new List<string>();
             using (var backEnd = new Loopback((path, body) =>
             {
                 if (path == "/api/ClientAPI/Test") return Encoding.UTF8.GetBytes("{\"State\":1}");
@@ -169,29 +168,76 @@ namespace VelsaTo.Server.Tests
                 uploaded = Encoding.ASCII.GetString(body);
                 return Encoding.UTF8.GetBytes("{\"success\":1}");
             }))
-            using (var terminal = new Loopback((path, body) =>
+            using (new Terminal())
             {
-                lock (terminalCalls) terminalCalls.Add((string)JObject.Parse(Encoding.UTF8.GetString(body))["Type"]);
-                return Encoding.UTF8.GetBytes("{\"Result\":0,\"State\":0,\"Body\":\"/\"}");
-            }))
+                JObject result = CallJson("?cmd=talnotix_pdfsign&djbh=D-7&origin=http://127.0.0.1:" + backEnd.Port);
+                Assert.Equal("{\"success\":1}", (string)result["msg"]);
+                Assert.Contains("%PDF-1.4 test document", uploaded);
+                Assert.Contains("GetRoute", Terminal.Calls);
+            }
+        }
+
+        [Fact]
+        public void Read001_With汇利斯通_ReadsTheCardOnTheTerminal()
+        {
+            Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "temp", "photo"));
+            SettingsService.Instance.SaveSettings(new DeviceConfig { CardReader = CardReaderType.汇利斯通 });
+            try
             {
-                // The terminal service the client starts and the port it reads, in the program's folder (the runner's here).
-                string serviceDir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService");
-                Directory.CreateDirectory(serviceDir);
-                string exe = Path.Combine(serviceDir, "TinyTerminalService.exe");
+                using (new Terminal())
+                {
+                    JObject card = CallJson("?cmd=read001&type=&param=0");
+                    Assert.Equal(1, (int)card["success"]);
+                    Assert.Equal("张三", (string)card["message"]["mc"]);
+                    Assert.Equal("110105194912310021", (string)card["message"]["sfzh"]);
+                    Assert.True(File.Exists((string)card["message"]["photopath"]));
+                    Assert.Contains("DevicePower ReadIdCard", Terminal.Calls);
+                }
+            }
+            finally
+            {
+                SettingsService.Instance.SaveSettings(new DeviceConfig());
+            }
+        }
+
+        /// <summary>
+        /// The self-service terminal's local service on 127.0.0.1, installed where the client looks for it (the program's
+        /// folder: the runner's here) while a test uses it. The client reads the port once, so one terminal serves all tests.
+        /// </summary>
+        sealed class Terminal : IDisposable
+        {
+            public static readonly List<string> Calls = new List<string>();
+            static readonly Loopback Service = new Loopback((path, body) =>
+            {
+                JObject request = JObject.Parse(Encoding.UTF8.GetString(body));
+                lock (Calls) Calls.Add(((string)request["Type"] + " " + (string)request["Mode"]).Trim());
+                string reply = (string)request["Mode"] != "ReadIdCard" ? "/" : new JObject
+                {
+                    ["Name"] = "张三", ["Sex"] = "男", ["Folk"] = "汉", ["BirthDay"] = "19491231", ["ID"] = "110105194912310021",
+                    ["Address"] = "北京市", ["Agency"] = "公安局", ["Expire"] = "20300101-20200101", ["photo"] = Png()
+                }.ToString();
+                return Encoding.UTF8.GetBytes(new JObject { ["Result"] = 0, ["State"] = 0, ["Body"] = reply }.ToString());
+            });
+            static readonly string Dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService");
+
+            public Terminal()
+            {
+                Directory.CreateDirectory(Dir);
+                string exe = Path.Combine(Dir, "TinyTerminalService.exe");
                 File.WriteAllText(exe, "#!/bin/sh\n");
                 Process.Start("chmod", "+x \"" + exe + "\"").WaitForExit();
-                File.WriteAllText(Path.Combine(serviceDir, "config.ini"), "[HttpApi]\nPORT=" + terminal.Port + "\n");
-                try
+                File.WriteAllText(Path.Combine(Dir, "config.ini"), "[HttpApi]\nPORT=" + Service.Port + "\n");
+            }
+
+            public void Dispose() { Directory.Delete(Dir, true); }
+
+            static string Png()
+            {
+                using (var bmp = new System.Drawing.Bitmap(2, 2))
+                using (var ms = new MemoryStream())
                 {
-                    JObject result = CallJson("?cmd=talnotix_pdfsign&djbh=D-7&origin=http://127.0.0.1:" + backEnd.Port);
-                    Assert.Equal("{\"success\":1}", (string)result["msg"]);
-                    Assert.Contains("%PDF-1.4 test document", uploaded);
-                    Assert.Contains("GetRoute", terminalCalls);
-                }
-                finally
-                {
-                    Directory.Delete(serviceDir, true);
+                    bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Png);
+                    return Convert.ToBase64String(ms.ToArray());
                 }
             }
         }

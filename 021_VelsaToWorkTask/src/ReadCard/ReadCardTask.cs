@@ -35,6 +35,12 @@ namespace VelsaTo.Server.Task
 
         public VelsaTo.Common.IDCard.IDCardInfo_JY pInfo_jy = null;
 
+        /// <summary>
+        /// The 汇利斯通 reader reads through the self-service terminal, whose client lives with the server (019): the
+        /// server hands it in here.
+        /// </summary>
+        public static Func<DalteTia.IIDCardService> TerminalCardReader { get; set; }
+
         public ReadCardTask(string key="")
         {
             m_strTaskName = "身份证读卡";
@@ -87,6 +93,9 @@ namespace VelsaTo.Server.Task
                     break;                
                 case CardReaderType.金线二代证专用读卡器:
                     m_pCardReader = new DalteTia.HSServicesImpl();
+                    break;
+                case CardReaderType.汇利斯通 when TerminalCardReader != null:
+                    m_pCardReader = TerminalCardReader();
                     break;
                 default:
                     throw new ArgumentException("未知的身份证读卡类型【" + devConfig.CardReader.ToString() + "】");
