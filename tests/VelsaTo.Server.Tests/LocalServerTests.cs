@@ -178,8 +178,9 @@ namespace VelsaTo.Server.Tests
         }
 
         [Fact]
-        public void Read001_With汇利斯通_ReadsTheCardOnTheTerminal()
+        public void Read001AndRead003_With汇利斯通_ReadTheCardOnTheTerminal_Read003SavesItToTheBackEnd()
         {
+            string saved = null;
             Directory.CreateDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "temp", "photo"));
             SettingsService.Instance.SaveSettings(new DeviceConfig { CardReader = CardReaderType.汇利斯通 });
             try
@@ -192,6 +193,20 @@ namespace VelsaTo.Server.Tests
                     Assert.Equal("110105194912310021", (string)card["message"]["sfzh"]);
                     Assert.True(File.Exists((string)card["message"]["photopath"]));
                     Assert.Contains("DevicePower ReadIdCard", Terminal.Calls);
+
+                    using (var backEnd = new Loopback((path, body) =>
+                    {
+                        if (path == "/api/ClientAPI/Test") return Encoding.UTF8.GetBytes("{\"State\":1}");
+                        if (path != ApiUrl.SaveSFZXX) return null;
+                        saved = Encoding.UTF8.GetString(body);
+                        return Encoding.UTF8.GetBytes("{\"success\":1,\"lasterror\":\"\",\"key\":\"K-1\"}");
+                    }))
+                    {
+                        JObject stored = CallJson("?cmd=read003&type=&param=0&djbh=D-9&origin=http://127.0.0.1:" + backEnd.Port);
+                        Assert.Equal(1, (int)stored["success"]);
+                        Assert.Equal("K-1", (string)stored["message"]["key"]);
+                        Assert.Contains("110105194912310021", saved);
+                    }
                 }
             }
             finally
