@@ -104,6 +104,20 @@ Public Class CellOperation
         居上对齐 = 8
         居下对齐 = 16
         垂直居中 = 32
+        居左对齐 = 左对齐
+        水平居左 = 左对齐
+        居右对齐 = 右对齐
+        水平居右 = 右对齐
+        居中 = 水平居中
+    End Enum
+
+    ''' <summary>What GetCellDataType answers: 0 empty, 1 text, 2 number.</summary>
+    Public Enum 数据类型
+        空 = 0
+        字符串 = 1
+        数字 = 2
+        字符型数据 = 字符串
+        数值型数据 = 数字
     End Enum
 
     Public Enum 文本风格

@@ -55,8 +55,8 @@ Public Class FrmLocalCellManage
 
             Return True
         Catch ex As Exception
-            m_sLastError.Type() = DalteTia.LogModule.消息类型.严重错误
-            m_sLastError.Message() = "初始化出现异常!"
+            m_sLastError.Type = DalteTia.LogModule.消息类型.严重错误
+            m_sLastError.Message = "初始化出现异常!"
             m_sLastError.DetailMsg = ex
             Return False
         End Try

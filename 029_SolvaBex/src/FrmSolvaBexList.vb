@@ -6,7 +6,7 @@ Public Class FrmSolvaBexList
     Protected m_strCellDir As String
     Protected m_objParamValues() As Object
     Protected m_frmCellInner As SolvaBexInner
-    Protected m_pCellOperation As SolvaBex.CellOperation
+    Protected m_pCellOperation As Global.SolvaBex.CellOperation
     Protected m_strFormTitle As String
 
 #Region "属性"

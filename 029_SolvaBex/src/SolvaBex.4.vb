@@ -336,6 +336,10 @@ Partial Public Class SolvaBex
         行头菜单
         列头菜单
         表页菜单 = 5
+        单元格 = 单元格菜单
+        行 = 行头菜单
+        列 = 列头菜单
+        表页行 = 表页菜单
     End Enum
 
     ''' <summary>

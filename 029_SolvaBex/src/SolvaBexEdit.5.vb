@@ -11,6 +11,10 @@ Partial Public Class SolvaBexEdit
 		行头菜单 = &H2
 		列头菜单 = &H3
 		表页菜单 = &H5
+		单元 = 单元格菜单
+		行 = 行头菜单
+		列 = 列头菜单
+		表页 = 表页菜单
 	End Enum
 
 	Private Sub ToolBarFormat_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ToolBarButtonClickEventArgs)

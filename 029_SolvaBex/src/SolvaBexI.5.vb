@@ -12,6 +12,10 @@ Partial Public Class SolvaBexI
         行头菜单
         列头菜单
         表页菜单 = 5
+        单元格 = 单元格菜单
+        行号 = 行头菜单
+        列号 = 列头菜单
+        表格工具 = 表页菜单
     End Enum
 
     Private Sub ToolBarFormat_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBarFormat.ButtonClick

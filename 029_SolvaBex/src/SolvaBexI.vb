@@ -15,7 +15,7 @@ Partial Public Class SolvaBexI
     ''' <summary>
     ''' Starts as Nothing. Any member call through it fails until an instance has been assigned.
     ''' </summary>
-    Dim m_clsCell As Cell.CellOperation
+    Dim m_clsCell As CellOperation
 
 
     Dim FontFlag As Boolean
