@@ -178,7 +178,7 @@ namespace VelsaTo.Server.Project
 
         /// <summary>
         /// Seals the scan file chosen by imgid with the local CA certificate, then uploads the
-        /// result to HostName:HostPort. Returns false with the message in strMsg on any failure.
+        /// result to the request's origin. Returns false with the message in strMsg on any failure.
         /// </summary>
         public bool Project_XX_BJCA_Sign(ref string strMsg)
         {
@@ -278,7 +278,7 @@ namespace VelsaTo.Server.Project
 
         /// <summary>
         /// Same flow as Project_XX_BJCA_Sign, except the source PDF is fetched by djbh and the
-        /// result is saved back through XX_DZQM_SaveSPB.
+        /// result is saved back by djbh (XX_DZQM_GetSPB / XX_DZQM_SaveSPB here, GetPdfApi / SavePdfApi).
         /// </summary>
         public bool Project_XX_BJCA_Sign2(ref string strMsg)
         {
