@@ -4,6 +4,11 @@ Partial Public Class SolvaBex
 
 #Region " Windows Form Designer generated code "
 
+    Public Sub New()
+        InitializeComponent()
+        m_clsCell = New CellOperation
+    End Sub
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.   
     'Do not modify it using the code editor.

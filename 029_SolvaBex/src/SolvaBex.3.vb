@@ -219,7 +219,7 @@ Partial Public Class SolvaBex
 
 #End Region
 
-    Private Sub SolvaBex_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SolvaBex_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' A failure while loading the UI is shown to the user and is not rethrown, so the form
             ' still opens.
@@ -229,17 +229,17 @@ Partial Public Class SolvaBex
         End Try
     End Sub
 
-    Private Sub MyCell_MouseRClick(ByVal sender As System.Object, ByVal e As AxCELL50Lib._DCell2000Events_MouseRClickEvent)
+    Private Sub MyCell_MouseRClick(ByVal sender As System.Object, ByVal e As AxCELL50Lib._DCell2000Events_MouseRClickEvent) Handles MyCell.MouseRClick
 
     End Sub
 
-    Private Sub MyCell_MenuStart(ByVal sender As Object, ByVal e As AxCELL50Lib._DCell2000Events_MenuStartEvent)
+    Private Sub MyCell_MenuStart(ByVal sender As Object, ByVal e As AxCELL50Lib._DCell2000Events_MenuStartEvent) Handles MyCell.MenuStart
         ' The section reported by the control decides whether the cell, row, column or sheet menu
         ' opens.
         ShowPopMenu(e.section)
     End Sub
 
-    Private Sub SolvaBex_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub SolvaBex_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' The m_clsCell reference is released only when FileClose reports success.
         If m_clsCell.FileClose() Then
             m_clsCell = Nothing
@@ -248,11 +248,11 @@ Partial Public Class SolvaBex
         End If
     End Sub
 
-    Private Sub MyCell_MouseLClick(ByVal sender As Object, ByVal e As AxCELL50Lib._DCell2000Events_MouseLClickEvent)
+    Private Sub MyCell_MouseLClick(ByVal sender As Object, ByVal e As AxCELL50Lib._DCell2000Events_MouseLClickEvent) Handles MyCell.MouseLClick
 
     End Sub
 
-    Private Sub StandardBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+    Private Sub StandardBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles StandardBar.ButtonClick
         ' Actions are chosen by button position, not by the button itself. Inserting, removing or
         ' reordering toolbar buttons shifts these indexes and changes which action runs. Positions
         ' without a Case do nothing here.
@@ -313,20 +313,20 @@ Partial Public Class SolvaBex
         End Select
     End Sub
 
-    Private Sub ComBoxFind_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ComBoxFind_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComBoxFind.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Enter in the find box searches for its current text, the same as toolbar button 13.
             m_clsCell.EditFind(CType(sender, ComboBox).Text)
         End If
     End Sub
 
-    Private Sub ComBoxZone_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComBoxZone_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComBoxZone.SelectedIndexChanged
         ' Val reads only the leading number, so "75%" gives 75. Text with no leading digits gives
         ' 0.
         m_clsCell.SetScreen(CLng(Val(CType(sender, ComboBox).Text)))
     End Sub
 
-    Private Sub ComBoxZone_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ComBoxZone_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComBoxZone.KeyDown
         If e.KeyCode = Keys.Enter Then
             Try
                 ' The "%" must be the last character. For "120%", IndexOf gives 3 and Length - 1
@@ -356,17 +356,17 @@ Partial Public Class SolvaBex
         End If
     End Sub
 
-    Private Sub ComBoxFont_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComBoxFont_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComBoxFont.SelectedIndexChanged
         m_clsCell.CellFont(CType(sender, ComboBox).Text)
         FontFlag = True
     End Sub
 
-    Private Sub ComBoxSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComBoxSize_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComBoxSize.SelectedIndexChanged
         m_clsCell.CellFontSize(CType(sender, ComboBox).Text)
         FontFlag = True
     End Sub
 
-    Private Sub ComBoxSize_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub ComBoxSize_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ComBoxSize.KeyDown
         If e.KeyCode = Keys.Enter Then
             ' Only numeric text is passed as a font size. Anything else clears the box.
             If IsNumeric(CType(sender, ComboBox).Text) Then

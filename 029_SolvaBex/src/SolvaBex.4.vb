@@ -16,7 +16,7 @@ Partial Public Class SolvaBex
     Inherits System.Windows.Forms.Form
 
 #Region "工具栏按钮点击事件"
-    Private Sub ToolBarFormat_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+    Private Sub ToolBarFormat_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBarFormat.ButtonClick
         ' Buttons are matched on their ToolTipText, so changing a tooltip string stops its button
         ' from working.
         Select Case e.Button.ToolTipText
@@ -116,7 +116,7 @@ Partial Public Class SolvaBex
 #End Region
 
 #Region "窗体大小事件"
-    Private Sub SolvaBex_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SolvaBex_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         Me.MyCell.Location = New System.Drawing.Point(0, Me.ToolBarFormat.Location.Y + Me.ToolBarFormat.Size.Height)  '设置表格控件的大小位置
         ' The grid fills the client area below ToolBarFormat, less the height of StandardBar, plus
         ' 5. With a client height of 600, the toolbar at 0 with height 28 and StandardBar height
@@ -127,7 +127,7 @@ Partial Public Class SolvaBex
 
 #Region "表格控件事件"
     '选择区域改变事件
-    Private Sub MyCell_SelChanged(ByVal sender As System.Object, ByVal e As AxCELL50Lib._DCell2000Events_SelChangedEvent)
+    Private Sub MyCell_SelChanged(ByVal sender As System.Object, ByVal e As AxCELL50Lib._DCell2000Events_SelChangedEvent) Handles MyCell.SelChanged
         If MyCell.IsColPageBreak(e.newcol) Then                  '判断是文件否有分页
             ' Buttons are addressed by position, so reordering StandardBar changes which buttons
             ' show the page breaks.
@@ -346,22 +346,22 @@ Partial Public Class SolvaBex
     ''' Clearing FontFlag stops MyCell_SelChanged from rewriting this box while the user is picking
     ''' from it.
     ''' </summary>
-    Private Sub ComBoxSize_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ComBoxSize_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComBoxSize.MouseDown
         FontFlag = False
     End Sub
 
     ''' <summary>
     ''' Restores syncing of the box to the selected cell.
     ''' </summary>
-    Private Sub ComBoxSize_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComBoxSize_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComBoxSize.LostFocus
         FontFlag = True
     End Sub
 
-    Private Sub ComBoxFont_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ComBoxFont_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ComBoxFont.MouseDown
         FontFlag = False
     End Sub
 
-    Private Sub ComBoxFont_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComBoxFont_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComBoxFont.LostFocus
         FontFlag = True
     End Sub
 #End Region

@@ -7,6 +7,11 @@ Partial Public Class SolvaBexEdit
 
 #Region " Windows 窗体设计器生成的代码 "
 
+    Public Sub New()
+        InitializeComponent()
+        m_clsCell = New CellOperation
+    End Sub
+
 '----- Windows 窗体设计器生成的代码 ----
 #End Region
 End Class

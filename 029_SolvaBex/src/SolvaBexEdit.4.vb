@@ -198,7 +198,7 @@ Partial Public Class SolvaBexEdit
         ' coordinates.
         MenuStyle.Show(Me, Me.PointToClient(Control.MousePosition))
     End Sub
-    Private Sub SolvaBexEdit_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub SolvaBexEdit_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Try
             Call UILoad()
         Catch ex As Exception
@@ -208,7 +208,7 @@ Partial Public Class SolvaBexEdit
     Private Sub mycell_MenuStart(ByVal sender As System.Object, ByVal e As AxCELL50Lib._DCell2000Events_MenuStartEvent) Handles mycell.MenuStart
         Call Me.ShowPopMenu(e.section)
     End Sub
-    Private Sub SolvaBexEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs)
+    Private Sub SolvaBexEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         ' Closing only closes the cell file when the current file name differs from the one held
         ' in m_fileName. If FileClose returns False, e.Cancel is still set to False, so the form
         ' closes anyway and m_clsCell is kept.
@@ -222,7 +222,7 @@ Partial Public Class SolvaBexEdit
         End If
     End Sub
 #Region " ToolBar "
-    Private Sub StandardBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+    Private Sub StandardBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles StandardBar.ButtonClick
         With CType(sender, ToolBar).Buttons
             ' Button positions are shifted down by one, so the button at index 1 runs case 0 and
             ' the button at index 0 gets -1 and matches nothing. Indexes with no case (3, 9, 11 to

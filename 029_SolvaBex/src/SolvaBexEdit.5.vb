@@ -17,7 +17,7 @@ Partial Public Class SolvaBexEdit
 		表页 = 表页菜单
 	End Enum
 
-	Private Sub ToolBarFormat_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ToolBarButtonClickEventArgs)
+	Private Sub ToolBarFormat_ButtonClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBarFormat.ButtonClick
 		Dim Button As System.Windows.Forms.ToolBarButton = eventArgs.Button
 		
 		' Buttons are matched by their tooltip text, so changing a tooltip's wording silently
@@ -120,7 +120,7 @@ Partial Public Class SolvaBexEdit
 	''' Places the grid directly below the format toolbar at the full client width. The height is
 	''' what is left after both toolbars.
 	''' </summary>
-	Private Sub SolvaBex_SizeChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub SolvaBex_SizeChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.SizeChanged
 		mycell.Location = New System.Drawing.Point(0, ToolBarFormat.Location.Y + ToolBarFormat.Size.Height)
 		mycell.Size = New System.Drawing.Size(Me.ClientSize.Width, Me.ClientSize.Height - ToolBarFormat.Location.Y - ToolBarFormat.Size.Height - StandardBar.Size.Height + 5)
 
@@ -331,7 +331,7 @@ Partial Public Class SolvaBexEdit
     End Sub
 
 
-    Private Sub StatusBar_PanelClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.StatusBarPanelClickEventArgs)
+    Private Sub StatusBar_PanelClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.StatusBarPanelClickEventArgs) Handles StatusBar.PanelClick
         Dim panel As System.Windows.Forms.StatusBarPanel = eventArgs.StatusBarPanel
 
         ' The unit menu opens only on a right-click over the size panel.

@@ -7,6 +7,11 @@ Partial Public Class SolvaBexI
     Inherits System.Windows.Forms.Form
 #Region " Windows 窗体设计器生成的代码 "
 
+    Public Sub New()
+        InitializeComponent()
+        m_clsCell = New CellOperation
+    End Sub
+
 #End Region
 
 End Class

@@ -251,7 +251,7 @@ Partial Public Class SolvaBexI
         rMenu.Show(Me, Me.PointToClient(MousePosition))
     End Sub
 
-    Private Sub SolvaBex_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SolvaBex_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Call UILoad()
         Catch ex As Exception
@@ -267,7 +267,7 @@ Partial Public Class SolvaBexI
         ShowPopMenu(e.section)
     End Sub
 
-    Private Sub SolvaBex_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub SolvaBex_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
         ' m_clsCell is released only when FileClose succeeds. After that, no handler can use it
         ' without a null reference error.

@@ -147,7 +147,7 @@ Partial Public Class SolvaBexI
 
     End Sub
 
-    Private Sub SolvaBex_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub SolvaBex_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         ' The cell control starts 240 pixels from the left, beside the template list, and directly
         ' below the format toolbar.
         MyCell.Location = New System.Drawing.Point(240, ToolBarFormat.Location.Y + ToolBarFormat.Size.Height)
