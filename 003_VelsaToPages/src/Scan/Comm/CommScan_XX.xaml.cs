@@ -406,7 +406,7 @@ namespace VelsaTo.Pages.Scan.Comm
             }
             catch (Exception e)
             {
-                MessageHelper.instanse.Show("异常", "打开图片失败：" + e.Message, notificationImage: NotificationImage.warning);
+                MessageHelper.instanse.Show("异常", "打开图片失败：" + e.Message, NotificationImage.warning);
                 return false;
             }
         }
@@ -782,7 +782,7 @@ namespace VelsaTo.Pages.Scan.Comm
             }
             catch (Exception e)
             {
-                MessageHelper.instanse.Show("异常", "加载数据出现异常：" + e.Message, notificationImage: NotificationImage.warning);
+                MessageHelper.instanse.Show("异常", "加载数据出现异常：" + e.Message, NotificationImage.warning);
                 MyLog.Log("加载扫描材料列表出现异常", e);
                 ScanEnable(false);
                 return false;
@@ -863,7 +863,7 @@ namespace VelsaTo.Pages.Scan.Comm
             }
             catch (Exception ex)
             {
-                VelsaTo.Notify.MessageHelper.instanse.Show("异常", "拍照出现异常："+ex.Message, notificationImage: NotificationImage.warning);
+                VelsaTo.Notify.MessageHelper.instanse.Show("异常", "拍照出现异常："+ex.Message, NotificationImage.warning);
             }
         }
         /// <summary>

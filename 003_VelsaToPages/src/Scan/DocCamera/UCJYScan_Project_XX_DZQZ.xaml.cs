@@ -16,7 +16,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using FrmMsg = System.Windows.Forms.MessageBox;
-using StatusBarOperate = SouthCameraScan.StatusBarOperate;
 namespace VelsaTo.Pages.Scan.DocCamera
 {
     /// <summary>

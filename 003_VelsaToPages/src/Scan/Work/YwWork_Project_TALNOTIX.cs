@@ -75,7 +75,7 @@ namespace VelsaTo.Pages.Scan.Work
         /// 上传身份证信息
         /// </summary>
         /// <returns></returns>
-        public bool Upload_IDCard(string strJSON, int XH, string photoPATH)
+        public bool Upload_IDCard(string strJSON, int XH, string photoPATH = null)
         {
             try
             {

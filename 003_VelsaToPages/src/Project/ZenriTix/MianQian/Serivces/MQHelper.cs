@@ -34,7 +34,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                 // On a transport failure, ret is passed back as-is with no step or vendor prefix,
                 // and nothing is logged here. Callers therefore cannot rely on the prefix to tell
                 // which step failed.
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartWX, ref ret, null, paramStr, "application/json", HttpMethods.Post);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartWX, ref ret, null, paramStr, "application/json", "POST");
                 if (!success)
                 {
                     strResresult = ret;
@@ -78,7 +78,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
             try
             {
                 string ret = string.Empty;
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartScan, ref ret, null, paramStr, "application/json", HttpMethods.Post);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartScan, ref ret, null, paramStr, "application/json", "POST");
                 if (!success)
                 {
                     strResresult = ret;
@@ -118,7 +118,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                 string ret = string.Empty;
                 // This GET sends an empty body. On success the whole vendor response is handed
                 // back unchanged, so callers parse the vendor's own JSON.
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetScanResult, ref ret, null, "", "application/json", HttpMethods.Get);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetScanResult, ref ret, null, "", "application/json", "GET");
                 if (!success)
                 {
                     strResresult = ret;
@@ -157,7 +157,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
             try
             {
                 string ret = string.Empty;
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetWXResult, ref ret, null, "", "application/json", HttpMethods.Get);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetWXResult, ref ret, null, "", "application/json", "GET");
                 if (!success)
                 {
                     strResresult = ret;
@@ -198,7 +198,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
             try
             {
                 string ret = string.Empty;
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StarQZ, ref ret, null, pdf, "application/json", HttpMethods.Post);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StarQZ, ref ret, null, pdf, "application/json", "POST");
                 if (!success)
                 {
                     strResresult = ret;
@@ -240,7 +240,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
             {
                 string ret = string.Empty;
                 // Unlike the other result fetches, this one passes an empty content type.
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetQZResult, ref ret, null, "", "", HttpMethods.Get);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetQZResult, ref ret, null, "", "", "GET");
                 if (!success)
                 {
                     strResresult = ret;
@@ -284,7 +284,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
             {
                 string ret = "";
                 // readCard=0 and the query values are appended exactly as given, without encoding.
-                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartRZBD + "?readCard=0&Name=" + name + "&IDCard=" + sfzh + "&DocNo=" + djbh, ref ret, null, "", "", HttpMethods.Get);
+                bool success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_StartRZBD + "?readCard=0&Name=" + name + "&IDCard=" + sfzh + "&DocNo=" + djbh, ref ret, null, "", "", "GET");
                 if (!success)
                 {
                     Common.MyLog.Log("发起人证比对异常-睿拓信反馈:" + ret);
@@ -303,7 +303,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                     //验签改成200时取结果
                     System.Threading.Thread.Sleep(2000);
                     ret = string.Empty;
-                    success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetRZBDResult, ref ret, null, "", "", HttpMethods.Get);
+                    success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetRZBDResult, ref ret, null, "", "", "GET");
                     if (!success)
                     {
                         Common.MyLog.Log("获取人证比对结果异常(睿拓信):" + ret);
@@ -326,7 +326,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                     while (retCode.Equals("300"))
                     {
                         ret = string.Empty;
-                        success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetRZBDResult, ref ret, null, "", "", HttpMethods.Get);
+                        success = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>().XT_MQ_IP + ApiUrl.XX_GetRZBDResult, ref ret, null, "", "", "GET");
                         if (!success)
                         {
                             Common.MyLog.Log("获取人证比对结果异常(睿拓信):" + ret);
