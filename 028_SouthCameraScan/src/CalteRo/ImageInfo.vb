@@ -1,4 +1,4 @@
-Namespace CalteRo
+Namespace SouthCameraScan
 Public Class ImageInfo
     ''' <summary>
     ''' 登记编号

@@ -1,6 +1,6 @@
 Imports System.IO
 Imports DalteTia
-Namespace CalteRo
+Namespace SouthCameraScan
 
 ''' <summary>
 ''' 本地路径，文件管理类

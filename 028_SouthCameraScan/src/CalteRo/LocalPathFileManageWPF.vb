@@ -1,6 +1,6 @@
 Imports System.IO
 Imports DalteTia
-Namespace CalteRo
+Namespace SouthCameraScan
 ''' <summary>
 ''' 扫描目录管理
 ''' </summary>

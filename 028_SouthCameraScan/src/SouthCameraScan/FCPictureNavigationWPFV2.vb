@@ -52,7 +52,7 @@ Namespace SouthCameraScan
             End Get
         End Property
 
-        Public Sub AddFiles(ByVal lsImageInfo As List(Of ImageInfo))
+        Public Overloads Sub AddFiles(ByVal lsImageInfo As List(Of ImageInfo))
             If lsImageInfo Is Nothing Then
                 Exit Sub
             End If
