@@ -1,0 +1,128 @@
+using System;
+using System.Collections.Specialized;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+using System.Web;
+using VelsaTo.Common.Helpers;
+using VelsaTo.Pages.Scan.Work;
+using Xunit;
+
+namespace VelsaTo.Pages.Tests
+{
+    /// <summary>WPF pages don't load under Mono: the workers are followed up to the page, their back-end calls run against a loopback server.</summary>
+    public class WorkerTests
+    {
+        private const string SjclXml = "<NewDataSet><Table><SJMC>身份证</SJMC><CLID>c1</CLID><YS>1</YS></Table><Table><SJMC>合同</SJMC><CLID>c2</CLID><YS>2</YS></Table></NewDataSet>";
+
+        private static NameValueCollection Query(string url)
+        {
+            return HttpUtility.ParseQueryString("cmd=photo&mode=2&DJBH=D001&opid=9&user=" + HttpUtility.UrlEncode("张三") + "&userid=u7&origin=" + HttpUtility.UrlEncode(url));
+        }
+
+        [Fact]
+        public void Photo2_ListAndUploadGoToTheQueryOrigin_WithTheQueryUser()
+        {
+            string lastPath = null, lastBody = null;
+            using (var server = new Loopback((path, body) =>
+            {
+                lastPath = path; lastBody = body;
+                return path.EndsWith("GetPersonPictureList") ? "{\"State\":1,\"Result\":\"" + SjclXml.Replace("\"", "\\\"") + "\"}" : "";
+            }))
+            {
+                // As ScanWork_Photo2.PreWork builds its business object from the worker (whose page is WPF, not loadable here).
+                var worker = new WorkBase.WorkBase { QueryString = Query(server.Url) };
+                var yw = new YwWork_Photo2(worker.QueryString) { m_strDJBH = "D001", m_strHost = worker.Host, m_strUser = "张三", m_strUserID = worker.QueryString["userid"] };
+
+                var list = yw.GetSJCL();
+                Assert.Equal(2, list.Count);
+                Assert.Equal("c2", list[1]["CLID"]);
+                Assert.Contains("djbh=D001", server.LastQuery);
+
+                string file = Path.GetTempFileName();
+                File.WriteAllBytes(file, new byte[] { 1, 2, 3 });
+                try
+                {
+                    var info = new SouthCameraScan.ImageInfo { DJBH = "D001", CLID = "p1", FilePath = file, XH = 1 };
+                    Assert.True(yw.SaveFileImageWithFile(info));
+                    Assert.EndsWith("SetScanPhoto2", lastPath);
+                    Assert.Contains("张三", lastBody);
+                    Assert.Contains("u7", lastBody);
+                }
+                finally { File.Delete(file); }
+            }
+        }
+
+        [Fact]
+        public void WorkerHost_FromOriginElseHostnameAndPort_AndOneRunningWorkerAType()
+        {
+            var byOrigin = new WorkBase.WorkBase { QueryString = Query("http://10.0.0.5:8080") };
+            Assert.Equal("http://10.0.0.5:8080", byOrigin.Host);
+            Assert.Equal("D001", byOrigin.KeyWorld);
+            var byHost = new WorkBase.WorkBase { QueryString = HttpUtility.ParseQueryString("hostname=localhost&port=81") };
+            Assert.Equal("http://localhost:81", byHost.Host);
+
+            Assert.False(byHost.isRunning);
+            byOrigin.SetKeyID(3);
+            Assert.True(byHost.isRunning);
+            byOrigin.DoClear();
+            Assert.False(byHost.isRunning);
+        }
+
+        [Fact]
+        public void MaterialList_ServiceErrorAndShortNonXmlReplyAreReported()
+        {
+            string reply = "{\"State\":0,\"Message\":\"无权限\"}";
+            using (var server = new Loopback((path, body) => reply))
+            {
+                HttpHelper.Origin = server.Url;
+                var yw = new YwWork(HttpUtility.ParseQueryString("DJBH=D001")) { DJBH = "D001" };
+                var ex = Assert.Throws<ApplicationException>(() => yw.GetSJCL());
+                Assert.Contains("无权限", ex.Message);
+                Assert.Contains("ywlx=0", server.LastQuery);
+
+                reply = "{\"State\":1,\"Result\":\"没有材料\"}";
+                ex = Assert.Throws<ApplicationException>(() => yw.GetSJCL());
+                Assert.Contains("没有材料", ex.Message);
+
+                reply = "{\"State\":1,\"Result\":\"" + SjclXml.Replace("\"", "\\\"") + "\"}";
+                Assert.Equal("身份证", yw.GetSJCL()[0]["SJMC"]);
+            }
+        }
+    }
+
+    /// <summary>HTTP server on 127.0.0.1 (free port) answering handler(path, body).</summary>
+    internal sealed class Loopback : IDisposable
+    {
+        private readonly HttpListener m_listener = new HttpListener();
+        public string Url { get; }
+        public string LastQuery { get; private set; }
+
+        public Loopback(Func<string, string, string> handler)
+        {
+            var probe = new TcpListener(IPAddress.Loopback, 0);
+            probe.Start();
+            Url = "http://127.0.0.1:" + ((IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            m_listener.Prefixes.Add(Url + "/");
+            m_listener.Start();
+            new Thread(() =>
+            {
+                while (m_listener.IsListening)
+                {
+                    HttpListenerContext ctx;
+                    try { ctx = m_listener.GetContext(); } catch { return; }
+                    LastQuery = HttpUtility.UrlDecode(ctx.Request.Url.Query);
+                    string body = new StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd();
+                    byte[] bytes = Encoding.UTF8.GetBytes(handler(ctx.Request.Url.AbsolutePath, body));
+                    ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
+                    ctx.Response.Close();
+                }
+            }) { IsBackground = true }.Start();
+        }
+
+        public void Dispose() => m_listener.Close();
+    }
+}
