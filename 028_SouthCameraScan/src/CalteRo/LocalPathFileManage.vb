@@ -510,6 +510,7 @@ Public Class LocalPathFileManage
     Public Function DeleteTempScanFiles() As Boolean
         Dim strFolder As String = String.Format("{0}\temp\", GetLocalFileDir(String.Empty))
         FileLib.DelDirectoryFiles(strFolder)
+        Return True
     End Function
 
     ''' <summary>

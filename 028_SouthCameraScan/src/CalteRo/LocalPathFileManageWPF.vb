@@ -150,6 +150,7 @@ Public Class LocalPathFileManageWPF
             FileLib.DeleteFile(info.FilePath)
             info.FilePath = strPath
         End If
+        Return True
     End Function
 
     ''' <summary>

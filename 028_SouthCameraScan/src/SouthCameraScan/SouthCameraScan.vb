@@ -705,9 +705,6 @@ Public Class SouthCameraScan
     Private Sub SavePIC()
         If String.IsNullOrEmpty(MyViewer.CurFileName) = False Then
             MyViewer.SaveCurFile()
-            ' RejectChanges rolls back every uncommitted change in m_dsData, including YS values
-            ' written by GenYS.
-            m_dsData.RejectChanges()
             RefreshCell()
         End If
     End Sub
@@ -887,7 +884,7 @@ Public Class SouthCameraScan
         End Select
     End Sub
 
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
         TabChange()
     End Sub
     Private Sub btnDelPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelPic.Click

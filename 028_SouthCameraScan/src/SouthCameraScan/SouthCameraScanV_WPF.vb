@@ -653,7 +653,7 @@ Public Class SouthCameraScanV_WPF
         End Select
     End Sub
 
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
         TabChange()
     End Sub
 

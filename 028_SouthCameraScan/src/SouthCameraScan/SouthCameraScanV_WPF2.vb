@@ -578,7 +578,7 @@ Public Class SouthCameraScanV_WPF2
         End Select
     End Sub
 
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
         TabChange()
     End Sub
 

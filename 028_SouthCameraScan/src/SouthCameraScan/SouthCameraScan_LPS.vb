@@ -555,9 +555,6 @@ Namespace SouthCameraScan
     Private Sub SavePIC()
       If Not String.IsNullOrEmpty(MyViewer.CurFileName) Then
         MyViewer.SaveCurFile()
-        ' RejectChanges covers the whole dataset, so every pending row edit is discarded,
-        ' including YS counts written by GenYS.
-        m_dsData.RejectChanges()
         RefreshCell()
       End If
     End Sub
@@ -712,7 +709,7 @@ Namespace SouthCameraScan
       End Select
     End Sub
 
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
       Call TabChange()
     End Sub
 

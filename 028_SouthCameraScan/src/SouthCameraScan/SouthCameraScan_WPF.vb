@@ -598,7 +598,7 @@ Public Class SouthCameraScan_WPF
                 End If
         End Select
     End Sub
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
         TabChange()
     End Sub
 

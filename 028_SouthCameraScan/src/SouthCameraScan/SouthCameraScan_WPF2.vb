@@ -565,7 +565,7 @@ Public Class SouthCameraScan_WPF2
         PnlNavDragDrop(e)
     End Sub
 
-    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.TabIndexChanged
+    Private Sub tbcMain_TabIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbcMain.SelectedIndexChanged
         TabChange()
     End Sub
 
