@@ -16,6 +16,7 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using FrmMsg = System.Windows.Forms.MessageBox;
+using StatusBarOperate = SouthCameraScan.StatusBarOperate;
 namespace VelsaTo.Pages.Scan.DocCamera
 {
     /// <summary>
