@@ -2951,7 +2951,9 @@ Public Class CellOperation
         Dim pdf As New Pdf417lib
         pdf.setText(strObj)
         Dim img As Image = pdf.GetBarcodeImage()
-        Dim strFilePath As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\RaldaRel\DalteTia\temptimbre.bmp"
+        Dim strDir As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "RaldaRel", "DalteTia")
+        My.Computer.FileSystem.CreateDirectory(strDir)
+        Dim strFilePath As String = IO.Path.Combine(strDir, "temptimbre.bmp")
         img.Save(strFilePath, System.Drawing.Imaging.ImageFormat.Bmp)
         Return strFilePath
     End Function

@@ -149,7 +149,7 @@ Public Class FrmLocalCellManage
                 strFilePath = strDestFile
             End If
 
-            If DalteTia.MessageShow.ShowMsg("确定要保存表单吗?", DalteTia.MessageShow.MsgStyle.OKCancel) = MsgBoxResult.No Then
+            If DalteTia.MessageShow.ShowMsg("确定要保存表单吗?", DalteTia.MessageShow.MsgStyle.OKCancel) = MsgBoxResult.Cancel Then
                 m_sLastError = New DalteTia.LogModule.YWMessage
                 Return False
             End If
@@ -194,7 +194,7 @@ Public Class FrmLocalCellManage
                 Return False
             End If
 
-            If DalteTia.MessageShow.ShowMsg("确定要删除表单文件吗?", DalteTia.MessageShow.MsgStyle.OKCancel) = MsgBoxResult.No Then
+            If DalteTia.MessageShow.ShowMsg("确定要删除表单文件吗?", DalteTia.MessageShow.MsgStyle.OKCancel) = MsgBoxResult.Cancel Then
                 m_sLastError = New DalteTia.LogModule.YWMessage
                 Return False
             End If

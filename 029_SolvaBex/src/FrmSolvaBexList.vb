@@ -220,7 +220,7 @@ Public Class FrmSolvaBexList
                 strMsg &= String.Format("   {0}", pItem.Text) & vbCrLf
             Next
             strMsg &= vbCrLf & "是否全部打印?"
-            If DalteTia.MessageShow.ShowMsg(strMsg, DalteTia.MessageShow.MsgStyle.QuestionYesNo) = MsgBoxResult.Ok Then
+            If DalteTia.MessageShow.ShowMsg(strMsg, DalteTia.MessageShow.MsgStyle.QuestionYesNo) = MsgBoxResult.No Then
                 m_sLastError = Nothing
                 Return False
             End If

@@ -47,7 +47,7 @@ namespace AxCELL50Lib
         public _DCell2000Events_MouseRClickEvent(int col, int row, int updn) { this.col = col; this.row = row; this.updn = updn; }
     }
 
-    public class AxCell : Control
+    public class AxCell : Control, System.ComponentModel.ISupportInitialize
     {
         [Serializable]
         class CellData
@@ -106,6 +106,8 @@ namespace AxCELL50Lib
 
         /// <summary>Designer state of the ActiveX control; nothing to restore here.</summary>
         public AxHost.State OcxState { get; set; }
+        public void BeginInit() { }
+        public void EndInit() { }
 
         /// <summary>The vendor's registration: no key is accepted by this stand-in.</summary>
         public int Login(string user, string serial, string key) { return 0; }
@@ -400,8 +402,7 @@ namespace AxCELL50Lib
         }
         public void SetCellImage(int col, int row, int sheet, int image, int style, int halign, int valign) { At(col, row, sheet).Image = image; Invalidate(); }
         public int GetCellImageIndex(int col, int row, int sheet) { return Read(col, row, sheet).Image; }
-        /// <summary>The image bytes kept under an index (as AddImage read them), or null.</summary>
-        public byte[] GetImageData(int index) { return index >= 0 && index < m_doc.Images.Count ? m_doc.Images[index] : null; }
+        byte[] GetImageData(int index) { return index >= 0 && index < m_doc.Images.Count ? m_doc.Images[index] : null; }
         public void DeleteImage(int index)
         {
             if (index < 0 || index >= m_doc.Images.Count) return;
