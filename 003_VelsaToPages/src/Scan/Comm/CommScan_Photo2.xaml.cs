@@ -819,7 +819,7 @@ namespace VelsaTo.Pages.Scan.Comm
                 }
                 else
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 return true;
@@ -1270,7 +1270,7 @@ namespace VelsaTo.Pages.Scan.Comm
                 // server confirms.
                 if (!m_cls.YW.DeletePersonPicture(DJBH, strCLID))
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
 

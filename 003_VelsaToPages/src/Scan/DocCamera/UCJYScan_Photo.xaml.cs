@@ -629,7 +629,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 {
                     // A null list marks a back-end failure, while an empty list is a valid "no
                     // images" result and returns true.
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 return true;

@@ -548,7 +548,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 {
                     // A null list means the service call failed, as opposed to an empty list,
                     // which means nothing is stored.
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 return true;
@@ -907,7 +907,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 // after the server call succeeds.
                 if (!m_cls.YW.DeletePersonPicture(DJBH, imageid))
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 m_curPFM.DelCurSLCLDir(imageid);

@@ -675,7 +675,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                 }
                 else
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 return true;

@@ -819,7 +819,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                 }
                 else
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
                 return true;
@@ -1274,7 +1274,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                 // server confirms.
                 if (!m_cls.YW.DeletePersonPicture(DJBH, strCLID))
                 {
-                    m_strErrorMsg = m_cls.ErrorMsg;
+                    m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
                 }
 
