@@ -5,8 +5,9 @@ Partial Public Class SolvaBex
 #Region " Windows Form Designer generated code "
 
     Public Sub New()
-        InitializeComponent()
+        ' Created first: designer-set values raise handlers that use it.
         m_clsCell = New CellOperation
+        InitializeComponent()
     End Sub
 
     'NOTE: The following procedure is required by the Windows Form Designer

@@ -8,8 +8,9 @@ Partial Public Class SolvaBexEdit
 #Region " Windows 窗体设计器生成的代码 "
 
     Public Sub New()
-        InitializeComponent()
+        ' Created first: designer-set values raise handlers that use it.
         m_clsCell = New CellOperation
+        InitializeComponent()
     End Sub
 
 '----- Windows 窗体设计器生成的代码 ----

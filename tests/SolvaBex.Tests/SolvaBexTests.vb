@@ -117,6 +117,28 @@ Public Class SolvaBexTests
     End Sub
 
     <Fact>
+    Public Sub RunViewShowsTheFilledReport()
+        Dim co As CellOperation = Nothing
+        Dim strFile As String = NewReport("预览", co)
+        Assert.True(co.FileOpen(strFile) AndAlso co.FileSave(strFile))
+        DataAccess.MyDataAccess = New TestData(m_dsHouses.Tables(0))
+        Dim shown As New List(Of String)
+        Dim t As New Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each f As SolvaBexEdit In Application.OpenForms.OfType(Of SolvaBexEdit).ToArray()
+                                   Dim cell As AxCell = CType(f.Controls.Find("mycell", True)(0), AxCell)
+                                   shown.Add(f.Text & "|" & cell.GetCellString(1, 7, 0))
+                                   f.Close()
+                               Next
+                           End Sub
+        t.Start()
+        Assert.True(co.RunView(False), co.LastError)
+        t.Stop()
+        Assert.Equal(1, shown.Count)
+        Assert.EndsWith("|015", shown(0))
+    End Sub
+
+    <Fact>
     Public Sub BarValueBecomesPdf417Image()
         Dim co As CellOperation = Nothing
         NewReport("条码", co)
@@ -174,7 +196,8 @@ Public Class SolvaBexTests
         Using t As Timer = AnswerDialogs(shown, DialogResult.Cancel)
             btnDelete.PerformClick()
         End Using
-        Assert.Equal("确定要删除表单文件吗?", shown(0))
+        ' Only the question has a text: no delete was tried.
+        Assert.Equal({"确定要删除表单文件吗?"}, shown.Where(Function(m) Not String.IsNullOrEmpty(m)))
         Assert.True(File.Exists(strFile))
         Assert.Same(node, tv.Nodes(0).Nodes(0))
 
