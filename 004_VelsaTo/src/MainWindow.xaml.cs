@@ -4,9 +4,6 @@ using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Input;
 using MahApps.Metro.Controls;
-using ApplicationLog.Loggers;
-using ApplicationLog.Service;
-using ApplicationLog;
 using VelsaTo.infrastructure;
 using VelsaTo.Pages;
 using VelsaTo.Common;
@@ -262,7 +259,7 @@ namespace VelsaTo
             ContentControl winForm = args.UI;
             // The counter in Tag is the key that EnsureToFront and CloseTabByTabCounter use to
             // find this tab again.
-            winForm.Tag = args.Counter; //附加自定义整数
+            if (winForm != null) winForm.Tag = args.Counter; //附加自定义整数
 
             LayoutAnchorable layoutContent = new LayoutAnchorable();
             layoutContent.CanFloat = false;//canFloat；
@@ -329,9 +326,8 @@ namespace VelsaTo
             {
                 LayoutDocumentPane ldp = home.GetMainPanel();
 
-                // Tags are compared as strings, so a tab without a ContentControl or without a Tag
-                // throws here.
-                LayoutAnchorable la = ldp.Children.Where(o => o is LayoutAnchorable && ((o as LayoutAnchorable).Content as ContentControl).Tag.ToString() == iKey.ToString()).FirstOrDefault() as LayoutAnchorable;
+                // Tags are compared as strings; a tab without a ContentControl or a Tag matches none.
+                LayoutAnchorable la = ldp.Children.Where(o => o is LayoutAnchorable && ((o as LayoutAnchorable).Content as ContentControl)?.Tag?.ToString() == iKey.ToString()).FirstOrDefault() as LayoutAnchorable;
 
                 if (la != null)
                 {
@@ -351,7 +347,7 @@ namespace VelsaTo
             // counter 0.
             LayoutContent lc = ldp.Children.Where(
                 c => Convert.ToInt32(
-                    (c.Content as ContentControl).Tag
+                    (c.Content as ContentControl)?.Tag
                 ) == iCounter
             ).FirstOrDefault();
 

@@ -72,6 +72,8 @@ namespace VelsaTo.Setting
         /// </summary>
         public void Save()
         {
+            // Never shown (the tab was not opened): the boxes are empty and nothing was edited.
+            if (!isLoaded) return;
             setting.HKVISION_CONFIG.HKVISION_NVR.DeviceIP = TB_NVR_DeviceIP.Text;
             setting.HKVISION_CONFIG.HKVISION_NVR.DevicePort = TB_NVR_DevicePort.Text;
             setting.HKVISION_CONFIG.HKVISION_NVR.UserName = TB_NVR_UserName.Text;

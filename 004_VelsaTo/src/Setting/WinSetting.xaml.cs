@@ -8,13 +8,10 @@ using MahApps.Metro.Controls;
 using Microsoft.Win32;
 using VelsaTo.Server.WorkTask;
 using VelsaTo.Common;
-using SSO;
 using VelsaTo.Setting;
-using HttpHelperLib;
 using VelsaTo.Notify;
 using VelsaTo.Server.Task;
 using System.Diagnostics;
-using VelsaTo.Pages.CardReader.Hardware;
 using VelsaTo.Pages.Scan;
 using VelsaTo.Pages.Scan.Comm;
 using VelsaTo.Pages.Scan.CSMQ;
@@ -22,9 +19,6 @@ using VelsaTo.Pages.Scan.Eloam;
 using VelsaTo.Pages.Scan.DocCamera;
 using VelsaTo.Pages.Scan.ACMQ;
 using VelsaTo.Pages.Scan.RTXScan;
-using AxAcroPDFLib;
-using AvalonDock;
-using AvalonDock.Layout;
 using VelsaTo.Server.Project;
 
 namespace VelsaTo.Setting

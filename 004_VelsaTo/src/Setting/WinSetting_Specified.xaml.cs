@@ -54,6 +54,8 @@ namespace VelsaTo.Setting
         #endregion
         public bool Save()
         {
+            // Never shown (the tab was not opened): nothing was edited, and the combos are still unset.
+            if (!isLoaded) return true;
             setting.IsScanDetail_Phtoto = IsScanDetail_Phtoto.IsChecked ?? false;
             setting.IsScanDetail_Scan = IsScanDetail_Scan.IsChecked ?? false;
             setting.IsScanDetail_Project = IsScanDetail_Project.IsChecked ?? false;

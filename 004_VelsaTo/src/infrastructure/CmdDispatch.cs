@@ -17,7 +17,7 @@ using VelsaTo.Pages.Upload.Work;
 using VelsaTo.Pages.WorkBase;
 using Newtonsoft.Json;
 using DalteTia;
-using DalteTia.LogModule;
+using static DalteTia.LogModule;
 using Path = System.IO.Path;
 namespace VelsaTo.infrastructure
 {
@@ -240,8 +240,9 @@ namespace VelsaTo.infrastructure
                     // later.
                     m_dicWorkers[iCounter] = worker;
                     worker.SetKeyID(iCounter);
-                    m_mainWin.EndWait();
                 }
+                // A worker without a tab (print, upload) ends the wait too.
+                m_mainWin.EndWait();
 
                 return true;
             }
