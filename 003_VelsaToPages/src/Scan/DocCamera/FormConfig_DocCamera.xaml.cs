@@ -18,6 +18,9 @@ namespace VelsaTo.Pages.Scan.DocCamera
             // key.
             this.config = Common.Helpers.MySetting.Get<CameraConfig_Doccamera>(new CameraConfig_Doccamera(), "Camera");
             InitializeComponent();
+            // 按枚举名选中与保存（见 BindData、btnSave_Click）
+            cbxRotate.ItemsSource = cbxRotate_S.ItemsSource = Enum.GetNames(typeof(Camera.摄像头旋转));
+            cbxCameraType_S.ItemsSource = Enum.GetNames(typeof(Camera.捷宇摄像头类型_副));
             this.DataContext = config;
         }
 

@@ -19,6 +19,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
         public Test_UCJYScan()
         {
             InitializeComponent();
+            foreach (string size in Enum.GetNames(typeof(图片尺寸))) cbx_CameraMode.Items.Add(new ComboBoxItem { Content = size }); // 拍照模式：按名称切换
         }
 
         #region 按钮事件

@@ -72,6 +72,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
         public UCJYScan()
         {
             InitializeComponent();
+            foreach (string size in Enum.GetNames(typeof(图片尺寸))) cbx_CameraMode.Items.Add(new ComboBoxItem { Content = size }); // 拍照模式：按名称切换
             m_imgList.ItemClick += m_imgList_CellClick;
         }
 

@@ -52,8 +52,10 @@ namespace VelsaTo.Pages.Scan.DocCamera
         public UCJYScan_Project_XX_DZQZ(YwWork_Project_XX yw, ScanWork_Project node)
         {
             InitializeComponent();
+            foreach (string size in Enum.GetNames(typeof(图片尺寸))) cbx_CameraMode.Items.Add(new ComboBoxItem { Content = size }); // 拍照模式：按名称切换
             m_imgList.ItemClick += (m_imgList_CellClick);
             YW = yw;
+            DJBH = yw.Djbh; // Init 只清理本业务的 ScanTemp 目录
             Node = node;
             this.UserControl_Loaded();
         }

@@ -22,6 +22,7 @@ namespace VelsaTo.Pages.Scan.Eloam
         {
             config = MySetting.Get<CameraConfig_Eloam>(new CameraConfig_Eloam(), "Camera");
             InitializeComponent();
+            cbxRotate.ItemsSource = Enum.GetNames(typeof(摄像头旋转)); // 按枚举名选中与保存
             this.DataContext = config;
         }
         //绑定设备属性

@@ -79,6 +79,9 @@ namespace VelsaTo.Pages.Scan.Work
         /// <returns></returns>
         public override bool DoClear()
         {
+            // 有未上传的图片时先问是否关闭（页面登记的 CheckUpload，同 ScanWork_Photo）
+            if (!m_bShutDownForce && CheckUpload != null && CheckUpload() && System.Windows.Forms.MessageBox.Show("当前业务存在未上传的图片，是否关闭？", "扫描", System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Question) == System.Windows.Forms.DialogResult.No)
+                return false;
             //保存此次扫描业务
             MyIO.SaveBusinessHistory("扫描材料", m_strDJBH);
             switch (this.ScanType)
