@@ -83,7 +83,7 @@ Public Class SouthCameraScanTests
     End Sub
 
     <Fact>
-    Public Sub CaptureControlTakesLocalPagesAndReportsYSToTheGrid()
+    Public Sub CaptureControlTakesLocalPagesReportsYSAndSavesARotatedPage()
         Dim ds As New DataSet()
         Dim dt As DataTable = ds.Tables.Add("SJCL")
         dt.Columns.Add("CLBH") : dt.Columns.Add("MC") : dt.Columns.Add("YS")
@@ -109,6 +109,12 @@ Public Class SouthCameraScanTests
             grid.CurrentRowIndex = 1
             Assert.Equal("2", dt.Rows(1)("YS"))
             Assert.Equal("0", dt.Rows(0)("YS"))
+
+            ' Rotating the shown page and saving it writes the page and keeps the grid's counts.
+            CType(scan.Controls.Find("btnRotate", True)(0), Button).PerformClick()
+            CType(scan.Controls.Find("btnSavePic", True)(0), Button).PerformClick()
+            Assert.Equal(20, Width(pfm.GetFilePath(pfm.GetLocalFileDir("02"), "1")))
+            Assert.Equal("2", dt.Rows(1)("YS"))
         End Using
     End Sub
 End Class
