@@ -4,7 +4,7 @@
 # build error or any failed test.
 set -uo pipefail
 cd "$(dirname "$0")/.."
-dotnet build VelsaTo.sln -c Release -nologo -v q || { echo "0 passed, 1 failed"; exit 1; }
+dotnet build VelsaTo.sln -c Release -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 # The console runner is copied beside each test assembly, so the program's base folder is the test's own
 # bin folder (as it is the program's folder on a real install).
 runner_dir="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48"
