@@ -1,4 +1,4 @@
-using VelsaTo.Common.Models.Common;
+using SouthCameraScan;
 using System;
 using System.Collections.Generic;
 using System.IO;
