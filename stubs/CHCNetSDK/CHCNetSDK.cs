@@ -11,6 +11,7 @@ namespace VelsaTo.Common.SDK.HIKVISION
         public const int NET_DVR_GET_IPPARACFG_V40 = 1062;
         public const int NET_DVR_SET_IPPARACFG_V40 = 1063;
         public const int MAX_CHANNUM_V30 = 64;
+        public const int NET_DVR_GET_TIMECFG = 118;
 
         private static uint m_lastError;
 
@@ -40,6 +41,38 @@ namespace VelsaTo.Common.SDK.HIKVISION
         }
 
         public static uint NET_DVR_GetLastError() => m_lastError;
+
+        public delegate void REALDATACALLBACK(int lRealHandle, uint dwDataType, IntPtr pBuffer, uint dwBufSize, IntPtr pUser);
+
+        /// <summary>实时预览：没有设备，返回 -1</summary>
+        public static int NET_DVR_RealPlay_V40(int iUserID, ref NET_DVR_PREVIEWINFO lpPreviewInfo, REALDATACALLBACK fRealDataCallBack_V30, IntPtr pUser)
+        {
+            m_lastError = NET_DVR_NETWORK_FAIL_CONNECT;
+            return -1;
+        }
+
+        public static bool NET_DVR_StopRealPlay(int iRealHandle) { m_lastError = NET_DVR_NETWORK_FAIL_CONNECT; return false; }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_PREVIEWINFO
+        {
+            public int lChannel;
+            public uint dwStreamType;
+            public uint dwLinkMode;
+            public IntPtr hPlayWnd;
+            public bool bBlocked;
+        }
+
+        [StructLayout(LayoutKind.Sequential)]
+        public struct NET_DVR_TIME
+        {
+            public uint dwYear;
+            public uint dwMonth;
+            public uint dwDay;
+            public uint dwHour;
+            public uint dwMinute;
+            public uint dwSecond;
+        }
 
         [StructLayout(LayoutKind.Sequential)]
         public struct NET_DVR_DEVICEINFO_V30

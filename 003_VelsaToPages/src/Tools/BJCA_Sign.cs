@@ -1,7 +1,7 @@
 using BelreMex;
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
-using VelsaTo.Common.Models.Project.XX_BJCA;
+using static VelsaTo.Common.Models.Project.XX_BJCA;
 using VelsaTo.Notify;
 using MahApps.Metro.Controls;
 using Microsoft.Win32;
@@ -65,8 +65,8 @@ namespace VelsaTo.Pages.Tools
         }
         private void btnView_Click(object sender, RoutedEventArgs e)
         {
-            FileInfo item = (FileInfo)((Button)sender).Tag;
-            string fileName = item.FullName;
+            MyFileInfo item = (MyFileInfo)((Button)sender).Tag;
+            string fileName = item.FilePath;
 
             Process.Start(fileName);
         }

@@ -177,8 +177,8 @@ namespace VelsaTo.Pages.Tools
 
         private void btnView_Click(object sender, RoutedEventArgs e)
         {
-            FileInfo item = (FileInfo)((Button)sender).Tag;
-            string fileName = item.FullName;
+            MyFileInfo item = (MyFileInfo)((Button)sender).Tag;
+            string fileName = item.FilePath;
 
             Process.Start(fileName);
         }

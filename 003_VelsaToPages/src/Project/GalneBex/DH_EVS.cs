@@ -6,7 +6,6 @@ using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using VelsaTo.Common.Models;
 using VelsaTo.Common.SDK.DAHUA;
-using VelsaTo.Common.Dao;
 
 namespace VelsaTo.Pages.Project.GalneBex
 {

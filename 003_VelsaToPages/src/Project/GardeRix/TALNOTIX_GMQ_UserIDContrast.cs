@@ -113,9 +113,9 @@ namespace VelsaTo.Pages.Project.GardeRix
             uploadData.Add("rylx", UrlParam["rylx"]);
             uploadData.Add("djbh", UrlParam["djbh"]);
 
-            string postUrl = HttpHelper.Origin + "/" + ApiUrl.TALNOTIX_GWQ_SAVE_SFZXX;
+            string postUrl = VelsaTo.Common.Helpers.HttpHelper.Origin + "/" + ApiUrl.TALNOTIX_GWQ_SAVE_SFZXX;
             ShowText("正在上传数据...");
-            string result = HttpHelper.HttpPostToApi(postUrl, uploadData);
+            string result = VelsaTo.Common.Helpers.HttpHelper.HttpPostToApi(postUrl, uploadData);
             // The service replies with the literal "true" or "false". Any other text is shown
             // as-is in the status log.
             if (result == "true")
@@ -173,14 +173,14 @@ namespace VelsaTo.Pages.Project.GardeRix
                 Control.CheckForIllegalCrossThreadCalls = false;
                 EmptyData();
                 ShowText("启动人证对比功能...");
-                ResponseResult responseResult = TALNOTIXApiService.Route(RouteType.IDContrast);
+                TinyTerminalServiceApi.ResponseResult responseResult = TALNOTIXApiService.Route(RouteType.IDContrast);
                 if (responseResult.Status != ResponseStatus.Success)
                 {
                     EndReadIDAndFace();
                     ShowText("启动失败，设备未准备就绪，请稍后重试");
                     return;
                 }
-                ResponseResult responseResult2 = TALNOTIXApiService.TTS("请刷身份证");
+                TinyTerminalServiceApi.ResponseResult responseResult2 = TALNOTIXApiService.TTS("请刷身份证");
                 if (responseResult2.Status != ResponseStatus.Success)
                 {
                     EndReadIDAndFace();
@@ -272,7 +272,7 @@ namespace VelsaTo.Pages.Project.GardeRix
         {
             try
             {
-                ResponseResult<object> responseResult = TALNOTIXApiService.RunDevice(DeviceType.IDCard, "");
+                TinyTerminalServiceApi.ResponseResult<object> responseResult = TALNOTIXApiService.RunDevice(DeviceType.IDCard, "");
                 if (responseResult.Status == ResponseStatus.Success)
                 {
                     IdInfo _idInfo = (IdInfo)responseResult.Result;
@@ -326,7 +326,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                     {
                         // Blocks this loop until the camera returns. On success, Message carries
                         // the match score and Result carries the live face image.
-                        ResponseResult<Bitmap> responseResult = TALNOTIXApiService.BinocularCamera(plNowVideo, this.idInfo, 10, 75, false);
+                        TinyTerminalServiceApi.ResponseResult<Bitmap> responseResult = TALNOTIXApiService.BinocularCamera(plNowVideo, this.idInfo, 10, 75, false);
                         if (responseResult.Status != ResponseStatus.Success) //活体检测没通过/插件未启动/双目摄像头未准备就绪
                         {
                             ShowText("获取活体人像信息失败：" + responseResult.Message);
@@ -345,7 +345,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                             // dialogs read uploadData["score"] and the indexer throws if the key
                             // is absent.
                             uploadData.Add("score", responseResult.Message);
-                            uploadData.Add("photo_compare", Tools.ToBase64(responseResult.Result));
+                            uploadData.Add("photo_compare", TinyTerminalServiceApi.Tools.ToBase64(responseResult.Result));
                             UploadData();
                         }
                     }

@@ -135,7 +135,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                         continue;
                     }
 
-                    byte[] photodate1 = Tools.BitmapToBytes(IdCardInfo.Bitmap, ImageFormat.Jpeg, 85);
+                    byte[] photodate1 = ImmovablePropertyExhibitionLib.Tools.BitmapToBytes(IdCardInfo.Bitmap, ImageFormat.Jpeg, 85);
                     byte[] Fea2 = new byte[FaceFeatureSize];
                     int ret1 = AutoBiopsyFace.GetFeature(photodate1, photodate1.Length, Fea2);
                     string goSay = ADBListener.Instance.Notice(new NoticeInfo() { id = 3001, data = IdCardInfo });
@@ -327,7 +327,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                         // The native JPEG bytes are copied into a managed array before decoding,
                         // and only when len is positive.
                         Marshal.Copy(jpgVis, gbX, 0, len);
-                        bmp = Tools.ByteToBitmap(gbX);
+                        bmp = ImmovablePropertyExhibitionLib.Tools.ByteToBitmap(gbX);
                         gbX = null;
                     }
                     // With no image, detection stays stopped and the operator has to close and
@@ -347,8 +347,8 @@ namespace VelsaTo.Pages.Project.GardeRix
                             byte[] Fea1 = new byte[FaceFeatureSize];
                             byte[] Fea2 = new byte[FaceFeatureSize];
 
-                            byte[] photodate1 = Tools.BitmapToBytes(bmp, ImageFormat.Jpeg, 85);//活体图片
-                            byte[] photodate2 = Tools.BitmapToBytes(IdCardInfo.Bitmap, ImageFormat.Jpeg, 85);//身份证图片
+                            byte[] photodate1 = ImmovablePropertyExhibitionLib.Tools.BitmapToBytes(bmp, ImageFormat.Jpeg, 85);//活体图片
+                            byte[] photodate2 = ImmovablePropertyExhibitionLib.Tools.BitmapToBytes(IdCardInfo.Bitmap, ImageFormat.Jpeg, 85);//身份证图片
                             int ret1 = AutoBiopsyFace.GetFeature(photodate1, photodate1.Length, Fea1);
                             int ret2 = AutoBiopsyFace.GetFeature(photodate2, photodate2.Length, Fea2);
                             if (ret1 > 0 && ret2 > 0)
@@ -368,7 +368,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                                 }
 
                                 uploadData.Add("score", ret3.ToString());
-                                uploadData.Add("photo_compare", Tools.ToBase64(bmp));
+                                uploadData.Add("photo_compare", ImmovablePropertyExhibitionLib.Tools.ToBase64(bmp));
 
                                 ShowMsg("人证比对分数：" + ret3);
 
@@ -550,7 +550,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                 int ret = AutoBiopsyFace.SnapFrame(imageBuffer, ref _imageSize);
                 if (ret == 0)
                 {
-                    Bitmap b = Tools.ByteToBitmap(imageBuffer.Take(_imageSize).ToArray());
+                    Bitmap b = ImmovablePropertyExhibitionLib.Tools.ByteToBitmap(imageBuffer.Take(_imageSize).ToArray());
                     ADBListener.Instance.VideoShow = b;//视频
                 }
             }

@@ -1,6 +1,4 @@
 using VelsaTo.Common;
-using VelsaTo.Common.Controller;
-using VelsaTo.Common.MyExtensions;
 using VelsaTo.Common.Windows;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Project.GalneBex.MianQian.Serivces;

@@ -1,11 +1,9 @@
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.MyExtensions;
 using VelsaTo.Common.Windows;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Project.GalneBex.MianQian.Serivces;
-using VelsaTo.Pages.Util;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
 using O2S.Components.PDFRender4NET;

@@ -1,12 +1,8 @@
-using VelsaTo.Camera.Devices;
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.MyExtensions;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Project.GalneBex.MianQian.Serivces;
-using VelsaTo.Pages.Project.GalneBex.models;
-using VelsaTo.Pages.Util;
 using VelsaTo.Server;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;

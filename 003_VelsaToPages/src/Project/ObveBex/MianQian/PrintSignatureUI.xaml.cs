@@ -1,4 +1,3 @@
-using AForge.Video.DirectShow;
 using VelsaTo.Common;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
@@ -6,7 +5,6 @@ using VelsaTo.Common.Models.MianQian;
 using VelsaTo.Common.Services;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Project.ObveBex.MianQian.Serivces;
-using Interop.eloamComLib;
 using Newtonsoft.Json;
 using Microsoft.WindowsAPICodePack.Dialogs;
 using Microsoft.Win32;
@@ -21,7 +19,6 @@ using System.Threading.Tasks;
 using System.Windows;
 using System.Windows.Controls;
 using System.Windows.Forms;
-using YST = Interop.eloamComLib;
 
 
 

@@ -122,7 +122,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
 
             // Each opened window reloads this list when it raises ChangeTextEvent, using the case
             // number stored at the last load.
-            SettingUI.ChangeTextEvent += new ChangeTextHandler(FuncSettingClosed);
+            SettingUI.ChangeTextEvent += new OneUserCertificationInfoUI.ChangeTextHandler(FuncSettingClosed);
             SettingUI.Show();
         }
     }

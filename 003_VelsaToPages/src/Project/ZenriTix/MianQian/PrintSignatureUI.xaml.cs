@@ -14,8 +14,9 @@ using VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces;
 using Microsoft.WindowsAPICodePack.Dialogs;
 using VelsaTo.Common;
 using Newtonsoft.Json;
-using SouthCameraScanFactory;
 using TinyTerminalServiceApi;
+using HttpHelper = VelsaTo.Common.Helpers.HttpHelper;
+using ResponseResult = VelsaTo.Common.Helpers.ResponseResult;
 using DataGrid = System.Windows.Controls.DataGrid;
 using MessageBox = System.Windows.MessageBox;
 

@@ -113,7 +113,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
             // The detail window reports changes through this event, and each report reloads the
             // whole list from the server with the stored case number, so StrDJBH must be set
             // before any window opens.
-            win.ChangeTextEvent += new ChangeTextHandler(FuncSettingClosed);
+            win.ChangeTextEvent += new OneUserCertificationInfoUI.ChangeTextHandler(FuncSettingClosed);
             win.Show();
         }
     }
