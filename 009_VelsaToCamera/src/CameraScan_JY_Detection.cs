@@ -2,6 +2,7 @@ using System;
 using System.Windows.Forms;
 using System.Threading;
 using System.Drawing;
+using System.IO;
 using VelsaTo.Common.Helpers;
 
 namespace VelsaTo.Camera
@@ -218,9 +219,11 @@ namespace VelsaTo.Camera
             if (bret)
             {
                 //拍照
-                m_camera.bSaveJPG(@"E:\", "face");
-                // The photo goes to a fixed folder under the name "face". It is kept apart from
-                // the login upload path.
+                // The photo goes to the program's temp folder under the name "face". It is kept
+                // apart from the login upload path.
+                string dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "temp") + "\\";
+                Directory.CreateDirectory(dir);
+                m_camera.bSaveJPG(dir, "face");
                 listBox_msg.Items.Add("拍摄成功：活体");
             }
             else
@@ -259,9 +262,6 @@ namespace VelsaTo.Camera
                 }
                 System.Threading.Thread.Sleep(600);
             }
-            // This is reached after a successful login and also when m_bIsConnected is cleared
-            // elsewhere. Either way IsLogin ends up true.
-            IsLogin = true;
         }
 
         /// <summary>
@@ -318,7 +318,8 @@ namespace VelsaTo.Camera
                 {
                     if (result.Result=="success")
                     {
-                        return true;
+                        // Only a successful login marks the control logged in.
+                        return IsLogin = true;
                     }
                     else
                     {

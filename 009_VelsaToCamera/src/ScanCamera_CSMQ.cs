@@ -1,7 +1,7 @@
 using System.Windows.Forms;
 using System.IO;
 using AxEloamViewLib;
-using Config = VelsaTo.Camera.Config.CameraConfig_CSMQ;
+using VelsaTo.Camera.Config;
 using VelsaTo.Notify;
 using VelsaTo.Common.Helpers;
 
@@ -20,14 +20,14 @@ namespace VelsaTo.Camera
         /// <summary>
         /// 摄像头配置文件
         /// </summary>
-        public Config config { get; set; }
+        public CameraConfig_CSMQ config { get; set; }
 
         /// <summary>
         /// 初始化摄像头类
         /// </summary>
         public ScanCamera_CSMQ()
         {
-            config = MySetting.Get<Config>(new Config(), "Camera");
+            config = MySetting.Get<CameraConfig_CSMQ>(new CameraConfig_CSMQ(), "Camera");
             axEloamView = new AxEloamView();
         }
 
@@ -119,11 +119,11 @@ namespace VelsaTo.Camera
             // section.
             if (config != null)
             {
-                this.config = (Config)config;
+                this.config = (CameraConfig_CSMQ)config;
             }
             else
             {
-                this.config = MySetting.Get<Config>(new Config(), "Camera");
+                this.config = MySetting.Get<CameraConfig_CSMQ>(new CameraConfig_CSMQ(), "Camera");
             }
             Close();
             return Open();
@@ -139,6 +139,7 @@ namespace VelsaTo.Camera
             }
             return axEloamView.Scan(CameraIndex, filePath, 0);
         }
+        protected override int[] SwitchIndex => config.CameraIndex;
         /// <summary>
         /// 配置摄像头属性
         /// </summary>

@@ -1,7 +1,7 @@
 using System;
 using System.Windows.Forms;
 using AxDOCCAMERAOCXLib;
-using Config = VelsaTo.Camera.Config.CameraConfig_Doccamera;
+using VelsaTo.Camera.Config;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Notify;
 using VelsaTo.Common;
@@ -21,7 +21,7 @@ namespace VelsaTo.Camera
         /// <summary>
         /// 摄像头配置
         /// </summary>
-        public Config config;
+        public CameraConfig_Doccamera config;
 
 
         /// <summary>
@@ -30,7 +30,7 @@ namespace VelsaTo.Camera
         public ScanCamera_Doccamera()
         {
             m_camera = new AxDoccameraOcx();
-            config = MySetting.Get<Config>(new Config(), "Camera");
+            config = MySetting.Get<CameraConfig_Doccamera>(new CameraConfig_Doccamera(), "Camera");
         }
         /// <summary>
         /// 释放摄像头资源
@@ -68,14 +68,14 @@ namespace VelsaTo.Camera
         {
             Close();
             // The device is stopped before the config is swapped. A non-null argument must be a
-            // Config, or the cast throws outside any try.
+            // CameraConfig_Doccamera, or the cast throws outside any try.
             if (config == null )
             {
-                this.config = MySetting.Get<Config>(new Config(), "Camera");
+                this.config = MySetting.Get<CameraConfig_Doccamera>(new CameraConfig_Doccamera(), "Camera");
             }
             else
             {
-                this.config = (Config)config;
+                this.config = (CameraConfig_Doccamera)config;
             }
             return Open();
         }
@@ -133,9 +133,7 @@ namespace VelsaTo.Camera
                 if (config.SetImgQuality) m_camera.vSetImageQuality(config.ImgQualityPercent);
                 if (config.SetContrast) m_camera.vSetContrast(config.ContrastPercent);
                 if (config.SetExposure) m_camera.vSetExposure(config.ExposurePercent);
-                // isConnected is set true even when the start failed. Only the return value
-                // reports whether the stream started.
-                isConnected = true;
+                isConnected = bStatus;
                 return bStatus;
                 
             }
@@ -161,9 +159,8 @@ namespace VelsaTo.Camera
             {
                 Directory.CreateDirectory(dirpath);//不存在则创建
             }
-            // The extension is dropped and the save call chooses its own. The File.Exists check
-            // below therefore passes only when strFileName's extension matches what that call
-            // writes.
+            // The extension is dropped and the save call chooses its own, so the check below looks
+            // for the base name with any extension.
             string filename = Path.GetFileNameWithoutExtension(strFileName);
             bool isOk = false;
             // Any unlisted SaveType falls back to colour JPG.
@@ -192,7 +189,7 @@ namespace VelsaTo.Camera
                 return false;
             }
             //判断文件是否存在
-            if (!File.Exists(strFileName))
+            if (Directory.GetFiles(dirpath, filename + ".*").Length == 0)
             {
                 MyLog.Log("[ScanCamera_Doccamera]拍照出现未知错误,请重新拍摄");
                 return false;
