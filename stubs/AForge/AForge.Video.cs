@@ -49,9 +49,7 @@ namespace AForge.Video.DirectShow
         public VideoCapabilities[] VideoCapabilities { get; } = new VideoCapabilities[0];
         public VideoCapabilities VideoResolution { get; set; }
         public bool IsRunning => false;
-#pragma warning disable CS0067 // no frame ever arrives here
         public event NewFrameEventHandler NewFrame;
-#pragma warning restore CS0067
         public void Start() { }
         public void SignalToStop() { }
         public void WaitForStop() { }

@@ -26,6 +26,7 @@ namespace AxEloamViewLib
         public bool Scan(int index, string fileName, int type) => false;
         public bool ShowProperty(int index) => false;
         public void SetState(int state) { }
+        public void SetState(int index, bool select) { }
         /// <summary>Background colour as 0x00BBGGRR.</summary>
         public void SetBkColor(int color) => BackColor = ColorTranslator.FromWin32(color);
     }
