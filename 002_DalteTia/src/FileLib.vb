@@ -776,7 +776,7 @@ Public Class FileLib
             End If
             ' Deletes permanently and does not use the Recycle Bin. False is returned both for a
             ' missing file and for a failure, whose text goes to LastError.
-            My.Computer.FileSystem.DeleteFile(strFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            FileIO.FileSystem.DeleteFile(strFileName, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             Return True
         Catch ex As Exception
             m_strLastError = ex.ToString
