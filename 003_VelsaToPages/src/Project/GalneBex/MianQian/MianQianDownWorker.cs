@@ -15,6 +15,8 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
             // registration number.
             this.m_strFileDir += @"\Xps\MC";
             QueryString = new NameValueCollection();
+            // Files come from the server the calling page came from.
+            Host = HttpHelper.Origin;
         }
        
         public override bool DoClear()

@@ -10,6 +10,8 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
             // Appends to the base folder, so each new worker gets its own "\\Xps\\MC" path.
             m_strFileDir += "\\Xps\\MC";
             this.QueryString = new System.Collections.Specialized.NameValueCollection();
+            // Files come from the server the calling page came from.
+            Host = HttpHelper.Origin;
         }
 
         /// <summary>

@@ -14,6 +14,8 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
             // DownloadFile hides this field.
             m_strFileDir += @"\Xps\MC";
             QueryString = new NameValueCollection();
+            // Files come from the server the calling page came from.
+            Host = HttpHelper.Origin;
         }
 
         public override bool DoClear()
