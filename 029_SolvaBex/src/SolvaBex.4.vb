@@ -248,7 +248,7 @@ Partial Public Class SolvaBex
 
         ' All eight paste items follow the same test, so a new paste entry has to be added to both
         ' branches.
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject()?.GetDataPresent(DataFormats.Text) Then
             mbiEditPaste.Enabled = True
             mbiEditSelPaste.Enabled = True
             CmbiPlaster.Enabled = True

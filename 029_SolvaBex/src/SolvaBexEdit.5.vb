@@ -268,7 +268,7 @@ Partial Public Class SolvaBexEdit
 
         ' All eight paste items across the menus are enabled or disabled together, and only text
         ' on the clipboard counts.
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject()?.GetDataPresent(DataFormats.Text) Then
             mbiEditPaste.Enabled = True
             mbiEditSelPaste.Enabled = True
             CmbiPlaster.Enabled = True

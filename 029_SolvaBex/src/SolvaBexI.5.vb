@@ -289,7 +289,7 @@ Partial Public Class SolvaBexI
         End If
 
         '复制,粘贴按钮
-        If Clipboard.GetDataObject.GetDataPresent(DataFormats.Text) Then
+        If Clipboard.GetDataObject()?.GetDataPresent(DataFormats.Text) Then
             mbiEditPaste.Enabled = True
             mbiEditSelPaste.Enabled = True
             CmbiPlaster.Enabled = True
