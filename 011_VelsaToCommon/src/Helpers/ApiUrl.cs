@@ -110,6 +110,105 @@ namespace VelsaTo.Common.Helpers
         public static string CS_ZXDY_RECORD_UPLOAD { get; } = "/api/AssistantApi_Project/CS_ZXDY_RECORD_UPLOAD";
         #endregion
 
+        #region 长沙面签（GalneBex）
+
+        // 登记系统（HttpHelper.Origin）
+
+        /// <summary>
+        /// 业务信息
+        /// </summary>
+        public static string ZNMQIndexYwxx { get; } = "/api/ObveBex/IndexYwxx";
+
+        /// <summary>
+        /// 人员列表
+        /// </summary>
+        public static string ZNMQRyxxRylb { get; } = "/api/ObveBex/RyxxRylb";
+
+        /// <summary>
+        /// 问询对象
+        /// </summary>
+        public static string ZNMQWxxxWxdx { get; } = "/api/ObveBex/WxxxWxdx";
+
+        /// <summary>
+        /// 问询提示
+        /// </summary>
+        public static string ZNMQWxxxWxts { get; } = "/api/ObveBex/WxxxWxts";
+
+        /// <summary>
+        /// 问询列表
+        /// </summary>
+        public static string ZNMQWxxxWxlb { get; } = "/api/ObveBex/WxxxWxlb";
+
+        /// <summary>
+        /// 签章材料列表
+        /// </summary>
+        public static string ZNMQQzxxCllb { get; } = "/api/ObveBex/QzxxCllb";
+
+        /// <summary>
+        /// 签章材料XPS文件
+        /// </summary>
+        public static string CS_MC_GetXPS { get; } = "/api/AssistantApi_Project/CS_MC_GetXPS";
+
+        // 面签前置服务（CS_MQ_QZServiceIP）
+
+        /// <summary>
+        /// 推送业务信息
+        /// </summary>
+        public static string ZNMQPushYWInfo { get; } = "/ZNMQ/PushYWInfo";
+
+        /// <summary>
+        /// 重置业务信息
+        /// </summary>
+        public static string ZNMQResetYWInfo { get; } = "/ZNMQ/ResetYWInfo";
+
+        /// <summary>
+        /// 按身份证号获取人证比对结果
+        /// </summary>
+        public static string GetRZDBResultBySFZH { get; } = "/ZNMQ/GetRZDBResultBySFZH";
+
+        /// <summary>
+        /// 发起问询
+        /// </summary>
+        public static string ZNMQStartWX { get; } = "/ZNMQ/StartWX";
+
+        /// <summary>
+        /// 获取问询结果
+        /// </summary>
+        public static string ZNMQGetWXResult { get; } = "/ZNMQ/GetWXResult";
+
+        /// <summary>
+        /// 推送材料签字
+        /// </summary>
+        public static string ZNMQSendPrintToSign { get; } = "/ZNMQ/SendPrintToSign";
+
+        /// <summary>
+        /// 取回签字材料
+        /// </summary>
+        public static string FetchPrintWithSign { get; } = "/ZNMQ/FetchPrintWithSign";
+
+        /// <summary>
+        /// 材料PDF列表
+        /// </summary>
+        public static string ZNMQShowPDFList { get; } = "/ZNMQ/ShowPDFList";
+
+        /// <summary>
+        /// 材料签字状态
+        /// </summary>
+        public static string GetPDFListSignZT { get; } = "/ZNMQ/GetPDFListSignZT";
+
+        /// <summary>
+        /// 面签留痕文件
+        /// </summary>
+        public static string GetMQTraceFile { get; } = "/ZNMQ/GetMQTraceFile";
+
+        // 面签屏幕服务（CS_MQ_MQServiceIP）
+
+        /// <summary>
+        /// 面签屏幕投屏
+        /// </summary>
+        public static string MQTPShow { get; } = "/ZNMQ/MQTPShow";
+        #endregion
+
         #region 办理助手
 
         /// <summary>
