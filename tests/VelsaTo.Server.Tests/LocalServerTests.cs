@@ -215,6 +215,28 @@ namespace VelsaTo.Server.Tests
             }
         }
 
+        [Fact]
+        public void Read001_With安成_ReadsTheCardFromTheDeviceServiceAtXT_MQ_IP()
+        {
+            SettingsService.Instance.SaveSettings(new DeviceConfig { CardReader = CardReaderType.安成 });
+            using (var device = new Loopback((path, body) => Encoding.UTF8.GetBytes(Encoding.UTF8.GetString(body).Contains("TYPE=0")
+                ? "{\"STATE\":\"00\"}"
+                : "{\"STATE\":\"00\",\"NAME\":\"李四\",\"IDC\":\"430100199001010011\",\"CARD_PHOTO\":\"AQID\",\"STARTANDENDDATE\":\"20200101-20400101\"}")))
+            try
+            {
+                MySetting.Save(new CommonSetting { XT_MQ_IP = "http://127.0.0.1:" + device.Port + "/ac" });
+                JObject card = CallJson("?cmd=read001&type=&param=0");
+                Assert.Equal(1, (int)card["success"]);
+                Assert.Equal("李四", (string)card["message"]["mc"]);
+                Assert.Equal("20400101", (string)card["message"]["zzrq"]);
+                Assert.Equal(new byte[] { 1, 2, 3 }, File.ReadAllBytes((string)card["message"]["photopath"]));
+            }
+            finally
+            {
+                SettingsService.Instance.SaveSettings(new DeviceConfig());
+            }
+        }
+
         /// <summary>
         /// The self-service terminal's local service on 127.0.0.1, installed where the client looks for it (the program's
         /// folder: the runner's here) while a test uses it. The client reads the port once, so one terminal serves all tests.

@@ -6,6 +6,7 @@ using VelsaTo.Common.Services;
 using VelsaTo.Server.WorkTask;
 using VelsaTo.WorkTask;
 using VelsaTo.Common.Models;
+using VelsaTo.Common.Helpers;
 
 namespace VelsaTo.Server.Task
 {
@@ -97,6 +98,24 @@ namespace VelsaTo.Server.Task
                 case CardReaderType.汇利斯通 when TerminalCardReader != null:
                     m_pCardReader = TerminalCardReader();
                     break;
+                case CardReaderType.通用读卡:
+                    m_pCardReader = new CommCardReader();
+                    break;
+                case CardReaderType.长沙面签设备:
+                    m_pCardReader = new MQCardReaderImp();
+                    break;
+                case CardReaderType.M30A_HBCA_人证比对:
+                    m_pCardReader = new M30A_HBCA_CardReaderCompareImp();
+                    break;
+                case CardReaderType.安成:
+                    m_pCardReader = new ACCardReaderImp();
+                    break;
+                case CardReaderType.睿拓信:
+                    m_pCardReader = new RTXCardReaderImp();
+                    break;
+                case CardReaderType.云时通_点对点:
+                    m_pCardReader = new YSTSTSCardReaderImp();
+                    break;
                 default:
                     throw new ArgumentException("未知的身份证读卡类型【" + devConfig.CardReader.ToString() + "】");
             }
@@ -105,6 +124,15 @@ namespace VelsaTo.Server.Task
 
         protected override bool DoWork(object args)
         {
+            // The device-service readers fill the SFZXX themselves (their IDCardInfo read reads nothing).
+            bool? sfzxxRead = m_pCardReader switch
+            {
+                ACCardReaderImp ac => ac.ReadIDCardInfoExt(ref m_SFZXX),
+                MQCardReaderImp mq => mq.ReadIDCardInfoExt(ref m_SFZXX),
+                RTXCardReaderImp rtx => rtx.ReadIDCardInfoExt(ref m_SFZXX),
+                YSTSTSCardReaderImp yst => yst.ReadIDCardInfoExt(ref m_SFZXX),
+                _ => null
+            };
             // Every JY reader (the two face-recognition types, or a "JY"/"JY_COMPARE" key) takes this
             // path, so pInfo_jy is filled whenever the server reads it.
             if (m_pCardReader is JYServicesImpl)
@@ -121,6 +149,16 @@ namespace VelsaTo.Server.Task
                 pInfo = pInfo_jy;
                 m_SFZXX.photo_compare = pInfo_jy.base64_Face;
                 m_SFZXX.photo_passFlag = pInfo_jy.passFlag ? "成功" : "失败";
+            }
+            else if (sfzxxRead != null)
+            {
+                if (sfzxxRead == false)
+                {
+                    this.m_LastError = m_pCardReader.LastError;
+                    this.m_LastError.Message = "读卡失败：" + ((string.IsNullOrEmpty(m_LastError.Message)) ? "请将身份证拿开后重新放置！" : m_LastError.Message);
+                    return false;
+                }
+                return true;
             }
             else
             {
@@ -144,6 +182,12 @@ namespace VelsaTo.Server.Task
             m_SFZXX.zzrq = pInfo.ExpireEnd;
             m_SFZXX.mz = pInfo.Folk;
             m_SFZXX.photopath = pInfo.PhotoPath;
+            // The M30A comparison reader hands on its compare photo and pass flag in Data.
+            if (pInfo.Data is SFZXX compare)
+            {
+                m_SFZXX.photo_compare = MyImage.GetBase64ByPath(compare.Photo_ComparePath);
+                m_SFZXX.photo_passFlag = compare.photo_passFlag;
+            }
             return true;
         }
 
