@@ -120,10 +120,6 @@ namespace VelsaTo.Pages.Project.GalneBex
                     {
                         MyLog.Log("【业务：" + DJBH + "】录像信息保存至在线抵押系统失败, 原因： " + response.Message);
                         MessageBox.Show("【业务：" + DJBH + "】录像信息保存至在线抵押系统失败, 原因： " + response.Message);
-                        // Returning here skips logout, cleanup and setting isExited, so after a
-                        // failed upload isExited stays false and the device session stays logged
-                        // in.
-                        return;
                     }
                 }
             }
@@ -131,7 +127,6 @@ namespace VelsaTo.Pages.Project.GalneBex
             NETClient.Logout(m_LoginID);
             //释放资源
             NETClient.Cleanup();
-            // Reached only when closing completes without an upload failure.
             isExited = true;
         }
 
