@@ -10,7 +10,7 @@ using Spire.Pdf.Annotations;
 
 namespace Spire.Pdf
 {
-    public enum FileFormat { PDF }
+    public enum FileFormat { PDF, XPS }
 
     public class PdfDocument
     {
@@ -32,6 +32,12 @@ namespace Spire.Pdf
             return ms.ToArray();
         }
         public void SaveToFile(string path) { File.WriteAllBytes(path, Bytes()); }
+        /// <summary>XPS is written by rendering the pages, which this stand-in can't do (003 shows PDFs as XPS).</summary>
+        public void SaveToFile(string path, FileFormat format)
+        {
+            if (format != FileFormat.PDF) throw new NotSupportedException("Spire.Pdf stand-in: no page renderer for " + format);
+            SaveToFile(path);
+        }
         public Stream[] SaveToStream(FileFormat format) { return new Stream[] { new MemoryStream(Bytes()) }; }
         /// <summary>Rendering a page needs a PDF renderer, which this stand-in does not have.</summary>
         public Image SaveAsImage(int index)
