@@ -56,6 +56,38 @@ namespace VelsaTo.Pages.Tests
         }
 
         [Fact]
+        public void Scan_MaterialFilesDownloadIntoTheScanFolder_UploadSendsTheFile()
+        {
+            const string list = "<NewDataSet><Table><imgid>i1</imgid><file_name>1.jpg</file_name><xh>1</xh></Table><Table><imgid>i2</imgid><file_name>../../x.jpg</file_name><xh>2</xh></Table></NewDataSet>";
+            string lastPath = null, lastBody = null;
+            using (var server = new Loopback((path, body) =>
+            {
+                lastPath = path; lastBody = body;
+                return path.EndsWith("GetScanFileList") ? "{\"State\":1,\"Result\":\"" + list + "\"}" : path.EndsWith("GetScanFile") ? "JPEGDATA" : "";
+            }))
+            {
+                HttpHelper.Origin = server.Url;
+                string dir = Path.Combine(Path.GetTempPath(), "scan" + Guid.NewGuid().ToString("N"));
+                Directory.CreateDirectory(dir);
+                try
+                {
+                    var yw = new YwWork(HttpUtility.ParseQueryString("DJBH=D001")) { DJBH = "D001", m_strUser = "张三", m_strUserID = "u7" };
+                    var images = yw.GetFileImages(dir, "D001", "c1");
+                    // The name leading out of the folder is skipped; the other file is fetched into it.
+                    Assert.Single(images);
+                    Assert.Equal("JPEGDATA", File.ReadAllText(Path.Combine(dir, "1.jpg")));
+                    Assert.Equal("i1", images[0].IMGID);
+
+                    Assert.True(yw.SaveFileImageWithFile(images[0]));
+                    Assert.EndsWith("SetScanFile", lastPath);
+                    Assert.Contains("JPEGDATA", lastBody);
+                    Assert.Contains("u7", lastBody);
+                }
+                finally { Directory.Delete(dir, true); }
+            }
+        }
+
+        [Fact]
         public void WorkerHost_FromOriginElseHostnameAndPort_AndOneRunningWorkerAType()
         {
             var byOrigin = new WorkBase.WorkBase { QueryString = Query("http://10.0.0.5:8080") };
