@@ -7,6 +7,8 @@ using System.Text;
 using System.Threading;
 using System.Web;
 using VelsaTo.Common.Helpers;
+using VelsaTo.Common.Models;
+using VelsaTo.Common.Services;
 using VelsaTo.Pages.Scan.Work;
 using Xunit;
 
@@ -101,6 +103,28 @@ namespace VelsaTo.Pages.Tests
             Assert.True(byHost.isRunning);
             byOrigin.DoClear();
             Assert.False(byHost.isRunning);
+        }
+
+        [Fact]
+        public void DeviceType_SpecifiedSettingOfTheKindWhenSaved_ElseTheDeviceModel()
+        {
+            string saved = MySetting.CONFIG_BASE_DIR;
+            MySetting.CONFIG_BASE_DIR = Path.Combine(Path.GetTempPath(), "cfg" + Guid.NewGuid().ToString("N"));
+            try
+            {
+                SettingsService.Instance.SaveSettings(new DeviceConfig { ScanType = ScanType.安成 });
+                Assert.Equal(ScanType.安成, new PhotoWorkBase().ScanType);
+
+                MySetting.Save(new CommonSetting { ScanType_Phtoto = ScanType.良田, ScanType_Project = ScanType.XX });
+                Assert.Equal(ScanType.良田, new PhotoWorkBase().ScanType);
+                Assert.Equal(ScanType.XX, new WorkBase.ProjectWorkBase().ScanType);
+                Assert.Equal(ScanType.安成, new WorkBase.WorkBase().ScanType);
+            }
+            finally
+            {
+                Directory.Delete(MySetting.CONFIG_BASE_DIR, true);
+                MySetting.CONFIG_BASE_DIR = saved;
+            }
         }
 
         [Fact]

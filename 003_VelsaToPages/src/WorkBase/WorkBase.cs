@@ -80,7 +80,7 @@ namespace VelsaTo.Pages.WorkBase
         /// </summary>
         private static ScanType SettingScanType(Func<CommonSetting, ScanType> specified)
         {
-            CommonSetting setting = specified == null ? null : MySetting.Get<CommonSetting>(null);
+            CommonSetting setting = specified == null ? null : MySetting.Get<CommonSetting>(null, nameof(CommonSetting), "");
             return setting != null ? specified(setting) : SettingsService.Instance.GetSetting<DeviceConfig>().ScanType;
         }
 
