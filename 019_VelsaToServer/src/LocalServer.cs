@@ -322,10 +322,10 @@ namespace VelsaTo.Server
                 {
                     var info = (task as ReadCardTask).pInfo_jy;
                     dic["photo_card"] = info.base64_ID;
-                    dic["djbh"] = Request.QueryString["djbh"];
+                    dic["djbh"] = Request?.QueryString["djbh"];
                     dic["photo_compare"] = info.base64_Face;
                     dic["photo_passFlag"] = info.passFlag.ToString();
-                    dic["rylx"] = string.IsNullOrEmpty(Request.QueryString["rylx"]) ? "0" : Request.QueryString["rylx"];
+                    dic["rylx"] = string.IsNullOrEmpty(Request?.QueryString["rylx"]) ? "0" : Request?.QueryString["rylx"];
 
                     string url = HttpHelper.Origin + ApiUrl.SaveSFZXX_JY;
                     saveSFZXX_Result = HttpHelper.HttpPostToApi(url, dic);
@@ -338,10 +338,10 @@ namespace VelsaTo.Server
                             {
                                 var info = (task as ReadCardTask).pInfo_jy;
                                 dic["photo_card"] = info.base64_ID;
-                                dic["djbh"] = Request.QueryString["djbh"];
+                                dic["djbh"] = Request?.QueryString["djbh"];
                                 dic["photo_compare"] = info.base64_Face;
                                 dic["photo_passFlag"] = info.passFlag.ToString();
-                                dic["rylx"] = string.IsNullOrEmpty(Request.QueryString["rylx"]) ? "0" : Request.QueryString["rylx"];
+                                dic["rylx"] = string.IsNullOrEmpty(Request?.QueryString["rylx"]) ? "0" : Request?.QueryString["rylx"];
 
                                 string url = HttpHelper.Origin + ApiUrl.SaveSFZXX_JY;
                                 saveSFZXX_Result = HttpHelper.HttpPostToApi(url, dic);
@@ -360,10 +360,10 @@ namespace VelsaTo.Server
 
                                     dic["photo_card"] = MyImage.GetBase64ByPath(info.photopath);
 
-                                    dic["djbh"] = Request.QueryString["djbh"];
+                                    dic["djbh"] = Request?.QueryString["djbh"];
                                     dic["photo_compare"] = info.photo_compare;
                                     dic["photo_passFlag"] = info.photo_passFlag;
-                                    dic["rylx"] = string.IsNullOrEmpty(Request.QueryString["rylx"]) ? "0" : Request.QueryString["rylx"];
+                                    dic["rylx"] = string.IsNullOrEmpty(Request?.QueryString["rylx"]) ? "0" : Request?.QueryString["rylx"];
 
                                     string url = HttpHelper.Origin + ApiUrl.SaveSFZXX_JY;
                                     saveSFZXX_Result = HttpHelper.HttpPostToApi(url, dic);
