@@ -38,20 +38,13 @@ namespace VelsaTo.Common.SDK.JY
     }
 
     /// <summary>
-    /// 柜外清返回码说明
+    /// 柜外清返回码说明：设备 DLL 的返回码含义不在本程序中，调用方以"柜外清错误代码："开头显示，0 以外给出代码本身
     /// </summary>
     public static class GWQErrorCode
     {
         public static string GetMsg(int iCode)
         {
-            switch (iCode)
-            {
-                case 0: return "成功";
-                case -1: return "失败，请检查设备是否连接并启动";
-                case -2: return "超时";
-                case -9: return "已取消";
-                default: return "未知错误";
-            }
+            return iCode == 0 ? "成功" : iCode.ToString();
         }
     }
 }
