@@ -98,7 +98,7 @@ namespace VelsaTo.Pages.Scan.Eloam
         /// <summary>
         /// 摄像机头
         /// </summary>
-        VelsaTo.Camera.ScanCamera_Eloam camera = new VelsaTo.Camera.ScanCamera_Eloam();
+        protected readonly VelsaTo.Camera.ScanCamera camera;
 
         /// <summary>
         /// 上一次打开的图片ID
@@ -132,8 +132,14 @@ namespace VelsaTo.Pages.Scan.Eloam
         /// <summary>
         /// 初始化
         /// </summary>
-        public EloamScan_Photo2()
+        public EloamScan_Photo2() : this(new VelsaTo.Camera.ScanCamera_Eloam()) { }
+
+        /// <summary>
+        /// 通用摄像头页面（CommScan_Photo2）换用自己的摄像头
+        /// </summary>
+        protected EloamScan_Photo2(VelsaTo.Camera.ScanCamera camera)
         {
+            this.camera = camera;
             InitializeComponent();
             // Wired once here rather than in Loaded, so the thumbnail click handler is never added
             // twice.
@@ -1052,10 +1058,10 @@ namespace VelsaTo.Pages.Scan.Eloam
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private void btnPower_Click(object sender, RoutedEventArgs e)
+        protected virtual void btnPower_Click(object sender, RoutedEventArgs e)
         {
             // Opening and searching both use the second configured camera index.
-            camera.CameraIndex = camera.config.CameraIndex[1];
+            camera.CameraIndex = ((VelsaTo.Camera.ScanCamera_Eloam)camera).config.CameraIndex[1];
             camera.Power();
         }
 
@@ -1064,9 +1070,9 @@ namespace VelsaTo.Pages.Scan.Eloam
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private void btnReload_Click(object sender, RoutedEventArgs e)
+        protected virtual void btnReload_Click(object sender, RoutedEventArgs e)
         {
-            camera.CameraIndex = camera.config.CameraIndex[1];
+            camera.CameraIndex = ((VelsaTo.Camera.ScanCamera_Eloam)camera).config.CameraIndex[1];
             camera.Restart(null);
         }
 
@@ -1132,17 +1138,17 @@ namespace VelsaTo.Pages.Scan.Eloam
         /// <summary>
         /// 显示属性
         /// </summary>
-        private void btnProperty_Click(object sender, RoutedEventArgs e)
+        protected virtual void btnProperty_Click(object sender, RoutedEventArgs e)
         {
-            camera.ShowProperty();
+            ((VelsaTo.Camera.ScanCamera_Eloam)camera).ShowProperty();
         }
 
         /// <summary>
         /// 高拍仪设置
         /// </summary>
-        private void btnSetting_Click(object sender, RoutedEventArgs e)
+        protected virtual void btnSetting_Click(object sender, RoutedEventArgs e)
         {
-            eloamComLib.EloamDevice[] edev = (eloamComLib.EloamDevice[])camera.GetVideoDevices();
+            eloamComLib.EloamDevice[] edev = (eloamComLib.EloamDevice[])((VelsaTo.Camera.ScanCamera_Eloam)camera).GetVideoDevices();
             if (edev.Length == 0)
             {
                 MessageHelper.instanse.Info("提示", "请先连接高拍仪设备！");
