@@ -269,7 +269,7 @@ Partial Public Class SolvaBex
     Dim m_bEdit As Boolean
 
     ''' <summary>
-    ''' Nothing until assigned, so any call through it before then throws NullReferenceException.
+    ''' Created in Sub New, before InitializeComponent.
     ''' </summary>
     Dim m_clsCell As CellOperation
     Dim FontFlag As Boolean

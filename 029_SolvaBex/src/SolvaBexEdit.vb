@@ -311,8 +311,7 @@ Partial Public Class SolvaBexEdit
     ''' </summary>
     Private m_bEdit As Boolean
     ''' <summary>
-    ''' Nothing until an instance is assigned; any member called through it before then raises
-    ''' NullReferenceException.
+    ''' Created in Sub New, before InitializeComponent.
     ''' </summary>
     Private m_clsCell As CellOperation
     ''' <summary>

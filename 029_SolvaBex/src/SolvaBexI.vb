@@ -13,7 +13,7 @@ Partial Public Class SolvaBexI
     Dim m_bEdit As Boolean
 
     ''' <summary>
-    ''' Starts as Nothing. Any member call through it fails until an instance has been assigned.
+    ''' Created in Sub New, before InitializeComponent.
     ''' </summary>
     Dim m_clsCell As CellOperation
 
