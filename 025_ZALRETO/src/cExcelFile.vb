@@ -21,7 +21,6 @@ Public Class cExcelFile
 
     ''' <summary>Horizontal alignment, the low three bits of the third cell attribute byte.</summary>
     Public Enum CellAlignment
-        xlGeneral = 0
         xlHAlignLeft = 1
         xlLeft = 1
         xlHAlignCenter = 2
@@ -35,19 +34,15 @@ Public Class cExcelFile
     Public Enum CellFont
         xlFont0 = 0
         Body = 0
-        xlFont1 = 64
         Header = 64
         xlCellBold = 64
         ' FCDataGrid writes its headers with this name: the second font it sets (bold).
         xlFont6 = 64
-        xlFont2 = 128
-        xlFont3 = 192
     End Enum
 
     Public Enum CellHiddenLocked
         NoChange = 0
         xlLocked = 64
-        xlHidden = 128
     End Enum
 
     Public Enum MarginTypes
@@ -71,10 +66,7 @@ Public Class cExcelFile
         xlFormat = 0
         xlBold = 1
         Bold = 1
-        xlItalic = 2
-        xlUnderline = 4
         xlUnderlin = 4
-        xlStrikeout = 8
     End Enum
 
     Private m_stream As FileStream
