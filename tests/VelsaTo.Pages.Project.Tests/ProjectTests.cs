@@ -1,14 +1,11 @@
 using System;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
-using System.Threading;
 using System.Web;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using VelsaTo.Pages.Upload.Work;
 using VelsaTo.Pages.Project.ObveBex.MianQian.Serivces;
+using VelsaTo.Pages.Tests;
 using Xunit;
 
 namespace VelsaTo.Pages.Project.Tests
@@ -58,41 +55,5 @@ namespace VelsaTo.Pages.Project.Tests
                 Assert.Equal("发起问询异常(安成):设备忙", result);
             }
         }
-    }
-
-    internal sealed class Loopback : IDisposable
-    {
-        private readonly HttpListener m_listener = new HttpListener();
-        public string Url { get; }
-        public string LastQuery { get; private set; }
-        public string LastBody { get; private set; }
-
-        /// <param name="handler">(path, body) → reply text; null answers 404</param>
-        public Loopback(Func<string, string, string> handler)
-        {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            Url = "http://127.0.0.1:" + ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            m_listener.Prefixes.Add(Url + "/");
-            m_listener.Start();
-            new Thread(() =>
-            {
-                while (m_listener.IsListening)
-                {
-                    HttpListenerContext ctx;
-                    try { ctx = m_listener.GetContext(); } catch { return; }
-                    LastQuery = HttpUtility.UrlDecode(ctx.Request.Url.Query);
-                    LastBody = HttpUtility.UrlDecode(new StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd());
-                    string reply = handler(ctx.Request.Url.AbsolutePath, LastBody);
-                    if (reply == null) ctx.Response.StatusCode = 404;
-                    byte[] bytes = Encoding.UTF8.GetBytes(reply ?? "");
-                    ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
-                    ctx.Response.Close();
-                }
-            }) { IsBackground = true }.Start();
-        }
-
-        public void Dispose() => m_listener.Close();
     }
 }

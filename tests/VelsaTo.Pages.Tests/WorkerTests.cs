@@ -1,10 +1,6 @@
 using System;
 using System.Collections.Specialized;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
-using System.Text;
-using System.Threading;
 using System.Web;
 using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
@@ -92,8 +88,8 @@ namespace VelsaTo.Pages.Tests
         [Fact]
         public void WorkerHost_FromOriginElseHostnameAndPort_AndOneRunningWorkerAType()
         {
-            var byOrigin = new WorkBase.WorkBase { QueryString = Query("http://10.0.0.5:8080") };
-            Assert.Equal("http://10.0.0.5:8080", byOrigin.Host);
+            var byOrigin = new WorkBase.WorkBase { QueryString = Query("http://127.0.0.1:8080") };
+            Assert.Equal("http://127.0.0.1:8080", byOrigin.Host);
             Assert.Equal("D001", byOrigin.KeyWorld);
             var byHost = new WorkBase.WorkBase { QueryString = HttpUtility.ParseQueryString("hostname=localhost&port=81") };
             Assert.Equal("http://localhost:81", byHost.Host);
@@ -147,38 +143,5 @@ namespace VelsaTo.Pages.Tests
                 Assert.Equal("身份证", yw.GetSJCL()[0]["SJMC"]);
             }
         }
-    }
-
-    /// <summary>HTTP server on 127.0.0.1 (free port) answering handler(path, body).</summary>
-    internal sealed class Loopback : IDisposable
-    {
-        private readonly HttpListener m_listener = new HttpListener();
-        public string Url { get; }
-        public string LastQuery { get; private set; }
-
-        public Loopback(Func<string, string, string> handler)
-        {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            Url = "http://127.0.0.1:" + ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            m_listener.Prefixes.Add(Url + "/");
-            m_listener.Start();
-            new Thread(() =>
-            {
-                while (m_listener.IsListening)
-                {
-                    HttpListenerContext ctx;
-                    try { ctx = m_listener.GetContext(); } catch { return; }
-                    LastQuery = HttpUtility.UrlDecode(ctx.Request.Url.Query);
-                    string body = new StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd();
-                    byte[] bytes = Encoding.UTF8.GetBytes(handler(ctx.Request.Url.AbsolutePath, body));
-                    ctx.Response.OutputStream.Write(bytes, 0, bytes.Length);
-                    ctx.Response.Close();
-                }
-            }) { IsBackground = true }.Start();
-        }
-
-        public void Dispose() => m_listener.Close();
     }
 }
