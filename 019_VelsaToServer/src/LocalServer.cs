@@ -361,7 +361,7 @@ namespace VelsaTo.Server
                                     dic["photo_card"] = MyImage.GetBase64ByPath(info.photopath);
 
                                     dic["djbh"] = Request?.QueryString["djbh"];
-                                    dic["photo_compare"] = info.photo_compare;
+                                    dic["photo_compare"] = MyImage.GetBase64ByPath( info.Photo_ComparePath);
                                     dic["photo_passFlag"] = info.photo_passFlag;
                                     dic["rylx"] = string.IsNullOrEmpty(Request?.QueryString["rylx"]) ? "0" : Request?.QueryString["rylx"];
 

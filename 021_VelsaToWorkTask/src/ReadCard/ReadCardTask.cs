@@ -6,7 +6,6 @@ using VelsaTo.Common.Services;
 using VelsaTo.Server.WorkTask;
 using VelsaTo.WorkTask;
 using VelsaTo.Common.Models;
-using VelsaTo.Common.Helpers;
 
 namespace VelsaTo.Server.Task
 {
@@ -185,7 +184,7 @@ namespace VelsaTo.Server.Task
             // The M30A comparison reader hands on its compare photo and pass flag in Data.
             if (pInfo.Data is SFZXX compare)
             {
-                m_SFZXX.photo_compare = MyImage.GetBase64ByPath(compare.Photo_ComparePath);
+                m_SFZXX.Photo_ComparePath = compare.Photo_ComparePath;
                 m_SFZXX.photo_passFlag = compare.photo_passFlag;
             }
             return true;
