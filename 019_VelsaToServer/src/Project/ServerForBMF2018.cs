@@ -23,7 +23,7 @@ namespace VelsaTo.Server.Project
         public string BuildCode { get; set; }
 
         /// <summary>
-        /// In test mode strMsg is the outcome as text; on the route it is {"msg": true} or {"msg": error}.
+        /// In test mode strMsg is the error text (empty once started); on the route it is {"msg": true} or {"msg": error}.
         /// </summary>
         public bool StartBMFProcess(ref string strMsg)
         {
@@ -41,7 +41,7 @@ namespace VelsaTo.Server.Project
                 MyLog.Log(ex);
                 error = "启动BMF出现异常：" + ex.Message;
             }
-            strMsg = bTest ? (error == "" ? "BMF已启动" : error) : JsonConvert.SerializeObject(new { msg = error == "" ? (object)true : error });
+            strMsg = bTest ? error : JsonConvert.SerializeObject(new { msg = error == "" ? (object)true : error });
             return error == "";
         }
     }
