@@ -6,6 +6,7 @@ using VelsaTo.Common.Models;
 using VelsaTo.Notify;
 using VelsaTo.Pages.Scan.Work;
 using PhotoSprite;
+using SolvaBex;
 using SouthCameraScan;
 using System;
 using System.Collections.Generic;
