@@ -20,7 +20,7 @@ namespace VelsaTo.Common
 
         private readonly ListBox m_list = new ListBox { SelectionMode = SelectionMode.Extended };
 
-        public int ThumbWidth { get; set; } = 120;
+        private const int ThumbWidth = 120;
 
         public ImageThumbs()
         {

@@ -30,6 +30,5 @@ namespace VelsaTo.Common.Helpers
     public static class ResponseResultState
     {
         public const int error = 0;
-        public const int success = 1;
     }
 }

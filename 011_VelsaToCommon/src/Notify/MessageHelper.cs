@@ -34,7 +34,7 @@ namespace VelsaTo.Notify
     {
         public static MessageHelper instanse { get; } = new MessageHelper();
 
-        public int ShowSeconds { get; set; } = 4;
+        private const int ShowSeconds = 4;
 
         private MessageHelper() { }
 
