@@ -28,7 +28,7 @@ namespace VelsaTo.Pages.Scan.Comm
 
         public YwWork_Project_TALNOTIX YW;
         public ScanWork_Project work;
-        private ScanCamera_Comm camera = new ScanCamera_Comm("CameraConfig_Comm"); // 与本页读取的 Camera/CameraConfig_Comm.json 同名
+        private ScanCamera_Comm camera = new ScanCamera_Comm("");
         #endregion
 
         private string LivingImgPath = "";
@@ -122,7 +122,7 @@ namespace VelsaTo.Pages.Scan.Comm
                 MessageHelper.instanse.Info("提示", "请先连接高拍仪设备！"); return;
             }
             FormConfig_Comm formConfig_Comm = new FormConfig_Comm();
-            formConfig_Comm.Name = "CameraConfig_Comm";
+            formConfig_Comm.Name = "CameraConfig_Comm"; // 本页摄像头（配置名为空）读写的 Camera/CameraConfig_Comm.json
             formConfig_Comm.videoDevices = camera.GetVideoDevices();
             formConfig_Comm.ShowDialog();
         }
