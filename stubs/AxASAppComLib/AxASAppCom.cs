@@ -11,7 +11,7 @@ namespace AxASAppComLib
     public class AxASAppCom : Control, ISupportInitialize
     {
         /// <summary>The error every call reports: the AnySign client is missing.</summary>
-        public const long NotInstalled = -1;
+        private const long NotInstalled = -1;
 
         public void BeginInit() { }
         public void EndInit() { }

@@ -6,7 +6,7 @@ namespace ConnectComLib
 {
     public class ConnClassClass
     {
-        public const int ERR_NO_DEVICE = -1;
+        private const int ERR_NO_DEVICE = -1;
 
         /// <summary>读身份证并人证比对：回调 Callback(ret, backData, img, screenPathName)</summary>
         public void ComManAndIDCard(object callback) => Answer(callback, ERR_NO_DEVICE, "", "", "");

@@ -34,15 +34,15 @@ namespace VelsaTo.Common.SDK.DAHUA
         public static bool CLIENT_SetNewDevConfig(IntPtr lLoginID, string szCommand, int nChannelID, IntPtr szInBuffer, uint dwInBufferSize, ref int error, ref int restart, int waittime) => Fail(false);
     }
 
-    public enum EM_LOGIN_SPAC_CAP_TYPE { TCP = 0, ANY = 1, SERVER_CONN = 2, MULTICAST = 3, UDP = 4 }
+    public enum EM_LOGIN_SPAC_CAP_TYPE { TCP = 0 }
 
-    public enum EM_RealPlayType { Realplay = 0, Multiplay = 1, Realplay_0 = 2, Realplay_1 = 3 }
+    public enum EM_RealPlayType { Realplay = 0 }
 
-    public enum EM_DEV_CFG_TYPE { DEVICECFG = 1, TIMECFG = 8 }
+    public enum EM_DEV_CFG_TYPE { TIMECFG = 8 }
 
-    public enum EM_REALPLAY_DISCONNECT_EVENT_TYPE { UNKNOWN = 0, DISCONNECT = 1, RECONNECT = 2 }
+    public enum EM_REALPLAY_DISCONNECT_EVENT_TYPE { }
 
-    public enum NET_EM_CITIZEN_PICTURE_COMPARE_TYPE { UNKNOWN = 0, CITIZEN = 1, LOCALE = 2 }
+    public enum NET_EM_CITIZEN_PICTURE_COMPARE_TYPE { }
 
     [StructLayout(LayoutKind.Sequential)]
     public struct NET_DEVICEINFO_Ex

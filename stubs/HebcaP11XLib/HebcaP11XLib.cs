@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 
 namespace HebcaP11XLib
 {
-    public enum SignAlg { Sha1WithRsa = 1, Sm3WithSm2 = 2 }
+    public enum SignAlg { Sha1WithRsa = 1 }
 
     public interface Cert
     {

@@ -14,7 +14,7 @@ namespace MahApps.Metro.Controls
         }
 
         public static readonly DependencyProperty GlowBrushProperty =
-            DependencyProperty.Register(nameof(GlowBrush), typeof(Brush), typeof(MetroWindow));
+            DependencyProperty.Register("GlowBrush", typeof(Brush), typeof(MetroWindow));
 
         public static readonly DependencyProperty RightWindowCommandsProperty =
             DependencyProperty.Register(nameof(RightWindowCommands), typeof(WindowCommands), typeof(MetroWindow),
@@ -23,12 +23,6 @@ namespace MahApps.Metro.Controls
         public static readonly DependencyProperty FlyoutsProperty =
             DependencyProperty.Register(nameof(Flyouts), typeof(FlyoutsControl), typeof(MetroWindow),
                 new PropertyMetadata(null, OnLogicalPartChanged));
-
-        public Brush GlowBrush
-        {
-            get { return (Brush)GetValue(GlowBrushProperty); }
-            set { SetValue(GlowBrushProperty, value); }
-        }
 
         public WindowCommands RightWindowCommands
         {

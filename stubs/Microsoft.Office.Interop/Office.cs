@@ -14,7 +14,7 @@ namespace Microsoft.Office.Interop
 
 namespace Microsoft.Office.Interop.Word
 {
-    public enum WdExportFormat { wdExportFormatPDF = 17, wdExportFormatXPS = 18 }
+    public enum WdExportFormat { wdExportFormatXPS = 18 }
 
     public class Application
     {
@@ -37,7 +37,7 @@ namespace Microsoft.Office.Interop.Word
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public enum XlFixedFormatType { xlTypePDF = 0, xlTypeXPS = 1 }
+    public enum XlFixedFormatType { xlTypeXPS = 1 }
 
     public class Application
     {

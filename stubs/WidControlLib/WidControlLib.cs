@@ -43,12 +43,4 @@ namespace WidControlLib
     public interface _DWidControlEvents
     {
     }
-
-    /// <summary>The control's class, by the CLSID that 010's wrapper creates.</summary>
-    [ComImport]
-    [Guid("6d2088b7-1b97-4960-9535-5115614f29e0")]
-    [ClassInterface(ClassInterfaceType.None)]
-    public class WidControlClass
-    {
-    }
 }
