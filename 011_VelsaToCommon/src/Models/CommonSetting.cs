@@ -62,5 +62,9 @@ namespace VelsaTo.Common.Models
         /// 保存位置
         /// </summary>
         public string XT_MQ_FILEPATH { get; set; }
+        /// <summary>
+        /// 北京CA签章服务（ESS）地址，不填时用签章窗口的默认地址
+        /// </summary>
+        public string XX_BJCA_ESS_IP { get; set; }
     }
 }
