@@ -46,7 +46,8 @@ namespace VelsaTo.Pages.Tools
         {
             // The client is built only when the window loads, so every click handler that uses
             // essPDFClientTool assumes Loaded has already run. Both timeouts are set to 5000.
-            essPDFClientTool = new ESSPDFClient("203.0.113.10", 8888);
+            string strEssIP = MySetting.Get(new VelsaTo.Common.Models.CommonSetting()).XX_BJCA_ESS_IP;
+            essPDFClientTool = new ESSPDFClient(string.IsNullOrEmpty(strEssIP) ? "203.0.113.10" : strEssIP, 8888);
             essPDFClientTool.setTimeout(5000);
             essPDFClientTool.setRespTimeout(5000);
         }
