@@ -65,7 +65,16 @@ namespace VelsaTo.Pages.Scan.Work
                             return GetView_XX();
                     }
                 default:
-                    return GetView_TALNOTIX();
+                    // 设备类型不是 TALNOTIX/XX 时按项目选页面
+                    switch (this.QueryString["project"]?.ToUpper())
+                    {
+                        case "ST":
+                            return GetView_ST();
+                        case "XX":
+                            return GetView_XX();
+                        default:
+                            return GetView_TALNOTIX();
+                    }
             }
         }
 
