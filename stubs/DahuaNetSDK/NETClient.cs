@@ -7,7 +7,7 @@ namespace VelsaTo.Common.SDK.DAHUA
 {
     public static class NETClient
     {
-        private const string NO_DEVICE = "连接设备失败（NET_NETWORK_ERROR）：未安装大华设备SDK，无法连接设备";
+        private const string NO_DEVICE = "未安装大华设备SDK，无法连接设备";
         private static string m_lastError = string.Empty;
 
         public static bool Init() { m_lastError = string.Empty; return true; }
