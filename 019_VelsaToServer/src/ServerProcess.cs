@@ -186,12 +186,13 @@ namespace VelsaTo.Server
                 if (result)
                 {
                     bool isCompleted = false;
+                    GWQDll.CallBackGWQ_StartSign callback = null;
                     int ret = GWQDll.GWQ_StartSign(System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(tempFilePathIn),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(""),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi("2,0,450,500"),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi("test"),
                         300,
-                        (int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
+                        callback = (int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
                         {
                             if (ErrorCode != 0)
                             {
@@ -220,6 +221,8 @@ namespace VelsaTo.Server
                             Thread.Sleep(1000);
                             iTimeOut++;//设置过期时间为5分钟 
                         }
+                        // The device holds the callback until it answers: keep it from being collected during the wait.
+                        GC.KeepAlive(callback);
                         if (iTimeOut >= 300)
                         {
                             GWQDll.GWQ_CancelOperate();
@@ -283,12 +286,13 @@ namespace VelsaTo.Server
                 if (result)
                 {
                     bool isCompleted = false;
+                    GWQDll.CallBackGWQ_StartSign callback = null;
                     int ret = GWQDll.GWQ_StartSign(System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(tempFilePathIn),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi(""),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi("2,0,450,500"),
                         System.Runtime.InteropServices.Marshal.StringToHGlobalAnsi("test"),
                         300,
-                        (int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
+                        callback = (int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
                         {
                             if (ErrorCode != 0)
                             {
@@ -317,6 +321,8 @@ namespace VelsaTo.Server
                             Thread.Sleep(1000);
                             iTimeOut++;//设置过期时间为5分钟 
                         }
+                        // The device holds the callback until it answers: keep it from being collected during the wait.
+                        GC.KeepAlive(callback);
                         if (iTimeOut >= 300)
                         {
                             GWQDll.GWQ_CancelOperate();

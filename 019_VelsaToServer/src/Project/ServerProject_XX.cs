@@ -427,13 +427,14 @@ namespace VelsaTo.Server.Project
                 JObject FingerPrint = null;
                 bool isCompleted = false;
                 int errorCode = 0;
+                GWQDll.CallBackGWQ_StartSign callback = null;
                 errorCode = GWQDll.GWQ_StartSign(
                 Marshal.StringToHGlobalAnsi(pdfPathIn),
                 Marshal.StringToHGlobalAnsi(""),
                 Marshal.StringToHGlobalAnsi("2,0,450,500"),
                 Marshal.StringToHGlobalAnsi("test"),
                 300,
-                new GWQDll.CallBackGWQ_StartSign((int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
+                callback = new GWQDll.CallBackGWQ_StartSign((int ErrorCode, IntPtr SignPdfBase64, IntPtr SignNameBase64, IntPtr FingerPrintBase64, IntPtr MixBase64) =>
                 {
                     errorCode = ErrorCode;
                     if (errorCode != 0) ResultObject["msg"] = "设备返回代码 [" + ErrorCode + "]：" + GWQErrorCode.GetMsg(ErrorCode);
@@ -457,6 +458,8 @@ namespace VelsaTo.Server.Project
                     Thread.Sleep(1000);
                     timeoutCount++;
                 }
+                // The device holds the callback until it answers: keep it from being collected during the wait.
+                GC.KeepAlive(callback);
                 // On timeout the pending device operation is cancelled, so the device is not left
                 // waiting for input.
                 if (timeoutCount >= 300)
