@@ -8,7 +8,6 @@ namespace AForge.Video
 {
     public class NewFrameEventArgs : EventArgs
     {
-        public NewFrameEventArgs(Bitmap frame) { Frame = frame; }
         public Bitmap Frame { get; }
     }
 
@@ -24,7 +23,6 @@ namespace AForge.Video.DirectShow
 
     public class FilterInfo
     {
-        public FilterInfo(string name, string monikerString) { Name = name; MonikerString = monikerString; }
         public string Name { get; }
         public string MonikerString { get; }
     }
@@ -37,7 +35,6 @@ namespace AForge.Video.DirectShow
 
     public class VideoCapabilities
     {
-        internal VideoCapabilities(Size frameSize) { FrameSize = frameSize; }
         public Size FrameSize { get; }
     }
 
