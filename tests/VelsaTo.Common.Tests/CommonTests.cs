@@ -10,6 +10,7 @@ using VelsaTo.Common.IDCard;
 using VelsaTo.Common.Models;
 using VelsaTo.Common.ReadKey;
 using VelsaTo.Common.ReadKey.JITCA;
+using VelsaTo.Common.Services;
 using Xunit;
 using static DalteTia.LogModule;
 
@@ -18,6 +19,27 @@ namespace VelsaTo.Common.Tests
     public class CommonTests
     {
         private static Tuple<int, string> Reply(int status, string text) => Tuple.Create(status, text);
+
+        [Fact]
+        public void MySetting_SavedSettingIsReadBack()
+        {
+            Assert.True(MySetting.Save(new CommonSetting { XT_MQ_IP = "http://127.0.0.1:9", CS_MQ_IP = "http://127.0.0.1:8" }, "roundtrip"));
+            var setting = MySetting.Get(new CommonSetting(), "roundtrip");
+            Assert.Equal("http://127.0.0.1:9", setting.XT_MQ_IP);
+            Assert.Equal("http://127.0.0.1:8", setting.CS_MQ_QZServiceIP);
+        }
+
+        [Fact]
+        public void SettingsService_WritesDeviceConfigFileThatIsReadBack()
+        {
+            string path = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "config", "DeviceConfig.config");
+            File.Delete(path);
+            Assert.True(SettingsService.Instance.SaveSettings(new DeviceConfig { CardReader = CardReaderType.RTX_SOUTH, RecordType = RecordType.DH_EVS }));
+            Assert.True(File.Exists(path));
+            var config = SettingsService.Instance.GetSetting<DeviceConfig>();
+            Assert.Equal(CardReaderType.睿拓信, config.CardReader);
+            Assert.Equal(RecordType.大华, config.RecordType);
+        }
 
         [Fact]
         public void CurrentUserInfo_DecodesTokenAndHandsOriginAndTokenToHttpHelper()
@@ -142,6 +164,13 @@ namespace VelsaTo.Common.Tests
             File.WriteAllText(dir + "3.jpg", "");
             Assert.Equal(dir + "4.jpg", dirs.GetNewFileName("C1"));
             Assert.Equal(dirs.GetDirectoryByCLID("C2") + "page5.jpg", dirs.GetNewFileName("C2", "page"));
+        }
+
+        [Fact]
+        public void BJCA_ErrorCode_GetMsg_MatchesExactCodes()
+        {
+            Assert.Equal("连接服务器错误", VelsaTo.Common.Models.Project.XX_BJCA.BJCA_ErrorCode.GetMsg("400"));
+            Assert.Equal("未知代码", VelsaTo.Common.Models.Project.XX_BJCA.BJCA_ErrorCode.GetMsg(" 400"));
         }
     }
 }
