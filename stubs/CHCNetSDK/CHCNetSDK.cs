@@ -77,30 +77,12 @@ namespace VelsaTo.Common.SDK.HIKVISION
         [StructLayout(LayoutKind.Sequential)]
         public struct NET_DVR_DEVICEINFO_V30
         {
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 48)]
-            public byte[] sSerialNumber;
-            public byte byAlarmInPortNum;
-            public byte byAlarmOutPortNum;
-            public byte byDiskNum;
-            public byte byDVRType;
-            public byte byChanNum;
-            public byte byStartChan;
-            public byte byAudioChanNum;
-            public byte byIPChanNum;
             public byte byStartDChan;
-            public byte byHighDChanNum;
         }
 
         [StructLayout(LayoutKind.Sequential)]
         public struct NET_DVR_TIME_EX
         {
-            public ushort wYear;
-            public byte byMonth;
-            public byte byDay;
-            public byte byHour;
-            public byte byMinute;
-            public byte bySecond;
-            public byte byRes;
         }
 
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi)]
@@ -108,8 +90,6 @@ namespace VelsaTo.Common.SDK.HIKVISION
         {
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 16)]
             public string sIpV4;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 128)]
-            public byte[] byIPv6;
         }
 
         [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi)]
@@ -117,18 +97,12 @@ namespace VelsaTo.Common.SDK.HIKVISION
         {
             public byte byEnable;
             public byte byProType;
-            public byte byEnableQuickAdd;
-            public byte byRes1;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 32)]
             public string sUserName;
             [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 16)]
             public string sPassword;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 64)]
-            public byte[] byDomain;
             public NET_DVR_IPADDR struIP;
             public ushort wDVRPort;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 34)]
-            public byte[] byRes2;
         }
 
         [StructLayout(LayoutKind.Sequential)]
@@ -142,8 +116,6 @@ namespace VelsaTo.Common.SDK.HIKVISION
         public struct NET_DVR_STREAM_MODE
         {
             public byte byGetStreamType;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 3)]
-            public byte[] byRes;
             public NET_DVR_GET_STREAM_UNION uGetStream;
         }
 
@@ -151,32 +123,19 @@ namespace VelsaTo.Common.SDK.HIKVISION
         public struct NET_DVR_IPPARACFG_V40
         {
             public uint dwSize;
-            public uint dwGroupNum;
-            public uint dwAChanNum;
             public uint dwDChanNum;
-            public uint dwStartDChan;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
-            public byte[] byAnalogChanEnable;
             [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
             public NET_DVR_IPDEVINFO_V31[] struIPDevInfo;
             [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
             public NET_DVR_STREAM_MODE[] struStreamMode;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 20)]
-            public byte[] byRes2;
         }
 
         [StructLayout(LayoutKind.Sequential)]
         public struct NET_DVR_CHAN_RECORD_STATUS
         {
             public byte byValid;
-            public byte byRecord;
-            public ushort wChannel;
             public byte byOffLineRecord;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 3)]
-            public byte[] byRes1;
             public uint dwRelatedHD;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 8)]
-            public byte[] byRes2;
         }
 
         [StructLayout(LayoutKind.Sequential)]
@@ -185,8 +144,6 @@ namespace VelsaTo.Common.SDK.HIKVISION
             public uint dwSize;
             [MarshalAs(UnmanagedType.ByValArray, SizeConst = MAX_CHANNUM_V30)]
             public NET_DVR_CHAN_RECORD_STATUS[] struChanStatus;
-            [MarshalAs(UnmanagedType.ByValArray, SizeConst = 32)]
-            public byte[] byRes;
         }
     }
 }

@@ -47,13 +47,6 @@ namespace VelsaTo.Common.SDK.DAHUA
     [StructLayout(LayoutKind.Sequential)]
     public struct NET_DEVICEINFO_Ex
     {
-        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 48)]
-        public string sSerialNumber;
-        public int nAlarmInPortNum;
-        public int nAlarmOutPortNum;
-        public int nDiskNum;
-        public int nDVRType;
-        public int nChanNum;
     }
 
     [StructLayout(LayoutKind.Sequential)]
@@ -72,22 +65,10 @@ namespace VelsaTo.Common.SDK.DAHUA
     [StructLayout(LayoutKind.Sequential)]
     public struct NET_RECORDFILE_INFO
     {
-        public uint ch;
-        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 124)]
-        public string filename;
-        public uint framenum;
-        public uint size;
-        public NET_TIME starttime;
-        public NET_TIME endtime;
     }
 
     [StructLayout(LayoutKind.Sequential)]
     public struct NET_FIREWARNING_INFO
     {
-        public int nPresetId;
-        public int nTemperatureUnit;
-        public float fTemperature;
-        [MarshalAs(UnmanagedType.ByValArray, SizeConst = 64)]
-        public byte[] reserved;
     }
 }
