@@ -37,14 +37,14 @@ namespace AxCELL50Lib
 
     public class _DCell2000Events_MouseLClickEvent
     {
-        public int col, row, updn;
-        public _DCell2000Events_MouseLClickEvent(int col, int row, int updn) { this.col = col; this.row = row; this.updn = updn; }
+        public int col, row;
+        public _DCell2000Events_MouseLClickEvent(int col, int row) { this.col = col; this.row = row; }
     }
 
     public class _DCell2000Events_MouseRClickEvent
     {
-        public int col, row, updn;
-        public _DCell2000Events_MouseRClickEvent(int col, int row, int updn) { this.col = col; this.row = row; this.updn = updn; }
+        public int col, row;
+        public _DCell2000Events_MouseRClickEvent(int col, int row) { this.col = col; this.row = row; }
     }
 
     public class AxCell : Control, System.ComponentModel.ISupportInitialize
@@ -667,11 +667,11 @@ namespace AxCELL50Lib
             {
                 if ((ModifierKeys & Keys.Shift) != 0 && col > 0 && row > 0) { m_selCol2 = col; m_selRow2 = row; Invalidate(); }
                 else if (col > 0 && row > 0) MoveTo(col, row);
-                MouseLClick?.Invoke(this, new _DCell2000Events_MouseLClickEvent(col, row, 0));
+                MouseLClick?.Invoke(this, new _DCell2000Events_MouseLClickEvent(col, row));
             }
             else if (e.Button == MouseButtons.Right)
             {
-                MouseRClick?.Invoke(this, new _DCell2000Events_MouseRClickEvent(col, row, 0));
+                MouseRClick?.Invoke(this, new _DCell2000Events_MouseRClickEvent(col, row));
                 MenuStart?.Invoke(this, new _DCell2000Events_MenuStartEvent(col, row, col == 0 && row > 0 ? 2 : row == 0 && col > 0 ? 3 : 1));
             }
         }
