@@ -34,11 +34,11 @@ namespace VelsaTo.Common.SDK.DAHUA
         public static bool CLIENT_SetNewDevConfig(IntPtr lLoginID, string szCommand, int nChannelID, IntPtr szInBuffer, uint dwInBufferSize, ref int error, ref int restart, int waittime) => Fail(false);
     }
 
-    public enum EM_LOGIN_SPAC_CAP_TYPE { TCP = 0 }
+    public enum EM_LOGIN_SPAC_CAP_TYPE { TCP }
 
-    public enum EM_RealPlayType { Realplay = 0 }
+    public enum EM_RealPlayType { Realplay }
 
-    public enum EM_DEV_CFG_TYPE { TIMECFG = 8 }
+    public enum EM_DEV_CFG_TYPE { TIMECFG }
 
     public enum EM_REALPLAY_DISCONNECT_EVENT_TYPE { }
 

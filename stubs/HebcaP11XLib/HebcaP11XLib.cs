@@ -4,7 +4,7 @@ using System.Runtime.InteropServices;
 
 namespace HebcaP11XLib
 {
-    public enum SignAlg { Sha1WithRsa = 1 }
+    public enum SignAlg { Sha1WithRsa }
 
     public interface Cert
     {

@@ -14,7 +14,7 @@ namespace Microsoft.Office.Interop
 
 namespace Microsoft.Office.Interop.Word
 {
-    public enum WdExportFormat { wdExportFormatXPS = 18 }
+    public enum WdExportFormat { wdExportFormatXPS }
 
     public class Application
     {
@@ -37,7 +37,7 @@ namespace Microsoft.Office.Interop.Word
 
 namespace Microsoft.Office.Interop.Excel
 {
-    public enum XlFixedFormatType { xlTypeXPS = 1 }
+    public enum XlFixedFormatType { xlTypeXPS }
 
     public class Application
     {
