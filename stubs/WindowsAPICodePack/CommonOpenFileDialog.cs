@@ -1,41 +1,18 @@
-// Stand-in for Microsoft.WindowsAPICodePack.Dialogs.CommonOpenFileDialog: a folder picker (IsFolderPicker) or a file picker, on the WinForms dialogs; FileName stays empty when cancelled.
+// Stand-in for Microsoft.WindowsAPICodePack.Dialogs.CommonOpenFileDialog as its callers use it: a folder picker (both set IsFolderPicker and ignore the result) on the WinForms dialog; FileName stays empty when cancelled.
 using System.Windows.Forms;
 
 namespace Microsoft.WindowsAPICodePack.Dialogs
 {
-    public enum CommonFileDialogResult
-    {
-        None,
-        Ok,
-        Cancel
-    }
-
     public class CommonOpenFileDialog
     {
         public bool IsFolderPicker { get; set; }
 
         public string FileName { get; private set; } = string.Empty;
 
-        public CommonFileDialogResult ShowDialog()
+        public void ShowDialog()
         {
-            FileName = string.Empty;
-            if (IsFolderPicker)
-            {
-                using (var dialog = new FolderBrowserDialog())
-                {
-                    if (dialog.ShowDialog() != DialogResult.OK) return CommonFileDialogResult.Cancel;
-                    FileName = dialog.SelectedPath;
-                }
-            }
-            else
-            {
-                using (var dialog = new OpenFileDialog())
-                {
-                    if (dialog.ShowDialog() != DialogResult.OK) return CommonFileDialogResult.Cancel;
-                    FileName = dialog.FileName;
-                }
-            }
-            return CommonFileDialogResult.Ok;
+            using (var dialog = new FolderBrowserDialog())
+                FileName = dialog.ShowDialog() == DialogResult.OK ? dialog.SelectedPath : string.Empty;
         }
     }
 }
