@@ -1,4 +1,4 @@
-// Stand-in for MahApps.Metro.Controls.Flyout: a HeaderedContentControl at one edge of the window, shown while IsOpen.
+// Stand-in for MahApps.Metro.Controls.Flyout: a HeaderedContentControl at the right edge of the window (the one Position its caller sets), shown while IsOpen.
 using System.Windows;
 using System.Windows.Controls;
 
@@ -6,10 +6,7 @@ namespace MahApps.Metro.Controls
 {
     public enum Position
     {
-        Left,
-        Right,
-        Top,
-        Bottom
+        Right
     }
 
     public class Flyout : HeaderedContentControl
@@ -19,12 +16,12 @@ namespace MahApps.Metro.Controls
                 new FrameworkPropertyMetadata(false, FrameworkPropertyMetadataOptions.BindsTwoWayByDefault, (d, e) => ((Flyout)d).Place()));
 
         public static readonly DependencyProperty PositionProperty =
-            DependencyProperty.Register(nameof(Position), typeof(Position), typeof(Flyout),
-                new PropertyMetadata(Position.Left, (d, e) => ((Flyout)d).Place()));
+            DependencyProperty.Register(nameof(Position), typeof(Position), typeof(Flyout), new PropertyMetadata(Position.Right));
 
         public Flyout()
         {
             SetResourceReference(BackgroundProperty, SystemColors.WindowBrushKey);
+            HorizontalAlignment = HorizontalAlignment.Right;
             Place();
         }
 
@@ -43,10 +40,6 @@ namespace MahApps.Metro.Controls
         private void Place()
         {
             Visibility = IsOpen ? Visibility.Visible : Visibility.Collapsed;
-            HorizontalAlignment = Position == Position.Left ? HorizontalAlignment.Left
-                : Position == Position.Right ? HorizontalAlignment.Right : HorizontalAlignment.Stretch;
-            VerticalAlignment = Position == Position.Top ? VerticalAlignment.Top
-                : Position == Position.Bottom ? VerticalAlignment.Bottom : VerticalAlignment.Stretch;
         }
     }
 }
