@@ -24,26 +24,13 @@ namespace ImmovablePropertyExhibitionLib.Tests
         static readonly Lazy<ADBListener> Connected = new Lazy<ADBListener>(Start);
         internal static ADBListener Listener => Connected.Value;
 
-        static int FreePort()
-        {
-            var l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start();
-            int p = ((IPEndPoint)l.LocalEndpoint).Port;
-            l.Stop();
-            return p;
-        }
-
         static ADBListener Start()
         {
             var tablet = new TcpListener(IPAddress.Loopback, 0);
             tablet.Start();
             new Thread(() => Tablet(tablet.AcceptTcpClient().GetStream())) { IsBackground = true }.Start();
-            var http = new HttpListener();
-            int httpPort = FreePort();
-            http.Prefixes.Add("http://127.0.0.1:" + httpPort + "/");
-            http.Start();
-            new Thread(() => { while (true) { var c = http.GetContext(); new StreamReader(c.Request.InputStream).ReadToEnd(); lock (BackEnd) BackEnd.Add(c.Request.Url.PathAndQuery); byte[] b = Encoding.UTF8.GetBytes("id1"); c.Response.OutputStream.Write(b, 0, b.Length); c.Response.Close(); } }) { IsBackground = true }.Start();
-            DataInterface.ServerUrl = "http://127.0.0.1:" + httpPort + "/";
+            var http = new Loopback((c, body) => { lock (BackEnd) BackEnd.Add(c.Request.Url.PathAndQuery); return "id1"; });
+            DataInterface.ServerUrl = http.Url + "/";
             ADBListener.InstancePort = ((IPEndPoint)tablet.LocalEndpoint).Port;
             return ADBListener.Instance;
         }

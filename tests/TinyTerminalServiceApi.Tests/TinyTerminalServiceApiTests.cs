@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
-using System.Net.Sockets;
-using System.Text;
 using System.Threading;
 using Newtonsoft.Json.Linq;
 using TinyTerminalServiceApi;
@@ -20,8 +18,7 @@ namespace TinyTerminalServiceApi.Tests
     public class TinyTerminalServiceApiTests : IDisposable
     {
         static readonly string ServiceDir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService");
-        readonly HttpListener server = new HttpListener();
-        readonly int port = FreePort();
+        readonly Loopback server;
         readonly List<JObject> requests = new List<JObject>();
         /// <summary>Status and body of each reply in turn; the last one repeats.</summary>
         readonly Queue<(int, string)> replies = new Queue<(int, string)>();
@@ -31,49 +28,27 @@ namespace TinyTerminalServiceApi.Tests
             Directory.CreateDirectory(ServiceDir);
             // The service program: one that exits at once.
             Process.Start("ln", "-sf /bin/true \"" + Path.Combine(ServiceDir, "TinyTerminalService.exe") + "\"").WaitForExit();
-            server.Prefixes.Add("http://127.0.0.1:" + port + "/");
-            server.Start();
-            new Thread(Serve) { IsBackground = true }.Start();
+            server = new Loopback(Serve);
         }
 
         public void Dispose()
         {
-            server.Close();
+            server.Dispose();
             // Each constructor started the service program; let those starts finish before it is removed.
             Thread.Sleep(200);
             Directory.Delete(ServiceDir, true);
         }
 
-        static int FreePort()
+        string Serve(HttpListenerContext c, string body)
         {
-            var l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start();
-            int p = ((IPEndPoint)l.LocalEndpoint).Port;
-            l.Stop();
-            return p;
-        }
-
-        void Serve()
-        {
-            try
+            (int status, string reply) r;
+            lock (requests)
             {
-                while (true)
-                {
-                    var ctx = server.GetContext();
-                    string body = new StreamReader(ctx.Request.InputStream).ReadToEnd();
-                    (int status, string reply) r;
-                    lock (requests)
-                    {
-                        requests.Add(ctx.Request.Url.AbsolutePath == "/api/Run" ? JObject.Parse(body) : null);
-                        r = replies.Count > 1 ? replies.Dequeue() : replies.Peek();
-                    }
-                    ctx.Response.StatusCode = r.status;
-                    byte[] b = Encoding.UTF8.GetBytes(r.reply);
-                    ctx.Response.OutputStream.Write(b, 0, b.Length);
-                    ctx.Response.Close();
-                }
+                requests.Add(c.Request.Url.AbsolutePath == "/api/Run" ? JObject.Parse(body) : null);
+                r = replies.Count > 1 ? replies.Dequeue() : replies.Peek();
             }
-            catch (Exception) { }
+            c.Response.StatusCode = r.status;
+            return r.reply;
         }
 
         TinyTerminalServiceApi NewApi(int apiPort)
@@ -86,7 +61,7 @@ namespace TinyTerminalServiceApi.Tests
         public void Route_SendsRouteCommandAndReadsResult()
         {
             replies.Enqueue((200, "{\"Result\":0,\"State\":0,\"Mime\":\"text/plain\",\"Body\":null}"));
-            ResponseResult r = NewApi(port).Route(RouteType.ReadCard);
+            ResponseResult r = NewApi(server.Port).Route(RouteType.ReadCard);
             Assert.Equal(ResponseStatus.Success, r.Status);
             Assert.Equal("操作成功", r.Message);
             Assert.Single(requests);
@@ -98,7 +73,7 @@ namespace TinyTerminalServiceApi.Tests
         public void TTS_ServiceFailureGivesItsMessage()
         {
             replies.Enqueue((200, "{\"Result\":1,\"State\":0,\"Body\":\"no voice\"}"));
-            ResponseResult r = NewApi(port).TTS("请刷卡");
+            ResponseResult r = NewApi(server.Port).TTS("请刷卡");
             Assert.Equal(ResponseStatus.Failure, r.Status);
             Assert.Equal("no voice", r.Message);
             Assert.Equal("TTS", (string)requests[0]["Type"]);
@@ -111,13 +86,13 @@ namespace TinyTerminalServiceApi.Tests
             replies.Enqueue((500, ""));
             replies.Enqueue((500, ""));
             replies.Enqueue((200, "{\"Result\":0,\"Body\":\"ok\"}"));
-            Assert.Equal(ResponseStatus.Success, NewApi(port).TTS("x").Status);
+            Assert.Equal(ResponseStatus.Success, NewApi(server.Port).TTS("x").Status);
             Assert.Equal(3, requests.Count);
 
             requests.Clear();
             replies.Clear();
             replies.Enqueue((500, ""));
-            ResponseResult r = NewApi(port).TTS("x");
+            ResponseResult r = NewApi(server.Port).TTS("x");
             Assert.Equal(ResponseStatus.Failure, r.Status);
             Assert.Equal(3, requests.Count);
         }
@@ -125,7 +100,7 @@ namespace TinyTerminalServiceApi.Tests
         [Fact]
         public void ApiRun_RefusedConnectionGivesFailure()
         {
-            ResponseResult r = NewApi(FreePort()).Route(RouteType.Home);
+            ResponseResult r = NewApi(Loopback.FreePort()).Route(RouteType.Home);
             Assert.Equal(ResponseStatus.Failure, r.Status);
             Assert.Equal("httpResult.StatusCode not OK", r.Message);
         }

@@ -1,10 +1,6 @@
 using System;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
 using System.Reflection;
-using System.Text;
-using System.Threading.Tasks;
 using Newtonsoft.Json.Linq;
 using VelsaTo.Camera;
 using VelsaTo.Camera.Config;
@@ -70,33 +66,18 @@ namespace VelsaTo.Camera.Tests
         [Fact]
         public void LivenessLogin_PostsFaceWithConnectionId_AndLogsInOnlyOnSuccess()
         {
-            var probe = new TcpListener(IPAddress.Loopback, 0);
-            probe.Start();
-            int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-            probe.Stop();
-            var listener = new HttpListener();
-            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-            listener.Start();
             string path = null;
             JObject posted = null;
             string result = "请先完成签到";
-            Task.Run(() =>
+            using (var server = new Loopback((c, body) =>
             {
-                while (listener.IsListening)
-                {
-                    HttpListenerContext ctx;
-                    try { ctx = listener.GetContext(); } catch { return; }
-                    path = ctx.Request.Url.AbsolutePath;
-                    posted = JObject.Parse(new StreamReader(ctx.Request.InputStream).ReadToEnd());
-                    byte[] answer = Encoding.UTF8.GetBytes(new JObject { ["State"] = 1, ["Result"] = result }.ToString());
-                    ctx.Response.OutputStream.Write(answer, 0, answer.Length);
-                    ctx.Response.Close();
-                }
-            });
-            try
+                path = c.Request.Url.AbsolutePath;
+                posted = JObject.Parse(body);
+                return new JObject { ["State"] = 1, ["Result"] = result }.ToString();
+            }))
             {
                 var control = new CameraScan_JY_Detection();
-                control.SetArgs("conn-7", "http://127.0.0.1:" + port);
+                control.SetArgs("conn-7", server.Url);
                 MethodInfo login = typeof(CameraScan_JY_Detection).GetMethod("Login", BindingFlags.NonPublic | BindingFlags.Instance);
 
                 Assert.False((bool)login.Invoke(control, new object[] { "RkFDRQ==" }));
@@ -108,10 +89,6 @@ namespace VelsaTo.Camera.Tests
                 result = "success";
                 Assert.True((bool)login.Invoke(control, new object[] { "RkFDRQ==" }));
                 Assert.True(control.IsLogin);
-            }
-            finally
-            {
-                listener.Close();
             }
         }
     }

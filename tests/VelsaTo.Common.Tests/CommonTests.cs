@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Net;
 using System.Threading;
 using System.Web;
 using JWT;
@@ -18,7 +19,7 @@ namespace VelsaTo.Common.Tests
 {
     public class CommonTests
     {
-        private static Tuple<int, string> Reply(int status, string text) => Tuple.Create(status, text);
+        private static string Reply(HttpListenerContext c, int status, string text) { c.Response.StatusCode = status; return text; }
 
         [Fact]
         public void MySetting_SavedSettingIsReadBack()
@@ -59,16 +60,17 @@ namespace VelsaTo.Common.Tests
         [Fact]
         public void HttpHelper_PostToApi_ReadsEnvelope_MapsFailuresToZero_And403IsForbidden()
         {
-            string lastBody = null;
-            using (var server = new LoopbackServer((method, path, body) =>
+            string lastBody = null, lastToken = null;
+            using (var server = new Loopback((c, body) =>
             {
                 lastBody = body;
-                switch (path)
+                lastToken = c.Request.Headers["Token"];
+                switch (c.Request.Url.AbsolutePath)
                 {
-                    case "/ok": return Reply(200, "{\"State\":1,\"Message\":\"成功\",\"Result\":{\"IP\":\"1.2.3.4\"}}");
-                    case "/fail": return Reply(200, "{\"State\":-99,\"Message\":\"服务器错误\",\"Result\":null}");
-                    case "/api/ClientAPI/Test": return Reply(403, "forbidden");
-                    default: return Reply(404, "");
+                    case "/ok": return Reply(c, 200, "{\"State\":1,\"Message\":\"成功\",\"Result\":{\"IP\":\"1.2.3.4\"}}");
+                    case "/fail": return Reply(c, 200, "{\"State\":-99,\"Message\":\"服务器错误\",\"Result\":null}");
+                    case "/api/ClientAPI/Test": return Reply(c, 403, "forbidden");
+                    default: return Reply(c, 404, "");
                 }
             }))
             {
@@ -78,7 +80,7 @@ namespace VelsaTo.Common.Tests
                 Assert.Equal("成功", ok.Message);
                 Assert.Equal("1.2.3.4", Newtonsoft.Json.Linq.JObject.Parse(ok.Result)["IP"].ToString());
                 Assert.Equal("{\"djbh\":\"D1\"}", lastBody);
-                Assert.Equal("tk", server.LastToken);
+                Assert.Equal("tk", lastToken);
 
                 ResponseResult fail = HttpHelper.PostToApi(server.Url + "/fail", "");
                 Assert.Equal(ResponseResultState.error, fail.State);
@@ -97,13 +99,13 @@ namespace VelsaTo.Common.Tests
         private static SFZXX ReadAC(int readyAfter, out bool ok, out YWMessage error)
         {
             int polls = 0;
-            using (var device = new LoopbackServer((method, path, body) =>
+            using (var device = new Loopback((c, body) =>
             {
                 var form = HttpUtility.ParseQueryString(body);
-                if (form["code"] != "0101") return Reply(400, "");
-                if (form["TYPE"] == "0") return Reply(200, "{\"STATE\":\"00\",\"MSG\":\"\"}");
-                if (++polls < readyAfter) return Reply(200, "{\"STATE\":\"01\",\"MSG\":\"等待\"}");
-                return Reply(200, "{\"STATE\":\"00\",\"NAME\":\"张三\",\"IDC\":\"430100199001010011\",\"SEX_CNAME\":\"男\",\"CARD_PHOTO\":\"AQID\",\"STARTANDENDDATE\":\"20200101-20400101\"}");
+                if (form["code"] != "0101") return Reply(c, 400, "");
+                if (form["TYPE"] == "0") return Reply(c, 200, "{\"STATE\":\"00\",\"MSG\":\"\"}");
+                if (++polls < readyAfter) return Reply(c, 200, "{\"STATE\":\"01\",\"MSG\":\"等待\"}");
+                return Reply(c, 200, "{\"STATE\":\"00\",\"NAME\":\"张三\",\"IDC\":\"430100199001010011\",\"SEX_CNAME\":\"男\",\"CARD_PHOTO\":\"AQID\",\"STARTANDENDDATE\":\"20200101-20400101\"}");
             }))
             {
                 MySetting.Save(new CommonSetting { XT_MQ_IP = device.Url + "/ac" });
@@ -139,7 +141,7 @@ namespace VelsaTo.Common.Tests
         public void JITCAReader_ReportsFailureFromBackendAndFromUnreachableAuthServer()
         {
             string answer = "{\"State\":-1,\"Message\":\"未配置JITCA服务\"}";
-            using (var backend = new LoopbackServer((method, path, body) => Reply(200, answer)))
+            using (var backend = new Loopback((c, body) => Reply(c, 200, answer)))
             {
                 HttpHelper.Origin = backend.Url;
                 IKeyReader reader = new JITCAReader();

@@ -5,7 +5,6 @@ using VelsaTo.Common.Helpers;
 using VelsaTo.Common.Models;
 using VelsaTo.Pages.Upload.Work;
 using VelsaTo.Pages.Project.ObveBex.MianQian.Serivces;
-using VelsaTo.Pages.Tests;
 using Xunit;
 
 namespace VelsaTo.Pages.Project.Tests
@@ -17,8 +16,8 @@ namespace VelsaTo.Pages.Project.Tests
         public void UploadedFiles_ListedForTheMaterial_AndAFailedDeleteIsReported()
         {
             string deleteReply = "{\"State\":1,\"Result\":\"\"}";
-            using (var server = new Loopback((path, body) =>
-                path.EndsWith("GetSJCL_FileInfoList")
+            using (var server = new Loopback((c, body) =>
+                c.Request.Url.AbsolutePath.EndsWith("GetSJCL_FileInfoList")
                     ? "{\"State\":1,\"Result\":\"[{\\\"ID\\\":\\\"f1\\\",\\\"XH\\\":\\\"1\\\",\\\"FileSize\\\":2048,\\\"MODIFY_TIME\\\":\\\"2024-01-02\\\",\\\"file_path\\\":\\\"/scan/D001/合同.pdf\\\"}]\"}"
                     : deleteReply))
             {
@@ -41,7 +40,7 @@ namespace VelsaTo.Pages.Project.Tests
         public void AnchengInquiry_PostsTheFormToTheDevice_AndReportsItsErrorReply()
         {
             string reply = "{\"STATE\":\"00\",\"MSG\":\"\"}";
-            using (var device = new Loopback((path, body) => reply))
+            using (var device = new Loopback((c, body) => reply))
             {
                 MySetting.Save(new CommonSetting() { XT_MQ_IP = device.Url + "/" });
                 string result = string.Empty;

@@ -24,10 +24,10 @@ namespace VelsaTo.Pages.Tests
         public void Photo2_ListAndUploadGoToTheQueryOrigin_WithTheQueryUser()
         {
             string lastPath = null, lastBody = null;
-            using (var server = new Loopback((path, body) =>
+            using (var server = new Loopback((c, body) =>
             {
-                lastPath = path; lastBody = body;
-                return path.EndsWith("GetPersonPictureList") ? "{\"State\":1,\"Result\":\"" + SjclXml.Replace("\"", "\\\"") + "\"}" : "";
+                lastPath = c.Request.Url.AbsolutePath; lastBody = body;
+                return lastPath.EndsWith("GetPersonPictureList") ? "{\"State\":1,\"Result\":\"" + SjclXml.Replace("\"", "\\\"") + "\"}" : "";
             }))
             {
                 // As ScanWork_Photo2.PreWork builds its business object from the worker (whose page is WPF, not loadable here).
@@ -58,10 +58,10 @@ namespace VelsaTo.Pages.Tests
         {
             const string list = "<NewDataSet><Table><imgid>i1</imgid><file_name>1.jpg</file_name><xh>1</xh></Table><Table><imgid>i2</imgid><file_name>../../x.jpg</file_name><xh>2</xh></Table></NewDataSet>";
             string lastPath = null, lastBody = null;
-            using (var server = new Loopback((path, body) =>
+            using (var server = new Loopback((c, body) =>
             {
-                lastPath = path; lastBody = body;
-                return path.EndsWith("GetScanFileList") ? "{\"State\":1,\"Result\":\"" + list + "\"}" : path.EndsWith("GetScanFile") ? "JPEGDATA" : "";
+                lastPath = c.Request.Url.AbsolutePath; lastBody = body;
+                return lastPath.EndsWith("GetScanFileList") ? "{\"State\":1,\"Result\":\"" + list + "\"}" : lastPath.EndsWith("GetScanFile") ? "JPEGDATA" : "";
             }))
             {
                 HttpHelper.Origin = server.Url;
@@ -127,7 +127,7 @@ namespace VelsaTo.Pages.Tests
         public void MaterialList_ServiceErrorAndShortNonXmlReplyAreReported()
         {
             string reply = "{\"State\":0,\"Message\":\"无权限\"}";
-            using (var server = new Loopback((path, body) => reply))
+            using (var server = new Loopback((c, body) => reply))
             {
                 HttpHelper.Origin = server.Url;
                 var yw = new YwWork(HttpUtility.ParseQueryString("DJBH=D001")) { DJBH = "D001" };

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
-using System.Net.Sockets;
 using System.Text;
 using System.Threading;
 using JWT;
@@ -28,7 +27,7 @@ namespace VelsaTo.Server.Tests
 
         static int Configure()
         {
-            int port = FreePort();
+            int port = Loopback.FreePort();
             SettingsService.Instance.SaveSettings(new ServerSetting { Port = port.ToString(), PathName = "selvomex" });
             // The default readers (华视 ID-card reader, ePass2001 key): neither is attached here.
             SettingsService.Instance.SaveSettings(new DeviceConfig());
@@ -43,15 +42,6 @@ namespace VelsaTo.Server.Tests
         public void Dispose()
         {
             LocalServer.Instance.StopServer();
-        }
-
-        static int FreePort()
-        {
-            var l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start();
-            int p = ((IPEndPoint)l.LocalEndpoint).Port;
-            l.Stop();
-            return p;
         }
 
         static (int status, string body) Call(string query, string method = "GET")
@@ -158,15 +148,15 @@ namespace VelsaTo.Server.Tests
         [Fact]
         public void TalnotixPdfSign_FetchesThePdf_HasTheTerminalSign_AndUploadsIt()
         {
-            byte[] pdf = Encoding.ASCII.GetBytes("%PDF-1.4 test document\n%%EOF\n");
-            string uploaded = null;
-            using (var backEnd = new Loopback((path, body) =>
+            string pdf = "%PDF-1.4 test document\n%%EOF\n", uploaded = null;
+            using (var backEnd = new Loopback((c, body) =>
             {
-                if (path == "/api/ClientAPI/Test") return Encoding.UTF8.GetBytes("{\"State\":1}");
+                string path = c.Request.Url.PathAndQuery;
+                if (path == "/api/ClientAPI/Test") return "{\"State\":1}";
                 if (path == ApiUrl.TALNOTIX_DZQM_GetPDF + "?djbh=D-7") return pdf;
                 if (path != ApiUrl.TALNOTIX_DZQM_SavePDF + "?djbh=D-7") return null;
-                uploaded = Encoding.ASCII.GetString(body);
-                return Encoding.UTF8.GetBytes("{\"success\":1}");
+                uploaded = body;
+                return "{\"success\":1}";
             }))
             using (new Terminal())
             {
@@ -194,12 +184,12 @@ namespace VelsaTo.Server.Tests
                     Assert.True(File.Exists((string)card["message"]["photopath"]));
                     Assert.Contains("DevicePower ReadIdCard", Terminal.Calls);
 
-                    using (var backEnd = new Loopback((path, body) =>
+                    using (var backEnd = new Loopback((c, body) =>
                     {
-                        if (path == "/api/ClientAPI/Test") return Encoding.UTF8.GetBytes("{\"State\":1}");
-                        if (path != ApiUrl.SaveSFZXX) return null;
-                        saved = Encoding.UTF8.GetString(body);
-                        return Encoding.UTF8.GetBytes("{\"success\":1,\"lasterror\":\"\",\"key\":\"K-1\"}");
+                        if (c.Request.Url.PathAndQuery == "/api/ClientAPI/Test") return "{\"State\":1}";
+                        if (c.Request.Url.PathAndQuery != ApiUrl.SaveSFZXX) return null;
+                        saved = body;
+                        return "{\"success\":1,\"lasterror\":\"\",\"key\":\"K-1\"}";
                     }))
                     {
                         JObject stored = CallJson("?cmd=read003&type=&param=0&djbh=D-9&origin=http://127.0.0.1:" + backEnd.Port);
@@ -219,9 +209,9 @@ namespace VelsaTo.Server.Tests
         public void Read001_With安成_ReadsTheCardFromTheDeviceServiceAtXT_MQ_IP()
         {
             SettingsService.Instance.SaveSettings(new DeviceConfig { CardReader = CardReaderType.安成 });
-            using (var device = new Loopback((path, body) => Encoding.UTF8.GetBytes(Encoding.UTF8.GetString(body).Contains("TYPE=0")
+            using (var device = new Loopback((c, body) => body.Contains("TYPE=0")
                 ? "{\"STATE\":\"00\"}"
-                : "{\"STATE\":\"00\",\"NAME\":\"李四\",\"IDC\":\"430100199001010011\",\"CARD_PHOTO\":\"AQID\",\"STARTANDENDDATE\":\"20200101-20400101\"}")))
+                : "{\"STATE\":\"00\",\"NAME\":\"李四\",\"IDC\":\"430100199001010011\",\"CARD_PHOTO\":\"AQID\",\"STARTANDENDDATE\":\"20200101-20400101\"}"))
             try
             {
                 MySetting.Save(new CommonSetting { XT_MQ_IP = "http://127.0.0.1:" + device.Port + "/ac" });
@@ -244,16 +234,16 @@ namespace VelsaTo.Server.Tests
         sealed class Terminal : IDisposable
         {
             public static readonly List<string> Calls = new List<string>();
-            static readonly Loopback Service = new Loopback((path, body) =>
+            static readonly Loopback Service = new Loopback((c, body) =>
             {
-                JObject request = JObject.Parse(Encoding.UTF8.GetString(body));
+                JObject request = JObject.Parse(body);
                 lock (Calls) Calls.Add(((string)request["Type"] + " " + (string)request["Mode"]).Trim());
                 string reply = (string)request["Mode"] != "ReadIdCard" ? "/" : new JObject
                 {
                     ["Name"] = "张三", ["Sex"] = "男", ["Folk"] = "汉", ["BirthDay"] = "19491231", ["ID"] = "110105194912310021",
                     ["Address"] = "北京市", ["Agency"] = "公安局", ["Expire"] = "20300101-20200101", ["photo"] = Png()
                 }.ToString();
-                return Encoding.UTF8.GetBytes(new JObject { ["Result"] = 0, ["State"] = 0, ["Body"] = reply }.ToString());
+                return new JObject { ["Result"] = 0, ["State"] = 0, ["Body"] = reply }.ToString();
             });
             static readonly string Dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService");
 
@@ -277,40 +267,6 @@ namespace VelsaTo.Server.Tests
                     return Convert.ToBase64String(ms.ToArray());
                 }
             }
-        }
-
-        /// <summary>
-        /// An HTTP peer on 127.0.0.1: answers each request (path with query, body) with the handler's bytes, or 404 for null.
-        /// </summary>
-        sealed class Loopback : IDisposable
-        {
-            readonly HttpListener listener = new HttpListener();
-            public readonly int Port = FreePort();
-
-            public Loopback(Func<string, byte[], byte[]> handler)
-            {
-                listener.Prefixes.Add("http://127.0.0.1:" + Port + "/");
-                listener.Start();
-                new Thread(() =>
-                {
-                    try
-                    {
-                        while (true)
-                        {
-                            var ctx = listener.GetContext();
-                            var body = new MemoryStream();
-                            ctx.Request.InputStream.CopyTo(body);
-                            byte[] reply = handler(ctx.Request.Url.PathAndQuery, body.ToArray());
-                            ctx.Response.StatusCode = reply == null ? 404 : 200;
-                            if (reply != null) ctx.Response.OutputStream.Write(reply, 0, reply.Length);
-                            ctx.Response.Close();
-                        }
-                    }
-                    catch (Exception) { }
-                }) { IsBackground = true }.Start();
-            }
-
-            public void Dispose() { listener.Close(); }
         }
     }
 }

@@ -1,7 +1,5 @@
 using System;
 using System.IO;
-using System.Net;
-using System.Net.Sockets;
 using System.Runtime.InteropServices;
 using System.Text;
 using System.Threading;
@@ -106,38 +104,20 @@ public class ProgramTests
     [Fact]
     public void HasUpdate_AsksTheUpdateServerForAPatch_NoneOnlyForState0OrNoServer()
     {
-        var probe = new TcpListener(IPAddress.Loopback, 0);
-        probe.Start();
-        int port = ((IPEndPoint)probe.LocalEndpoint).Port;
-        probe.Stop();
-        var listener = new HttpListener();
-        listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
-        listener.Start();
         JObject request = null;
         int state = 1;
-        var server = new Thread(() =>
+        var server = new Loopback((c, body) =>
         {
-            try
-            {
-                while (true)
-                {
-                    var ctx = listener.GetContext();
-                    request = JObject.Parse(new StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd());
-                    byte[] reply = Encoding.UTF8.GetBytes("{\"State\":" + state + ",\"Message\":\"\",\"Result\":\"\"}");
-                    ctx.Response.ContentType = "application/json";
-                    ctx.Response.OutputStream.Write(reply, 0, reply.Length);
-                    ctx.Response.Close();
-                }
-            }
-            catch (Exception) { }
+            request = JObject.Parse(body);
+            c.Response.ContentType = "application/json";
+            return "{\"State\":" + state + ",\"Message\":\"\",\"Result\":\"\"}";
         });
-        server.Start();
-        try
+        using (server)
         {
             var info = AppInfo.GetInstance();
             info.version = "1.2";
             info.inner_version = "5";
-            info.service = "http://127.0.0.1:" + port;
+            info.service = server.Url;
             info.update = "/api/update?beta=False";
             Assert.True(info.HasUpdate());
             Assert.Equal("1.2", (string)request["version"]);
@@ -146,14 +126,9 @@ public class ProgramTests
             state = 0;
             Assert.False(info.HasUpdate());
         }
-        finally
-        {
-            listener.Close();
-            server.Join(2000);
-        }
         // The server is gone: a network error counts as no update.
         var gone = AppInfo.GetInstance();
-        gone.service = "http://127.0.0.1:" + port;
+        gone.service = server.Url;
         gone.update = "/api/update";
         Assert.False(gone.HasUpdate());
     }
