@@ -39,12 +39,19 @@ namespace VelsaTo.Pages.Print
         {
             AxCell cell = new AxCell();
             WindowsFormsHost host = new WindowsFormsHost() { Child = cell };
-            CellOperation operation = new CellOperation() { IsAskSave = false };
-            operation.MyCell = cell;
-            if (operation.FileOpen(m_strCllFile))
-                operation.FilePrint();
-            else
-                MessageHelper.instanse.Error("打印", "打开报表出错：" + operation.LastError);
+            // Cell 控件创建后才接受调用：宿主首次加载时打开并打印（切换标签页再次加载时不重复打印）
+            System.Windows.RoutedEventHandler print = null;
+            print = (sender, e) =>
+            {
+                host.Loaded -= print;
+                CellOperation operation = new CellOperation() { IsAskSave = false };
+                operation.MyCell = cell;
+                if (operation.FileOpen(m_strCllFile))
+                    operation.FilePrint();
+                else
+                    MessageHelper.instanse.Error("打印", "打开报表出错：" + operation.LastError);
+            };
+            host.Loaded += print;
             return new UserControl() { Content = host };
         }
 

@@ -81,9 +81,10 @@ namespace VelsaTo.Pages.Scan.Comm
             InitCamera();
             InitBusiness();
             isLoad = true;
-            // Hands this control's cleanup to the owning ScanWork, so camera shutdown and local
+            // Hands this control's upload check and cleanup to the owning ScanWork, so camera shutdown and local
             // scan folder removal run when the work item is closed; m_cls must be set through Node
             // before Loaded.
+            m_cls.CheckUpload = HasFileNotUpload;
             m_cls.Dispose = this.Dispose;
         }
 
