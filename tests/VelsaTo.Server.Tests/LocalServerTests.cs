@@ -107,6 +107,33 @@ namespace VelsaTo.Server.Tests
             Assert.StartsWith("【加密狗读取】", (string)key["lasterror"]);
         }
 
+        /// <summary>
+        /// iKey1000 reads through the WPF dispatcher and ePass1000ND through FT_ND_API.dll, neither of which is here: each
+        /// stops there, short of its "请检查是否插key".
+        /// </summary>
+        [Theory]
+        [InlineData(KeyReaderType.ikey1000, "【加密狗读取】任务执行出现异常：Could not load file or assembly 'PresentationFramework")]
+        [InlineData(KeyReaderType.epass1000nd, "读取失败：读key出现异常：FT_ND_API.dll")]
+        [InlineData(KeyReaderType.JITCA_吉大正元, "读取失败：读取CA出现异常，获取原文认证信息失败!")]
+        [InlineData(KeyReaderType.河北CA, "读取失败：【CA信息：控件授权（Licence）无效】")]
+        public void Read002_WithEachKeyReaderType_AnswersThatReadersNoKeyError(KeyReaderType type, string error)
+        {
+            SettingsService.Instance.SaveSettings(new DeviceConfig { KeyReader = type });
+            // The JIT authentication server's address comes from the back end.
+            using (var backEnd = new Loopback((c, body) => c.Request.Url.AbsolutePath != ApiUrl.TH_JITCA_SERVER ? null
+                : "{\"State\":1,\"Result\":{\"IP\":\"127.0.0.1\",\"PORT\":\"1\",\"FLAG\":\"0\"}}"))
+            try
+            {
+                JObject key = CallJson("?cmd=read002&parameter=&origin=" + backEnd.Url);
+                Assert.Equal(0, (int)key["success"]);
+                Assert.StartsWith(error, (string)key["lasterror"]);
+            }
+            finally
+            {
+                SettingsService.Instance.SaveSettings(new DeviceConfig());
+            }
+        }
+
         [Fact]
         public void Project_RoutesByProcCmdToTheProjectHandler()
         {
@@ -181,6 +208,8 @@ namespace VelsaTo.Server.Tests
                     Assert.Equal(1, (int)card["success"]);
                     Assert.Equal("张三", (string)card["message"]["mc"]);
                     Assert.Equal("110105194912310021", (string)card["message"]["sfzh"]);
+                    Assert.Equal("20200101", (string)card["message"]["qsrq"]);
+                    Assert.Equal("20300101", (string)card["message"]["zzrq"]);
                     Assert.True(File.Exists((string)card["message"]["photopath"]));
                     Assert.Contains("DevicePower ReadIdCard", Terminal.Calls);
 
@@ -241,7 +270,7 @@ namespace VelsaTo.Server.Tests
                 string reply = (string)request["Mode"] != "ReadIdCard" ? "/" : new JObject
                 {
                     ["Name"] = "张三", ["Sex"] = "男", ["Folk"] = "汉", ["BirthDay"] = "19491231", ["ID"] = "110105194912310021",
-                    ["Address"] = "北京市", ["Agency"] = "公安局", ["Expire"] = "20300101-20200101", ["photo"] = Png()
+                    ["Address"] = "北京市", ["Agency"] = "公安局", ["Expire"] = "20200101-20300101", ["photo"] = Png()
                 }.ToString();
                 return new JObject { ["Result"] = 0, ["State"] = 0, ["Body"] = reply }.ToString();
             });

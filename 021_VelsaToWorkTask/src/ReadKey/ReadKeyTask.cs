@@ -2,6 +2,8 @@ using System;
 using static DalteTia.LogModule;
 using Newtonsoft.Json;
 using VelsaTo.Common.ReadKey;
+using VelsaTo.Common.ReadKey.JITCA;
+using VelsaTo.Common.ReadKey.HeBeiCA;
 using VelsaTo.Common.Services;
 using VelsaTo.Server.WorkTask;
 using VelsaTo.WorkTask;
@@ -52,6 +54,18 @@ namespace VelsaTo.Server.Task
                 case KeyReaderType.网证通:
                     m_pKeyReader = new NETCAReader();
                     break;                
+                case KeyReaderType.ikey1000:
+                    m_pKeyReader = new Ikey1000ReaderImp();
+                    break;
+                case KeyReaderType.epass1000nd:
+                    m_pKeyReader = new Epass1000ndReaderImp();
+                    break;
+                case KeyReaderType.JITCA_吉大正元:
+                    m_pKeyReader = new JITCAReader();
+                    break;
+                case KeyReaderType.河北CA:
+                    m_pKeyReader = new HeBeiCA();
+                    break;
                 default:
                     // An unlisted reader type throws here, which Work turns into a false return
                     // with the message in LastError.

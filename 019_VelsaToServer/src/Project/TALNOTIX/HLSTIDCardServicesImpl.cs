@@ -80,10 +80,10 @@ namespace VelsaTo.Server.Project.TALNOTIX
             info.Agency = module.Agency;
             info.BirthDay = module.BirthDay;
             info.Code = module.ID;
-            // Expire is split on '-'; the first part goes to ExpireEnd and the second to
-            // ExpireStart, and a value with no '-' throws IndexOutOfRangeException on index 1.
-            info.ExpireEnd = module.Expire.Split('-')?[0];
-            info.ExpireStart = module.Expire.Split('-')?[1];
+            // Expire is split on '-' into start and end, and a value with no '-' throws
+            // IndexOutOfRangeException on index 1.
+            info.ExpireStart = module.Expire.Split('-')?[0];
+            info.ExpireEnd = module.Expire.Split('-')?[1];
             info.Folk = module.Folk;
             info.Gender = module.Sex;
             info.Name = module.Name;
