@@ -261,7 +261,7 @@ Public Class CheckData
     Private Shared Function checkQuote(ByVal str As String) As Boolean
         Dim REx1 As String
         REx1 = "\'+"
-        If Regex.IsMatch(str, REx1) Then
+        If Not Regex.IsMatch(str, REx1) Then
             Return True
         Else
             Return False

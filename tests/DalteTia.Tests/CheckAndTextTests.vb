@@ -24,6 +24,12 @@ Public Class CheckDataTests
         Assert.False(CheckData.CheckData("li si@example", CheckData.chkDataType.E_MAIL))
         Assert.Equal("Email格式不正确!", CheckData.LastError)
     End Sub
+
+    <Fact>
+    Public Sub QuoteCheckRefusesASingleQuote()
+        Assert.False(CheckData.CheckData("O'Brien", CheckData.chkDataType.不允许单引号))
+        Assert.True(CheckData.CheckData("OBrien", CheckData.chkDataType.不允许单引号))
+    End Sub
 End Class
 
 Public Class ClsStringTests
