@@ -548,11 +548,10 @@ namespace VelsaTo.Server.Project
                 pamObj["listSignPic"] = signPicInfo;
 
                 string err = XX_AnySign(pamObj);
-                if (!string.IsNullOrEmpty(err)) ResultObject["msg"] = err;
+                if (!string.IsNullOrEmpty(err)) throw new Exception(err);
 
                 // XX_AnySign writes the signed bytes over pdfPathIn, so the upload sends the file
-                // at that same path. The upload message replaces any AnySign error text held in
-                // ResultObject.
+                // at that same path.
                 if (File.Exists((string)pamObj["pdfPathIn"]))
                 {
                     api = HttpHelper.Origin + ApiUrl.XX_DZQM_SaveSPB + "?djbh=" + djbh;
