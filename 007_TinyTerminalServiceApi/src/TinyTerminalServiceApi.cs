@@ -572,7 +572,26 @@ namespace TinyTerminalServiceApi
         /// <returns></returns>
         public ResponseResult<List<SignaturePdfData>> SignaturePDF(String pdfPath, String pdfType, int opType, int outTime, String paramsJson)
         {
-            return ToResponseResult.ToSuccess(new List<SignaturePdfData>());
+            // The PDF goes to the service as Base64; the reply names the signed file in PdfNewPath,
+            // which then replaces pdfPath, so the caller finds the signed PDF where the original was.
+            var r = ApiRun(new Request()
+            {
+                Type = "SignaturePDF",
+                Body = new JObject()
+                {
+                    ["pdf"] = Convert.ToBase64String(System.IO.File.ReadAllBytes(pdfPath)),
+                    ["pdfType"] = pdfType,
+                    ["opType"] = opType,
+                    ["outTime"] = outTime,
+                    ["paramsJson"] = paramsJson
+                }
+            });
+            if (r.Result != 0) return ToResponseResult.ToError<List<SignaturePdfData>>(r.Body ?? "签字失败");
+            var list = Tools.ToObject<List<SignaturePdfData>>(r.Body);
+            String newPath = list?.FirstOrDefault(d => !String.IsNullOrEmpty(d.PdfNewPath))?.PdfNewPath;
+            if (newPath == null || !System.IO.File.Exists(newPath)) return ToResponseResult.ToError<List<SignaturePdfData>>("终端没有返回签字后的PDF");
+            if (System.IO.Path.GetFullPath(newPath) != System.IO.Path.GetFullPath(pdfPath)) System.IO.File.Copy(newPath, pdfPath, true);
+            return ToResponseResult.ToSuccess(list);
         }
         /// <summary>
         /// 扫描支付宝的一个二维码

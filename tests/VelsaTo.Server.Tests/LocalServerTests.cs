@@ -173,9 +173,9 @@ namespace VelsaTo.Server.Tests
         }
 
         [Fact]
-        public void TalnotixPdfSign_FetchesThePdf_HasTheTerminalSign_AndUploadsIt()
+        public void TalnotixPdfSign_UploadsThePdfTheTerminalSigned_AndNothingOnATerminalError()
         {
-            string pdf = "%PDF-1.4 test document\n%%EOF\n", uploaded = null;
+            string pdf = "%PDF-1.4 test document\n%%EOF\n", uploaded = null, sent = null;
             using (var backEnd = new Loopback((c, body) =>
             {
                 string path = c.Request.Url.PathAndQuery;
@@ -187,10 +187,25 @@ namespace VelsaTo.Server.Tests
             }))
             using (new Terminal())
             {
+                // The terminal's own folder, so the signed file goes with it.
+                string signed = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TinyTerminalService", "signed.pdf");
+                File.WriteAllText(signed, "%PDF-1.4 signed document\n%%EOF\n");
+                Terminal.Sign = request =>
+                {
+                    sent = Encoding.UTF8.GetString(Convert.FromBase64String((string)request["Body"]["pdf"]));
+                    return new JObject { ["Result"] = 0, ["Body"] = new JArray(new JObject { ["PdfNewPath"] = signed }).ToString() }.ToString();
+                };
                 JObject result = CallJson("?cmd=talnotix_pdfsign&djbh=D-7&origin=http://127.0.0.1:" + backEnd.Port);
                 Assert.Equal("{\"success\":1}", (string)result["msg"]);
-                Assert.Contains("%PDF-1.4 test document", uploaded);
-                Assert.Contains("GetRoute", Terminal.Calls);
+                Assert.Equal(pdf, sent);
+                Assert.Contains("%PDF-1.4 signed document\n%%EOF\n", uploaded);
+                Assert.DoesNotContain("test document", uploaded);
+
+                uploaded = null;
+                Terminal.Sign = request => new JObject { ["Result"] = 1, ["Body"] = "用户取消签字" }.ToString();
+                result = CallJson("?cmd=talnotix_pdfsign&djbh=D-7&origin=http://127.0.0.1:" + backEnd.Port);
+                Assert.Equal("用户取消签字", (string)result["msg"]);
+                Assert.Null(uploaded);
             }
         }
 
@@ -263,10 +278,13 @@ namespace VelsaTo.Server.Tests
         sealed class Terminal : IDisposable
         {
             public static readonly List<string> Calls = new List<string>();
+            /// <summary>The whole reply to a SignaturePDF request.</summary>
+            public static Func<JObject, string> Sign;
             static readonly Loopback Service = new Loopback((c, body) =>
             {
                 JObject request = JObject.Parse(body);
                 lock (Calls) Calls.Add(((string)request["Type"] + " " + (string)request["Mode"]).Trim());
+                if ((string)request["Type"] == "SignaturePDF") return Sign(request);
                 string reply = (string)request["Mode"] != "ReadIdCard" ? "/" : new JObject
                 {
                     ["Name"] = "张三", ["Sex"] = "男", ["Folk"] = "汉", ["BirthDay"] = "19491231", ["ID"] = "110105194912310021",
