@@ -350,7 +350,7 @@ Partial Public Class SouthImageView
         End If
 
         ' The opened file's extension sets the save type used later by SaveCurFile.
-        FilterExtend = DalteTia.FileLib.GetPathProperty(strFileName, DalteTia.FileLib.路径属性.文件扩展名)
+        FilterExtend = "*" & DalteTia.FileLib.GetPathProperty(strFileName, DalteTia.FileLib.路径属性.文件扩展名)
         ' The viewer always works on a copy in the temp file, so the source file changes only when
         ' it is saved. The old temp file is deleted first so the copy does not fail on an existing
         ' file.

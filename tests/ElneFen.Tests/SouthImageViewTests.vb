@@ -80,6 +80,18 @@ Public Class SouthImageViewTests
     End Sub
 
     <Fact>
+    Public Sub OpenedTiffSavesAsTiff()
+        Dim tif As String = MakeTif("two.tif", New Size(40, 20), New Size(60, 30))
+        Assert.True(m_view.OpenFile(tif))
+        m_view.RotatePIC(90)
+        Assert.True(m_view.SaveCurFile())
+
+        Using img As New Bitmap(New MemoryStream(File.ReadAllBytes(tif)))
+            Assert.Equal(Imaging.ImageFormat.Tiff.Guid, img.RawFormat.Guid)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub CropByMouseDownAndUp()
         Assert.True(m_view.OpenFile(MakeTif("one.tif", New Size(200, 100))))
         m_view.CutPIC()
