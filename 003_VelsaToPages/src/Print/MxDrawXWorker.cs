@@ -38,8 +38,15 @@ namespace VelsaTo.Pages.Print
         {
             AxMxDrawX draw = new AxMxDrawX();
             WindowsFormsHost host = new WindowsFormsHost() { Child = draw };
-            if (!draw.OpenDwgFile(m_strDwgFile))
-                MessageHelper.instanse.Error("CAD", "打开图纸[" + m_strDwgFile + "]失败");
+            // MxDraw 控件创建后才接受调用：宿主首次加载时打开图纸（切换标签页再次加载时不重复打开）
+            System.Windows.RoutedEventHandler open = null;
+            open = (sender, e) =>
+            {
+                host.Loaded -= open;
+                if (!draw.OpenDwgFile(m_strDwgFile))
+                    MessageHelper.instanse.Error("CAD", "打开图纸[" + m_strDwgFile + "]失败");
+            };
+            host.Loaded += open;
             return new UserControl() { Content = host };
         }
 
