@@ -279,9 +279,9 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                                                 string wtbh = WxlbDT.Rows[row]["wtbh"].ToString();
                                                 string wtda = rangeText;
                                                 if (string.IsNullOrEmpty(wtda)) return;
-                                                // The answer text goes into the query string as
-                                                // typed, with no escaping applied here.
-                                                string paramList5 = String.Format("{0}", "sDJBH=" + DJBH.Text + "&sWTBH=" + wtbh + "&sWXDX=" + sWXDX + "&sWTDA=" + wtda);
+                                                // The answer text is escaped before it goes into
+                                                // the query string.
+                                                string paramList5 = String.Format("{0}", "sDJBH=" + DJBH.Text + "&sWTBH=" + wtbh + "&sWXDX=" + sWXDX + "&sWTDA=" + Uri.EscapeDataString(wtda));
                                                 String url5 = znmqUIHelper.WWDJXTUrl + ApiUrl.ZNMQWxjgbc + "?" + paramList5;
                                                 znmqUIHelper.GetZNMQStringResult(url5, "问询结果保存");
                                             }
@@ -303,7 +303,9 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                                 string wtbh = WxlbDT.Rows[gridx]["WTBH"].ToString();
                                 // Single quotes are doubled so that names and numbers containing
                                 // them still form a valid DataTable.Select filter.
-                                DataRow[] rows = dt.Select("WTBH='" + wtbh.Replace("'", "''") + "' and WXDX='" + wxdx.Replace("'", "''") + "'");
+                                DataRow[] rows = (dt.Columns.Contains("WTBH") && dt.Columns.Contains("WXDX"))
+                                    ? dt.Select("WTBH='" + wtbh.Replace("'", "''") + "' and WXDX='" + wxdx.Replace("'", "''") + "'")
+                                    : new DataRow[0];
                                 if (rows.Length != 0)
                                 {
                                     model.ShowText = rows[0]["WTDA"].ToString();
