@@ -159,9 +159,11 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                 showMiracastPanel.Height = double.NaN;
                 // The whole push flow runs on a pool thread so the blocking HTTP calls and
                 // Task.WaitAll do not freeze the UI; every control access below is marshalled back
-                // through the Dispatcher. Exceptions thrown inside this lambda are not caught by
-                // the surrounding try, which only covers scheduling.
+                // through the Dispatcher. Exceptions thrown inside this lambda are caught within
+                // it; the surrounding try only covers scheduling.
                 _ = Task.Run(() => {
+                    try
+                    {
                     _ = Task.Run(() => {
                         PushTip.Dispatcher.BeginInvoke(new Action(() => {
                             _loading.Visibility = Visibility.Visible;
@@ -179,6 +181,7 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                         _ = Task.Run(() => {
                             this.Dispatcher.BeginInvoke(new Action(() => {
                                 MessageHelper.instanse.Show("异常", "WebAPI“检查签章结果”异常：" + dataResult.Message, NotificationImage.Error);
+                                _loading.Visibility = Visibility.Collapsed;
                             }), null);
                         });
 
@@ -278,6 +281,16 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                             _loading.Visibility = Visibility.Collapsed;
                         }), null);
                     });
+                    }
+                    catch (Exception ex)
+                    {
+                        MyLog.Log("推送签章材料异常:" + ex.GetBaseException().Message);
+                        this.Dispatcher.BeginInvoke(new Action(() => {
+                            MessageHelper.instanse.Show("异常", "推送签章材料异常：" + ex.GetBaseException().Message, NotificationImage.Error);
+                            InitData(sDJBHParam);
+                            _loading.Visibility = Visibility.Collapsed;
+                        }), null);
+                    }
                 });
             }
             catch (Exception ex)
@@ -318,7 +331,8 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                 string tempJson = HttpHelper.Get_String(requestUrl);
                 JObject jo = JsonConvert.DeserializeObject(tempJson) as JObject;
                 // Two reply shapes are handled: a reply carrying "Status" counts as failed when it
-                // is not 1, and otherwise "success" equal to 1 counts as success. Anything else is
+                // is not 1 and as success when it is 1, and otherwise "success" equal to 1 counts
+                // as success. Anything else is
                 // reported through "lasterror", which throws if that field is missing.
                 if (jo["Status"] != null && !IsSuccess((int)jo["Status"]))
                 {
@@ -329,7 +343,7 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                         }), null);
                     });
                 }
-                else if (jo["success"] != null && IsSuccess((int)jo["success"]))
+                else if (jo["Status"] != null || (jo["success"] != null && IsSuccess((int)jo["success"])))
                 {
                     _ = Task.Run(() => {
                         this.Dispatcher.BeginInvoke(new Action(() => {
@@ -523,6 +537,8 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                 // The whole fetch flow runs on a pool thread; steps that touch controls go back
                 // through the Dispatcher.
                 _ = Task.Run(() => {
+                    try
+                    {
                     _ = Task.Run(() => {
                         PushTip.Dispatcher.BeginInvoke(new Action(() => {
                             _loading.Visibility = Visibility.Visible;
@@ -639,9 +655,10 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                             }
                             DataTable ywdt = JsonConvert.DeserializeObject(dataResult.Result, typeof(DataTable)) as DataTable;
                             // Hands the completion message from the first row to the host through
-                            // sendMessage; an empty table or an unset sendMessage throws here on
-                            // the UI thread, outside any catch.
-                            sendMessage((string)ywdt.Rows[0]["WCBSMS"]);
+                            // sendMessage; an empty table, a missing message or an unset
+                            // sendMessage sends nothing.
+                            string wcbsms = ywdt != null && ywdt.Rows.Count > 0 ? ywdt.Rows[0]["WCBSMS"] as string : null;
+                            if (wcbsms != null) sendMessage?.Invoke(wcbsms);
                         }), null);
                     });
 
@@ -651,6 +668,15 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
                             _loading.Visibility = Visibility.Collapsed;
                         }), null);
                     });
+                    }
+                    catch (Exception ex)
+                    {
+                        MyLog.Log("取回签章材料异常:" + ex.GetBaseException().Message);
+                        this.Dispatcher.BeginInvoke(new Action(() => {
+                            MessageHelper.instanse.Show("异常", "取回签章材料异常：" + ex.GetBaseException().Message, NotificationImage.Error);
+                            _loading.Visibility = Visibility.Collapsed;
+                        }), null);
+                    }
                 });
             }
             catch (Exception ex)
