@@ -72,9 +72,10 @@ namespace VelsaTo.Pages.Project.GalneBex.MianQian
         //查看个人人证比对
         private void btnDetails_Click(object sender, RoutedEventArgs e)
         {
-            // The cast relies on InitData having set an ObservableCollection of UserInfoModel as
-            // the DataContext, and the row is found by the grid's selected index.
-            var oneUser = ((ObservableCollection<UserInfoModel>)dataGrid1.DataContext)[dataGrid1.SelectedIndex];
+            // The row is taken from the clicked button's DataContext, or else from the grid's
+            // selected item.
+            var oneUser = ((sender as FrameworkElement)?.DataContext as UserInfoModel) ?? (dataGrid1.SelectedItem as UserInfoModel);
+            if (oneUser == null) return;
             OneUserCertificationInfoUI oneUserInfo = new OneUserCertificationInfoUI();
             oneUserInfo.WindowStartupLocation = System.Windows.WindowStartupLocation.CenterOwner;
             oneUserInfo.Title = oneUser.UserName+"-人证比对";
