@@ -340,7 +340,8 @@ namespace VelsaTo.Pages.Project.GardeRix
                             EndReadIDAndFace();
                             ShowText("人证比对成功！");
                             Control.CheckForIllegalCrossThreadCalls = false;
-                            plNowImg.Image = responseResult.Result;
+                            Bitmap shownImg = new Bitmap(responseResult.Result);
+                            BeginInvoke(new Action(() => plNowImg.Image = shownImg));
                             // The score must be added before UploadData runs, since both result
                             // dialogs read uploadData["score"] and the indexer throws if the key
                             // is absent.
