@@ -360,7 +360,7 @@ namespace VelsaTo.Pages.Project.GardeRix
                                 {
                                     this.BeginInvoke(new Action(() =>
                                     {
-                                        StartFaceCheck();//75分及以下则重新认证
+                                        FaceCompare();//75分及以下则重新认证
                                     }));
                                     AutoBiopsyFace.Free();
 
@@ -508,6 +508,7 @@ namespace VelsaTo.Pages.Project.GardeRix
 
             //活体对比数据
             PictureBox_LiveBack.Image = null;
+            count_compare = 0;
 
             //释放人脸识别
             AutoBiopsyFace.Free();
