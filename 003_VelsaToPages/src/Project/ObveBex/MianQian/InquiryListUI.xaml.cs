@@ -148,6 +148,11 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                 this.Dispatcher.BeginInvoke(new Action(() =>
                                 {
                                     //调用问询类型为第二参数，wxdxCB当前选择的问询对象
+                                    if (wxdxCB.SelectedValue == null)
+                                    {
+                                        MessageHelper.instanse.Show("异常", "未选择问询对象", NotificationImage.Error);
+                                        return;
+                                    }
                                     string strWxlb = wxdxCB.SelectedValue.ToString();
                                     //获取问询信息
                                     string url2 = HttpHelper.Origin + ApiUrl.GetWxxx
@@ -584,7 +589,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                                     return;
                                                 //保存问询回答
                                                 string questionAnswerStr = string.Format("sDJBH={0}&sWTBH={1}&sWXDX={2}&sWTDA={3}", StrDJBH,
-                                                    wtbh, sWXDX, wtnr);
+                                                    wtbh, sWXDX, Uri.EscapeDataString(wtnr));
                                                 string url = HttpHelper.Origin + ApiUrl.ZNMQWxjgbc + "?" + questionAnswerStr;
                                                 ResponseResult getResult = HttpHelper.Get(url);
                                                 if (getResult.State == 0)
@@ -613,7 +618,9 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                 // Single quotes are doubled so DataTable.Select can read values
                                 // that contain an apostrophe. Only the first match is shown; with
                                 // none, the cell stays empty.
-                                DataRow[] Rows = dtDAWX.Select("WTBH='" + strWTBH.Replace("'", "''") + "' and WXDX='" + strLxMc.Replace("'", "''") + "'");
+                                DataRow[] Rows = (dtDAWX != null && dtDAWX.Columns.Contains("WTBH") && dtDAWX.Columns.Contains("WXDX"))
+                                    ? dtDAWX.Select("WTBH='" + strWTBH.Replace("'", "''") + "' and WXDX='" + strLxMc.Replace("'", "''") + "'")
+                                    : new DataRow[0];
                                 if (Rows.Length > 0)
                                 {
                                     girdmodel.ShowText = Rows[0]["WTDA"].ToString();
