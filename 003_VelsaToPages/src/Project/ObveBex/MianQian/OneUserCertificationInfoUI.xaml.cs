@@ -142,7 +142,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                     {
                         Task.Run(() =>
                         {
-                            this.Dispatcher.BeginInvoke((Action)(() =>
+                            ((Action)(() =>
                             {
                                 string url = HttpHelper.Origin + ApiUrl.WriteRzbdxx;
                                 // Sends the raw reader output unchanged as xmlrzbd; the photos are
@@ -151,7 +151,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                 if (result.State == 0)
                                 {
                                     VelsaTo.Common.MyLog.Log(result.Message);
-                                    MessageHelper.instanse.Show("异常", "获取人证比对结果后写入结果异常:" + result.Message, NotificationImage.Warning);
+                                    this.Dispatcher.BeginInvoke((Action)(() => MessageHelper.instanse.Show("异常", "获取人证比对结果后写入结果异常:" + result.Message, NotificationImage.Warning)));
                                 }
                                 else
                                 {
@@ -165,8 +165,8 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
 
 
                                     // The reader output is parsed as a JSON object. Missing keys
-                                    // become empty strings, and an empty photo string gives an
-                                    // empty buffer in ShowImage.
+                                    // become empty strings, and ShowImage skips an empty photo
+                                    // string.
                                     JObject json = JsonConvert.DeserializeObject(strResresult) as JObject;
                                     string sCard_Photo_Base64 = (json["CARD_PHOTO"] ?? "").ToString();
                                     string sCard_Catch_Photo_Base64 = (json["CARD_CATCH_PHOTO"] ?? "").ToString();
@@ -197,7 +197,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                     });
 
                                 }
-                            }));
+                            }))();
                         });
                     }
                     else
@@ -249,6 +249,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
         /// </summary>
         private void ShowImage(string ImageFile, System.Windows.Controls.Image Imgcol)
         {
+            if (string.IsNullOrEmpty(ImageFile)) return;
             byte[] buffer = Convert.FromBase64String(ImageFile);
             MemoryStream ms = new MemoryStream(buffer);
 
