@@ -247,9 +247,8 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian.Serivces
                         return false;
                     }
 
-                    // The first result read may already be "00" or "99", but only the loop checks
-                    // for success or failure. So a first answer other than "01" skips the loop and
-                    // the method returns false.
+                    // The first result read may already be "00" or "99"; the loop then checks it
+                    // without polling again.
                     jo = JsonConvert.DeserializeObject(strResult) as JObject;
                     Code = (jo["CODE"] ?? "").ToString();
                     Msg = (jo["MSG"] ?? "").ToString();
@@ -258,19 +257,22 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian.Serivces
                     // Polls while the device reports "01" (still in progress). Each poll is a
                     // blocking HTTP call with no delay between them, so 1300 polls bounds the wait
                     // by request count, not by time.
-                    while (Stare.Equals("01"))
+                    while (Stare.Equals("01") || Stare.Equals("00") || Stare.Equals("99"))
                     {
-                        bResult = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>(new CommonSetting()).XT_MQ_IP, ref strResult, postData);
-                        if (!bResult)
+                        if (Stare.Equals("01"))
                         {
-                            MyLog.Log("获取人证比对结果异常(安成):" + strResult);
-                            strResresult = "获取人证比对结果异常(安成):" + strResult;
-                            return false;
+                            bResult = HttpHelper.HttpRequestAsync(MySetting.Get<CommonSetting>(new CommonSetting()).XT_MQ_IP, ref strResult, postData);
+                            if (!bResult)
+                            {
+                                MyLog.Log("获取人证比对结果异常(安成):" + strResult);
+                                strResresult = "获取人证比对结果异常(安成):" + strResult;
+                                return false;
+                            }
+                            jo = JsonConvert.DeserializeObject(strResult) as JObject;
+                            Code = (jo["CODE"] ?? "").ToString();
+                            Msg = (jo["MSG"] ?? "").ToString();
+                            Stare = (jo["STATE"] ?? "").ToString();
                         }
-                        jo = JsonConvert.DeserializeObject(strResult) as JObject;
-                        Code = (jo["CODE"] ?? "").ToString();
-                        Msg = (jo["MSG"] ?? "").ToString();
-                        Stare = (jo["STATE"] ?? "").ToString();
                         i++;
                         // Gives up after 1300 extra polls. Any STATE other than "00", "01" or "99"
                         // also leaves the loop and falls through to the final return false with
