@@ -148,8 +148,13 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                     // below block the screen while they run.
                     Task.Run(() => this.Dispatcher.BeginInvoke(new Action(() =>
                     {
-                        // Throws if no party is selected; the exception is not caught by the click
-                        // handler's try because it happens later on the dispatcher.
+                        // Stops with a message if no party is selected; the block queued after this
+                        // one still hides the spinner.
+                        if (wxdxCB.SelectedValue == null)
+                        {
+                            MessageHelper.instanse.Show("异常", "未选择问询对象", NotificationImage.Error);
+                            return;
+                        }
                         string Wxdx = wxdxCB.SelectedValue.ToString();
                         string startWXURL = HttpHelper.Origin + ApiUrl.XX_GetWxxx + "?djbh=" + StrDJBH + "&Business_id=" + StrBUSINESS_ID + "&xssx=" + Wxdx;
                         MyLog.Log("发起问询1：" + startWXURL);
@@ -396,8 +401,8 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                 WxxxDT = JsonConvert.DeserializeObject(getWxxxRR.Result, typeof(DataTable)) as DataTable;
 
                 DataTable WxlbDT = new DataTable();
-                // Empty or null answers leave WxxxDT null, and the Select call below then throws
-                // into the catch.
+                // Empty or null answers leave WxxxDT null or without columns, and the lookup below
+                // then finds no answers.
                 string getWtlbURL = HttpHelper.Origin + ApiUrl.XX_GetWxlb + "?business_id=" + sBusiness_id + "&wxdx=" + wxdxCB.SelectedValue;
                 var dataResult = HttpHelper.Get(getWtlbURL);
                 if (dataResult.State == 0)
@@ -501,9 +506,9 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                                     return;
                                                 }
 
-                                                // The answer text goes into the URL unescaped, so
-                                                // '&' or '=' in it would break the parameters.
-                                                string param_str = System.String.Format("sDJBH={0}&sWTBH={1}&sWXDX={2}&sWTDA={3}", StrDJBH, sWTBH, sWXDX, sWTDA);
+                                                // The answer text is escaped before it goes into the URL,
+                                                // so '&' or '=' in it stays part of the value.
+                                                string param_str = System.String.Format("sDJBH={0}&sWTBH={1}&sWXDX={2}&sWTDA={3}", StrDJBH, sWTBH, sWXDX, Uri.EscapeDataString(sWTDA));
                                                 string url = HttpHelper.Origin + ApiUrl.XX_ZNMQWxjgbc + "?" + param_str;
                                                 ResponseResult getWXResultRR = HttpHelper.Get(url);
                                                 if (getWXResultRR.State == 0)
@@ -532,7 +537,9 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                 // Values are quoted into the filter as is, so a single quote in a
                                 // code or party name breaks the expression. Only the first match
                                 // is shown.
-                                resultDirs = WxxxDT.Select("WTBH='" + questCode + "' and WXDX='" + columnName + "'");
+                                resultDirs = (WxxxDT != null && WxxxDT.Columns.Contains("WTBH") && WxxxDT.Columns.Contains("WXDX"))
+                                    ? WxxxDT.Select("WTBH='" + questCode + "' and WXDX='" + columnName + "'")
+                                    : new DataRow[0];
                                 if (resultDirs.Length > 0)
                                 {
                                     m.ShowText = resultDirs[0]["WTDA"].ToString();
