@@ -159,9 +159,9 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                     {
                         Task.Run(() =>
                         {
-                            // This whole block runs on the UI thread, including the synchronous
-                            // POST, so the window is unresponsive until the write returns.
-                            this.Dispatcher.BeginInvoke((Action)(() =>
+                            // This block runs on the pool thread, so the synchronous POST does
+                            // not hold the window; screen updates go through the Dispatcher.
+                            ((Action)(() =>
                             {
 
                                 var urlDevice = HttpHelper.Origin + ApiUrl.XX_WriteRzbdxx;
@@ -186,10 +186,14 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                            
                                         });
                                    });
-                                    // A missing "data" object makes json["data"] null and throws.
-                                    // Because this runs in a dispatcher callback, the surrounding
-                                    // try/catch never sees that exception.
+                                    // A reply without a "data" object is reported and not parsed
+                                    // further.
                                     JObject json = JsonConvert.DeserializeObject(strResresult) as JObject;
+                                    if (!(json?["data"] is JObject))
+                                    {
+                                        MessageHelper.instanse.Show("异常", "人证比对结果格式异常", NotificationImage.Error);
+                                        return;
+                                    }
                                     string sCard_Photo_Base64 = (json["data"].Value<string>("idCardImg") ?? "").ToString();
                                     string sCard_Catch_Photo_Base64 = (json["data"].Value<string>("faceImg") ?? "").ToString();
                                     string sState = (json["data"].Value<string>("idCardThanResult") ?? "").ToString();
@@ -211,7 +215,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                    {
                                        this.Dispatcher.BeginInvoke((Action)(() =>
                                       {
-                                          ShowImage(sCard_Photo_Base64, rzdbImg);
+                                          if (!string.IsNullOrEmpty(sCard_Photo_Base64)) ShowImage(sCard_Photo_Base64, rzdbImg);
                                       }), new object[]
                                         {
 
@@ -221,17 +225,14 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                    {
                                        this.Dispatcher.BeginInvoke((Action)(() =>
                                       {
-                                          ShowImage(sCard_Catch_Photo_Base64, rzdbhjImg);
+                                          if (!string.IsNullOrEmpty(sCard_Catch_Photo_Base64)) ShowImage(sCard_Catch_Photo_Base64, rzdbhjImg);
                                       }), new object[]
                                         {
 
                                         });
                                    });
                                 }
-                            }), new object[]
-                        {
-
-                            });
+                            }))();
                         });
                     }
                     else
