@@ -148,7 +148,18 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                 // enforced. PushSignMaterials also hides the overlay itself when it finishes or
                 // fails early, so the overlay is not left showing on those paths.
                 Task.Run(new Action(ShowLoading));
-                Task.Run(new Action(PushSignMaterials));
+                Task.Run(new Action(PushSignMaterials)).ContinueWith(t =>
+                {
+                    Exception pushEx = t.Exception.GetBaseException();
+                    MyLog.Log("推送签章材料异常:" + pushEx.ToString());
+                    Dispatcher.BeginInvoke(new Action(() =>
+                    {
+                        this._loading.Visibility = System.Windows.Visibility.Hidden;
+                        MessageHelper.instanse.Show("异常",
+                            "推送签章材料异常：" + pushEx.Message,
+                            NotificationImage.Error);
+                    }));
+                }, TaskContinuationOptions.OnlyOnFaulted);
                 Task.Run(new Action(HideLoading));
             }
             catch (Exception ex)
@@ -510,9 +521,10 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                             {
                                 var table = JsonConvert.DeserializeObject(ywxxTable.Result,
                                     typeof(DataTable)) as DataTable;
-                                // This needs sendMessage to be assigned and at least one row
-                                // containing a WCBSMS string.
-                                this.sendMessage((string)table.Rows[0]["WCBSMS"]);
+                                // An empty table, a missing WCBSMS string or an unset
+                                // sendMessage sends nothing.
+                                string wcbsms = table != null && table.Rows.Count > 0 ? table.Rows[0]["WCBSMS"] as string : null;
+                                if (wcbsms != null) this.sendMessage?.Invoke(wcbsms);
                             }
                         }));
                     });
@@ -858,11 +870,10 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                                             ywxxTable.Result,
                                                             typeof(DataTable)) as
                                                         DataTable;
-                                                    // This needs sendMessage to be assigned by the host
-                                                    // and the business table to have at least one row
-                                                    // with a WCBSMS string column.
-                                                    this.sendMessage(
-                                                        (string)table.Rows[0]["WCBSMS"]);
+                                                    // An empty business table, a missing WCBSMS string
+                                                    // or an unset sendMessage sends nothing.
+                                                    string wcbsms = table != null && table.Rows.Count > 0 ? table.Rows[0]["WCBSMS"] as string : null;
+                                                    if (wcbsms != null) this.sendMessage?.Invoke(wcbsms);
                                                 }
                                             }));
                                         });
@@ -1099,7 +1110,8 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                         var table = JsonConvert.DeserializeObject(ywxxTable.Result,
                                             typeof(DataTable)) as DataTable;
 
-                                        this.sendMessage((string)table.Rows[0]["WCBSMS"]);
+                                        string wcbsms = table != null && table.Rows.Count > 0 ? table.Rows[0]["WCBSMS"] as string : null;
+                                        if (wcbsms != null) this.sendMessage?.Invoke(wcbsms);
                                     }
                                 }));
                             });
