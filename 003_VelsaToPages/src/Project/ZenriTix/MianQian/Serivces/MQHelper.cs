@@ -315,6 +315,12 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                     retMsg = (job["message"] ?? "").ToString();
                     data = (job["data"] ?? "").ToString();
 
+                    if (retCode == "200")
+                    {
+                        strResresult = ret;
+                        return true;
+                    }
+
                     // Counts polls after the first fetch. The loop below runs with no delay
                     // between requests, so the 1300 limit is a number of requests, not a fixed
                     // time.
@@ -404,7 +410,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian.Serivces
                     MQInquiryRequest req = new MQInquiryRequest
                     {
                         DocNo = paramJO.Value<string>("DocNo") ?? "",
-                        Category = paramJO.Value<string>("PersonsType") ?? "-" + paramJO.Value<string>("Persons") ?? "",
+                        Category = (paramJO.Value<string>("PersonsType") ?? "") + "-" + (paramJO.Value<string>("Persons") ?? ""),
                         DocNoType = paramJO.Value<string>("ywlx") ?? "",
                         VideoMode = 1,
                         IsCreatePDF = false,
