@@ -91,9 +91,10 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
         private void Btn_ShowDetails_Click(object sender, RoutedEventArgs e)
         {
             ObservableCollection<UserInfoModel> obLst = dataGrid.DataContext as ObservableCollection<UserInfoModel>;
-            // The clicked button sits in a row, but the row is read through SelectedIndex; this
-            // relies on the click having selected that row first, and an index of -1 throws here.
-            UserInfoModel model = obLst[dataGrid.SelectedIndex];
+            // The clicked button sits in a row, and that row's item is read from the button's
+            // data context, so neither the selection nor the sort order matters.
+            UserInfoModel model = (sender as FrameworkElement)?.DataContext as UserInfoModel;
+            if (model == null) return;
 
             OneUserCertificationInfoUI win = new OneUserCertificationInfoUI();
             win.WindowStartupLocation = WindowStartupLocation.CenterOwner;
