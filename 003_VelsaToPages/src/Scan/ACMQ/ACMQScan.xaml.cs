@@ -72,6 +72,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
         /// 上一次打开的材料Key
         /// </summary>
         string m_strPreCLID = string.Empty;
+        string m_strPreDJBH = string.Empty;
 
         /// <summary>
         ///  文件管理类(包括图像文件和PDF文件)
@@ -333,15 +334,21 @@ namespace VelsaTo.Pages.Scan.ACMQ
                 // Selecting the same material again is ignored, so the image list is not reloaded
                 // and the viewer keeps its state. A failed download is only reported; the material
                 // is still opened with whatever is held locally.
-                if (m_strPreCLID.Equals(strCLID))
+                if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(DJBH))
                 {
                     return;
                 }
                 string strYS = drvMain["YS"].ToString();
-                // Picks the file manager of the selected row's document number. Find returns null
-                // if InitBusiness built no manager for it, which happens when the materials table
-                // changed after the first load, because managers are created only once.
+                // Picks the file manager of the selected row's document number. A manager is
+                // created here if InitBusiness built none for it, which happens when the materials
+                // table changed after the first load, because InitBusiness runs only once.
                 m_curPFM = m_lsPFM.Find(o => o.DJBH == DJBH);
+                if (m_curPFM == null)
+                {
+                    LocalPathFileManageWPF lpfNew = new LocalPathFileManageWPF(DJBH);
+                    m_lsPFM.Add(lpfNew);
+                    SetArgs(m_dtData, lpfNew);
+                }
 
                 //如果存在或下载成功，那设置下载已经成功
                 bool bOpen = DownLoadImages(strCLID, SJMC);
@@ -352,6 +359,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
 
                 m_curPFM.CLID = strCLID;
                 m_strPreCLID = strCLID;
+                m_strPreDJBH = DJBH;
                 SetIndexValue(dgSJCL.SelectedIndex, strCLID, strYS, SJMC);
 
                 ScanEnable(true);
@@ -514,6 +522,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strErr = string.Empty;
                 foreach (LocalPathFileManageWPF lpf in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> imageList = lpf.DicImageList;
@@ -527,9 +536,15 @@ namespace VelsaTo.Pages.Scan.ACMQ
                         {
                             if (eachImageList[i].NeedUpLoad && eachImageList[i].DeleteFlag)
                             {
-                                if (m_cls.YW.DelFileImageWithImgid(eachImageList[i].IMGID))
+                                if (string.IsNullOrEmpty(eachImageList[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(lpf.DJBH, eachImageList[i].CLID, Path.GetFileName(eachImageList[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(eachImageList[i].IMGID))
                                 {
                                     eachImageList.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErr += Environment.NewLine + "文件[" + Path.GetFileName(eachImageList[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
@@ -537,7 +552,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
                         //后增加新的文件
                         for (int i = eachImageList.Count - 1; i >= 0; i--)
                         {
-                            if (eachImageList[i].NeedUpLoad)
+                            if (eachImageList[i].NeedUpLoad && !eachImageList[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(eachImageList[i]))
                                 {
@@ -557,13 +572,18 @@ namespace VelsaTo.Pages.Scan.ACMQ
                                     // 恢复原本的CLID
                                     eachImageList[i].CLID = strClidBak;
                                 }
+                                else
+                                {
+                                    strErr += Environment.NewLine + "文件[" + Path.GetFileName(eachImageList[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
 
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strErr;
+                return string.IsNullOrEmpty(strErr);
             }
             catch (Exception ex)
             {
@@ -648,7 +668,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
                     //后增加新的文件
                     for (int i = eachImageList.Count - 1; i >= 0; i--)
                     {
-                        if (eachImageList[i].NeedUpLoad)
+                        if (eachImageList[i].NeedUpLoad && !eachImageList[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(eachImageList[i]))
                             {
@@ -666,7 +686,7 @@ namespace VelsaTo.Pages.Scan.ACMQ
                     }
                 }
                 m_strErrorMsg = strErr;
-                return true;
+                return string.IsNullOrEmpty(strErr);
             }
             catch (Exception ex)
             {
@@ -1033,8 +1053,8 @@ namespace VelsaTo.Pages.Scan.ACMQ
         /// <summary>
         /// Uploads every pending change of every document set: for each material list, server
         /// deletes run before uploads, and an entry leaves the list only when its server delete
-        /// succeeds. A failed delete or upload is skipped silently, so the method still returns
-        /// true and the entry stays pending for the next attempt.
+        /// succeeds. A failed delete or upload is reported, and the entry stays pending for the
+        /// next attempt.
         /// </summary>
         private void BtnUploadALL_Click_1(object sender, RoutedEventArgs e)
         {
