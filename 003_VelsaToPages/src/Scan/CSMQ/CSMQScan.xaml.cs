@@ -308,7 +308,7 @@ namespace VelsaTo.Pages.Scan.CSMQ
             string strSJMC = row["SJMC"].ToString();
             // Clicking the same material again does nothing. This keeps a repeated selection event
             // from reloading or downloading the images again.
-            if (m_strPreCLID.Equals(strCLID))
+            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
             {
                 //点击相同的，不再往下操作
                 return;
@@ -316,6 +316,12 @@ namespace VelsaTo.Pages.Scan.CSMQ
             string strYS = row["YS"].ToString();
             //修改bug：公证，视频见证的情况。切换到另外一个用户的列表时，没有正确解析此时的清单和扫描目录。
             m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+            if (m_curPFM == null)
+            {
+                m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                m_lsPFM.Add(m_curPFM);
+                SetArgs(new object[] { m_dtData, m_curPFM });
+            }
             bool bSuccess = DownLoadImages(strDJBH, strCLID, strSJMC);
             // A failed download is reported, but the material is still opened with whatever images
             // are held locally.
@@ -475,6 +481,7 @@ namespace VelsaTo.Pages.Scan.CSMQ
                     return false;
                 }
 
+                string strErrorMsg = string.Empty;
                 foreach (LocalPathFileManageWPF pfm in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> imageDicList = pfm.DicImageList;
@@ -488,11 +495,18 @@ namespace VelsaTo.Pages.Scan.CSMQ
                         {
                             if (imageList[i].NeedUpLoad && imageList[i].DeleteFlag)
                             {
-                                // Here deletion always uses IMGID. A failed deletion leaves the
-                                // item in the list, still pending.
-                                if (m_cls.YW.DelFileImageWithImgid(imageList[i].IMGID))
+                                // Deletion uses IMGID, or the file name when there is no IMGID.
+                                // A failed deletion leaves the item in the list, still pending.
+                                bool bDeleted = string.IsNullOrEmpty(imageList[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, imageList[i].CLID, Path.GetFileName(imageList[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(imageList[i].IMGID);
+                                if (bDeleted)
                                 {
                                     imageList.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErrorMsg += Environment.NewLine + "文件[" + Path.GetFileName(imageList[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
@@ -500,7 +514,7 @@ namespace VelsaTo.Pages.Scan.CSMQ
                         //上传文件（先上传文件不为空的）
                         for (int i = imageList.Count - 1; i >= 0; i--)
                         {
-                            if (imageList[i].NeedUpLoad)
+                            if (imageList[i].NeedUpLoad && !imageList[i].DeleteFlag)
                             {
                                 // A failed upload leaves NeedUpLoad true, so the item stays
                                 // pending for the next try and for HasFileNotUpload.
@@ -519,6 +533,10 @@ namespace VelsaTo.Pages.Scan.CSMQ
 
                                     imageList[i].CLID = clid_bak;
                                 }
+                                else
+                                {
+                                    strErrorMsg += Environment.NewLine + "文件[" + Path.GetFileName(imageList[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
@@ -526,7 +544,8 @@ namespace VelsaTo.Pages.Scan.CSMQ
 
                 // The selection is cleared because moved files no longer sit at their old paths.
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strErrorMsg;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -612,7 +631,7 @@ namespace VelsaTo.Pages.Scan.CSMQ
                     //上传文件（先上传文件不为空的）
                     for (int i = imageList.Count - 1; i >= 0; i--)
                     {
-                        if (imageList[i].NeedUpLoad)
+                        if (imageList[i].NeedUpLoad && !imageList[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(imageList[i]))
                             {
@@ -629,11 +648,11 @@ namespace VelsaTo.Pages.Scan.CSMQ
                         }
                     }
                 }
-                // Failures for single files do not make the method return false. They only fill
-                // m_strErrorMsg, so the caller reports completion.
+                // Failures for single files make the method return false, so the caller shows
+                // m_strErrorMsg.
                 m_strErrorMsg = strErrorMsg;
 
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
