@@ -156,7 +156,7 @@ namespace VelsaTo.Pages.Scan.Comm
             {
                 while (!camera.isDispose)
                 {
-                    ResizeVideo();
+                    this.Dispatcher.Invoke(new Action(ResizeVideo));
                     Thread.Sleep(1000);
                 }
             });
@@ -270,12 +270,18 @@ namespace VelsaTo.Pages.Scan.Comm
                 var strSjmc = drv["SJMC"].ToString();
                 // Reselecting the same material is ignored, so the cells-changed event does not
                 // download or reload twice for one row.
-                if (m_strPreCLID == strClid)
+                if (m_strPreCLID == strClid && m_strPreDJBH == strDJBH)
                 {
                     return;
                 }
                 var strLind = drv["YS"].ToString();
                 m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+                if (m_curPFM == null)
+                {
+                    m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                    m_lsPFM.Add(m_curPFM);
+                    SetArgs(new object[] { m_dtData, m_curPFM });
+                }
                 // A failed download is reported but selection still goes ahead, so local and
                 // already cached images stay usable.
                 bool bLoadSuccess = DownLoadImages(strDJBH, strClid, strSjmc);
@@ -419,6 +425,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     this.m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strErrorMsg = string.Empty;
                 foreach (LocalPathFileManageWPF pfm in m_lsPFM)
                 {
                     var dic = pfm.DicImageList;
@@ -430,19 +437,24 @@ namespace VelsaTo.Pages.Scan.Comm
                         // Deletes run before saves, so marked pages are never uploaded.
                         for (int i = lsImage.Count - 1; i >= 0; i--)
                         {
-                            // Here deletion is by IMGID only. A failed delete leaves the entry
-                            // marked for a later retry, and nothing is added to the error message.
+                            // A page without an IMGID is deleted by DJBH, CLID and file name. A
+                            // failed delete leaves the entry marked for a later retry and is
+                            // reported.
                             if (lsImage[i].NeedUpLoad && lsImage[i].DeleteFlag)
                             {
-                                if (m_cls.YW.DelFileImageWithImgid(lsImage[i].IMGID))
+                                if (string.IsNullOrEmpty(lsImage[i].IMGID) ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, lsImage[i].CLID, Path.GetFileName(lsImage[i].FilePath)) : m_cls.YW.DelFileImageWithImgid(lsImage[i].IMGID))
                                 {
                                     lsImage.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lsImage[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         for (int i = lsImage.Count - 1; i >= 0; i--)
                         {
-                            if (lsImage[i].NeedUpLoad)
+                            if (lsImage[i].NeedUpLoad && !lsImage[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(lsImage[i]))
                                 {
@@ -456,12 +468,17 @@ namespace VelsaTo.Pages.Scan.Comm
                                     pfm.MoveImageInfo2Download(lsImage[i]);
                                     lsImage[i].CLID = tmpCLID;
                                 }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lsImage[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
                 m_imgList.SelectedFileName = "";
-                return true;
+                this.m_strErrorMsg = strErrorMsg;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -531,7 +548,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     }
                     for (int i = lsInfo.Count - 1; i >= 0; i--)
                     {
-                        if (lsInfo[i].NeedUpLoad)
+                        if (lsInfo[i].NeedUpLoad && !lsInfo[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(lsInfo[i]))
                             {
@@ -545,10 +562,10 @@ namespace VelsaTo.Pages.Scan.Comm
                         }
                     }
                 }
-                // Returns true even when single files failed; the failures are only collected in
+                // Returns false when single files failed; the failures are collected in
                 // m_strErrorMsg, one per line.
                 this.m_strErrorMsg = strErrorMsg;
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -688,10 +705,9 @@ namespace VelsaTo.Pages.Scan.Comm
                 this.pdfSpriteHost.OpenWordFile("");
                 PdfDocument doc = new PdfDocument();
                 doc.LoadFromFile(imgName);
-                // Replace swaps every "pdf" in the lowercased full path, so a folder containing
-                // "pdf" also changes; the XPS is written next to the source and reused by the
-                // viewer.
-                string xpsname = imgName.ToLower().Replace("pdf", "xps");
+                // Only the extension is changed to ".xps"; the XPS is written next to the source
+                // and reused by the viewer.
+                string xpsname = Path.ChangeExtension(imgName, ".xps");
                 doc.SaveToFile(xpsname, Spire.Pdf.FileFormat.XPS);
                 this.pdfSpriteHost.OpenWordFile(xpsname);
             }
@@ -1025,10 +1041,9 @@ namespace VelsaTo.Pages.Scan.Comm
                         scale = (double)newHeight / videoResolution.FrameSize.Width;
                         newWidth = (int)(videoResolution.FrameSize.Height * scale);
                     }
-                    // Computed on the polling thread, then applied through the Dispatcher because
-                    // CameraHost.Child belongs to the UI thread; the values are captured by the
-                    // closure, so the sizing math needs no UI access beyond
-                    // ActualWidth/ActualHeight reads.
+                    // The polling loop runs this method on the UI thread through the Dispatcher;
+                    // the size is then applied by a queued Dispatcher call with the values
+                    // captured by the closure.
                     this.Dispatcher.BeginInvoke(new Action(() =>
                     {
                         CameraHost.Child.Width = newWidth;
