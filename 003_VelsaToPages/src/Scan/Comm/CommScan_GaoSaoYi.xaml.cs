@@ -431,7 +431,9 @@ namespace VelsaTo.Pages.Scan.Comm
                             if ( lstImage[i].NeedUpLoad && lstImage[i].DeleteFlag )
                             {
                                 //删除操作
-                                if ( m_cls.YW.DelFileImageWithImgid( lstImage[i].IMGID ) )
+                                if ( string.IsNullOrEmpty( lstImage[i].IMGID )
+                                    ? m_cls.YW.DelFileImageWithFileName( pfm.DJBH, lstImage[i].CLID, System.IO.Path.GetFileName( lstImage[i].FilePath ) )
+                                    : m_cls.YW.DelFileImageWithImgid( lstImage[i].IMGID ) )
                                 {
                                     lstImage.RemoveAt( i );
                                 }
@@ -466,6 +468,11 @@ namespace VelsaTo.Pages.Scan.Comm
                     }
                 }
                 m_imgList.SelectedFileName = "";
+                if ( HasFileNotUpload() )
+                {
+                    m_strErrorMsg = "部分图片上传或删除失败，请重试。";
+                    return false;
+                }
                 return true;
             }
             catch ( Exception ex )
@@ -785,10 +792,11 @@ namespace VelsaTo.Pages.Scan.Comm
                     temp.Create();
                 }
                 var max = m_curPFM.GetMaxXH( m_strCurSelCLID );
-                // The material's local folder is deleted as a whole here, after the next sequence
-                // number has been read; the number is taken before the delete so new files
-                // continue the existing numbering.
-                temp.Delete( true );
+                // The material's local folder is deleted here only when it holds no files, after
+                // the next sequence number has been read; the number is taken before the delete so
+                // new files continue the existing numbering.
+                if ( temp.GetFileSystemInfos().Length == 0 )
+                    temp.Delete( true );
                 var directory = _axWebOffice.EXPORTDIRECTORY + @"\PowerScan";
                 if ( !Directory.Exists( directory ) )
                     return;
@@ -906,6 +914,7 @@ namespace VelsaTo.Pages.Scan.Comm
 
         #region 窗体加载
         private string m_strPreCLID = string.Empty;
+        private string m_strPreDJBH = string.Empty;
         private void OpenAndShowCLID( string CZLX = "" )
         {
             string strDJBH;
@@ -923,7 +932,7 @@ namespace VelsaTo.Pages.Scan.Comm
             string strSJMC = current["SJMC"].ToString();
             #region 切换，加载对应的扫描文件列表
             //当前下标不同，点击导航才有效
-            if ( m_strPreCLID.Equals( strCLID ) && CZLX.Equals( "XZCL" ) )
+            if ( m_strPreCLID.Equals( strCLID ) && m_strPreDJBH.Equals( strDJBH ) && CZLX.Equals( "XZCL" ) )
             {
                 return;
             }
@@ -931,8 +940,14 @@ namespace VelsaTo.Pages.Scan.Comm
             string strYS = current["YS"] == null ? "" : current["YS"].ToString();
 
             // The file manager is chosen by the row's DJBH; if no manager in m_lsPFM has that
-            // DJBH, m_curPFM becomes null and the following calls throw.
+            // DJBH, one is created for it.
             m_curPFM = m_lsPFM.Find( o => o.DJBH == strDJBH );
+            if ( m_curPFM == null )
+            {
+                m_curPFM = new LocalPathFileManageWPF( strDJBH );
+                m_lsPFM.Add( m_curPFM );
+                SetArgs( new object[] { m_dtData, m_curPFM } );
+            }
             // A failed download is reported but does not stop the switch, so the material is still
             // selected with whatever images are held locally.
             bool isOk = DownLoadImages( strDJBH, strCLID, strSJMC );
@@ -942,6 +957,7 @@ namespace VelsaTo.Pages.Scan.Comm
             }
             m_curPFM.CLID = strCLID;
             m_strPreCLID = strCLID;
+            m_strPreDJBH = strDJBH;
             #endregion
 
             string czlx = CZLX;
