@@ -296,15 +296,20 @@ namespace VelsaTo.Pages.Scan.Comm
                 string str_CLID = SJCLrow["CLID"].ToString();
                 string str_DJBH = SJCLrow["DJBH"].ToString();
                 string str_SJMC = SJCLrow["SJMC"].ToString();
-                // Selecting the same CLID again is ignored. The comparison is by CLID alone, so
-                // the same CLID under another DJBH is also skipped.
-                if (m_strPreCLID.Equals(str_CLID))
+                // Selecting the same CLID under the same DJBH again is ignored.
+                if (m_strPreCLID.Equals(str_CLID) && m_strPreDJBH.Equals(str_DJBH))
                 {
                     return;
                 }
                 string str_YS = SJCLrow["YS"].ToString();
                 //切换数据源
                 m_curPFM = m_lsPFM.Find(o => o.DJBH == str_DJBH);
+                if (m_curPFM == null)
+                {
+                    m_curPFM = new LocalPathFileManageWPF(str_DJBH);
+                    m_lsPFM.Add(m_curPFM);
+                    SetArgs(new Object[] { m_dtData, m_curPFM });
+                }
 
                 // A failed download is reported, but the material still becomes current and
                 // whatever is already local is shown.
@@ -462,22 +467,27 @@ namespace VelsaTo.Pages.Scan.Comm
                             if (lstInfo[i].NeedUpLoad && lstInfo[i].DeleteFlag)
                             {
                                 //然后调用方法上传数据库
-                                if (m_cls.YW.DelFileImageWithImgid(lstInfo[i].IMGID))
+                                if (string.IsNullOrEmpty(lstInfo[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(lfm.DJBH, lstInfo[i].CLID, Path.GetFileName(lstInfo[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lstInfo[i].IMGID))
                                 {
                                     // An item is removed only when the server delete succeeds. A
                                     // failed delete keeps NeedUpLoad and DeleteFlag set, and this
-                                    // method still returns true.
+                                    // method then returns false.
                                     lstInfo.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    m_strErrorMsg = m_strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lstInfo[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         // Items left here with NeedUpLoad set are additions or edits, and also
-                        // deletions that failed above. Those failed deletions are passed to
-                        // SaveFileImageWithGDFile as well.
+                        // deletions that failed above. Those failed deletions are skipped.
                         for (int i = lstInfo.Count - 1; i >= 0; i--)
                         {
                             //只要本地文件变动需要上传就拿来计算
-                            if (lstInfo[i].NeedUpLoad)
+                            if (lstInfo[i].NeedUpLoad && !lstInfo[i].DeleteFlag)
                             {
                                 //然后调用方法上传数据库
                                 if (m_cls.YW.SaveFileImageWithGDFile(lstInfo[i]))
@@ -492,12 +502,16 @@ namespace VelsaTo.Pages.Scan.Comm
                                     lfm.MoveImageInfo2Download(lstInfo[i]);
                                     lstInfo[i].CLID = oldCLID;
                                 }
+                                else
+                                {
+                                    m_strErrorMsg = m_strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lstInfo[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
                 m_imgList.SelectedFileName = "";
-                return true;
+                return string.IsNullOrEmpty(m_strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -576,7 +590,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     for (int i = lstInfo.Count - 1; i >= 0; i--)
                     {
                         //只要本地文件变动需要上传就拿来计算
-                        if (lstInfo[i].NeedUpLoad)
+                        if (lstInfo[i].NeedUpLoad && !lstInfo[i].DeleteFlag)
                         {
                             //然后调用方法上传数据库
                             if (m_cls.YW.SaveFileImageWithFile(lstInfo[i]))
@@ -592,10 +606,10 @@ namespace VelsaTo.Pages.Scan.Comm
                         }
                     }
                 }
-                // Per-file failures are collected into m_strErrorMsg, but true is still returned.
-                // The caller then reports completion even when some files failed.
+                // Per-file failures are collected into m_strErrorMsg, and false is returned when
+                // any file failed so the caller shows them.
                 m_strErrorMsg = strErrorMsg;
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
