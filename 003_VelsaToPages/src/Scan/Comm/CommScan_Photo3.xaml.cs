@@ -529,6 +529,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     return false;
                 }
 
+                string strError = string.Empty;
                 foreach (var pfm in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> dic = pfm.DicImageList;
@@ -544,16 +545,23 @@ namespace VelsaTo.Pages.Scan.Comm
                             {
                                 // An entry whose server delete fails stays in the list and is
                                 // retried next time.
-                                if (m_cls.YW.DelFileImageWithImgid(lsTempData[i].IMGID))
+                                bool bDel = string.IsNullOrEmpty(lsTempData[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, lsTempData[i].CLID, Path.GetFileName(lsTempData[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lsTempData[i].IMGID);
+                                if (bDel)
                                 {
                                     lsTempData.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strError = strError + Environment.NewLine + "文件[" + Path.GetFileName(lsTempData[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
 
                         for (int i = lsTempData.Count - 1; i >= 0; i--)
                         {
-                            if (lsTempData[i].NeedUpLoad)
+                            if (lsTempData[i].NeedUpLoad && !lsTempData[i].DeleteFlag)
                             {
                                 // Only successfully saved images are cleared and moved to the
                                 // download area; failures stay pending.
@@ -563,12 +571,21 @@ namespace VelsaTo.Pages.Scan.Comm
 
                                     pfm.MoveImageInfo2Download(lsTempData[i]);
                                 }
+                                else
+                                {
+                                    strError = strError + Environment.NewLine + "文件[" + Path.GetFileName(lsTempData[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
 
                 m_imgList.SelectedFileName = "";
+                if (!string.IsNullOrEmpty(strError))
+                {
+                    m_strErrorMsg = strError;
+                    return false;
+                }
                 return true;
             }
             catch (Exception ex)
@@ -650,7 +667,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     //处理需要上传文件
                     for (int i = lsTempData.Count - 1; i >= 0; i--)
                     {
-                        if (lsTempData[i].NeedUpLoad)
+                        if (lsTempData[i].NeedUpLoad && !lsTempData[i].DeleteFlag)
                         {
                             tempFileName = Path.GetFileName(lsTempData[i].FilePath);
                             if (m_cls.YW.SaveFileImageWithFile(lsTempData[i]))
@@ -665,9 +682,9 @@ namespace VelsaTo.Pages.Scan.Comm
                         }
                     }
                 }
-                // Partial failures are collected in the message but the method still returns true.
+                // Partial failures are collected in the message and reported by returning false.
                 m_strErrorMsg = strError;
-                return true;
+                return string.IsNullOrEmpty(strError);
             }
             catch (Exception ex)
             {
@@ -1276,11 +1293,11 @@ namespace VelsaTo.Pages.Scan.Comm
             }
 
             VelsaTo.Server.Project.TALNOTIX.TALNOTIXApiService.Route(TinyTerminalServiceApi.DataMode.RouteType.MobileCamera);
-            // An existing stopped timer is restarted instead of creating a second one, so the
-            // visibility handler below is attached only once per timer creation.
-            if (timerTask != null&& timerTask.IsStop)
+            // An existing timer is reused (restarted if stopped) instead of creating a second one,
+            // so the visibility handler below is attached only once.
+            if (timerTask != null)
             {
-                timerTask.Start();
+                if (timerTask.IsStop) timerTask.Start();
                 return;
             }
             timerTask = new TimerTask();
