@@ -316,17 +316,23 @@ namespace VelsaTo.Pages.Scan.Comm
             string strDJBH = drv["DJBH"].ToString();
             string strSJMC = drv["SJMC"].ToString();
             // Reselecting the same material does nothing, which avoids downloading again and
-            // discarding the current selection. Switching document number with an equal CLID is
-            // also treated as the same material.
-            if (m_strPreCLID.Equals(strCLID))
+            // discarding the current selection. A different document number with an equal CLID
+            // is treated as another material.
+            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
             {
                 return;
             }
 
             string strYS = drv["YS"].ToString();
-            // The file manager for the row's document number must exist in m_lsPFM, which is
-            // filled in InitBusiness from DJBHList; otherwise m_curPFM becomes null.
+            // The file manager for the row's document number is taken from m_lsPFM, which is
+            // filled in InitBusiness from DJBHList; a number added later gets a new one here.
             m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+            if (m_curPFM == null)
+            {
+                m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                m_lsPFM.Add(m_curPFM);
+                SetArgs(new object[] { m_dtData, m_curPFM });
+            }
             //下载服务器上改材料的图片
             bool bResults = this.DownLoadImages(strDJBH, strCLID, strSJMC);
             // A failed download is reported but the material is still selected, so locally held
@@ -480,6 +486,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     return false;
                 }
 
+                string strMsg = string.Empty;
                 foreach (LocalPathFileManageWPF localPFM in m_lsPFM)
                 {
                     var dictimgList = localPFM.DicImageList;
@@ -495,9 +502,16 @@ namespace VelsaTo.Pages.Scan.Comm
                             var file = imgList[i];
                             if (file.NeedUpLoad && file.DeleteFlag)
                             {
-                                if (YW.DelFileImageWithImgid(file.IMGID))
+                                bool deleted = string.IsNullOrEmpty(file.IMGID)
+                                    ? YW.DelFileImageWithFileName(localPFM.DJBH, file.CLID, Path.GetFileName(file.FilePath))
+                                    : YW.DelFileImageWithImgid(file.IMGID);
+                                if (deleted)
                                 {
                                     imgList.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strMsg = strMsg + Environment.NewLine + "文件[" + Path.GetFileName(file.FilePath) + "]删除出错。";
                                 }
                             }
                         }
@@ -506,7 +520,7 @@ namespace VelsaTo.Pages.Scan.Comm
                         for (int i = imgList.Count - 1; i >= 0; i--)
                         {
                             var file = imgList[i];
-                            if (file.NeedUpLoad)
+                            if (file.NeedUpLoad && !file.DeleteFlag)
                             {
                                 // Only a successful save clears NeedUpLoad and moves the file, so
                                 // failed uploads remain pending and are counted by
@@ -524,6 +538,10 @@ namespace VelsaTo.Pages.Scan.Comm
                                     localPFM.MoveImageInfo2Download(file);
                                     file.CLID = clid;
                                 }
+                                else
+                                {
+                                    strMsg = strMsg + Environment.NewLine + "文件[" + Path.GetFileName(file.FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
@@ -531,7 +549,8 @@ namespace VelsaTo.Pages.Scan.Comm
 
                 m_imgList.SelectedFileName = "";
 
-                return true;
+                m_strErrorMsg = strMsg;
+                return string.IsNullOrEmpty(strMsg);
             }
             catch (Exception ex)
             {
@@ -615,7 +634,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     for (int i = imgList.Count - 1; i >= 0; i--)
                     {
                         var file = imgList[i];
-                        if (file.NeedUpLoad)
+                        if (file.NeedUpLoad && !file.DeleteFlag)
                         {
                             strFileName = Path.GetFileName(file.FilePath);
                             if (YW.SaveFileImageWithFile(file))
@@ -632,11 +651,11 @@ namespace VelsaTo.Pages.Scan.Comm
 
                 }
 
-                // Per-file errors are collected here while the method still returns true, so the
-                // caller reports success even when some files failed.
+                // Per-file errors are collected here and make the method return false, so the
+                // caller shows them instead of reporting success.
                 m_strErrorMsg = strMsg;
 
-                return true;
+                return string.IsNullOrEmpty(strMsg);
             }
             catch (Exception ex)
             {
