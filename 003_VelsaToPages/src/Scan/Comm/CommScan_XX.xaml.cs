@@ -197,7 +197,7 @@ namespace VelsaTo.Pages.Scan.Comm
             {
                 while (!camera.isDispose)
                 {
-                    this.ResizeVideo();
+                    this.Dispatcher.Invoke(new Action(this.ResizeVideo));
                     Thread.Sleep(1000);
                 }
             });
@@ -325,10 +325,9 @@ namespace VelsaTo.Pages.Scan.Comm
                     string strCLID = drv["CLID"].ToString();
                     strDJBH = drv["DJBH"].ToString();
                     string strSJMC = drv["SJMC"].ToString();
-                    // Picking a row with the same CLID again is ignored, so images are not
-                    // reloaded on every cell change. This holds even when that CLID belongs to
-                    // another DJBH.
-                    if (m_strPreCLID.Equals(strCLID))
+                    // Picking a row with the same CLID and DJBH again is ignored, so images are not
+                    // reloaded on every cell change.
+                    if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
                     {
                         return;
                     }
@@ -336,6 +335,12 @@ namespace VelsaTo.Pages.Scan.Comm
                     // The file manager is switched to the row's DJBH before any images are
                     // downloaded.
                     m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+                    if (m_curPFM == null)
+                    {
+                        m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                        m_lsPFM.Add(m_curPFM);
+                        SetArgs(new object[] { m_dtData, m_curPFM });
+                    }
                     bool bRes = DownLoadImages(strDJBH, strCLID, strSJMC);
                     if (!bRes)
                     {
@@ -480,6 +485,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strInfo = string.Empty;
                 foreach (LocalPathFileManageWPF localPFM in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> dic = localPFM.DicImageList;
@@ -492,19 +498,25 @@ namespace VelsaTo.Pages.Scan.Comm
                         for (int i = lt.Count - 1; i >= 0; i--)
                         {
                             // Deletes run before uploads, and an item whose delete fails stays in
-                            // the list. The upload loop then sends it again because NeedUpLoad is
-                            // still set.
+                            // the list. The upload loop skips it because DeleteFlag is still set.
                             if (lt[i].NeedUpLoad && lt[i].DeleteFlag)
                             {
-                                if (m_cls.YW.DelFileImageWithImgid(lt[i].IMGID))
+                                bool bDeleted = string.IsNullOrEmpty(lt[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(localPFM.DJBH, lt[i].CLID, Path.GetFileName(lt[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lt[i].IMGID);
+                                if (bDeleted)
                                 {
                                     lt.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strInfo += Environment.NewLine + "文件[" + Path.GetFileName(lt[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         for (int i = lt.Count - 1; i >= 0; i--)
                         {
-                            if (lt[i].NeedUpLoad)
+                            if (lt[i].NeedUpLoad && !lt[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(lt[i]))
                                 {
@@ -518,12 +530,17 @@ namespace VelsaTo.Pages.Scan.Comm
                                     localPFM.MoveImageInfo2Download(lt[i]);
                                     lt[i].CLID = strCLID;
                                 }
+                                else
+                                {
+                                    strInfo += Environment.NewLine + "文件[" + Path.GetFileName(lt[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strInfo;
+                return string.IsNullOrEmpty(strInfo);
             }
             catch (Exception e)
             {
@@ -597,7 +614,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     }
                     for (int i = lt.Count - 1; i >= 0; i--)
                     {
-                        if (lt[i].NeedUpLoad)
+                        if (lt[i].NeedUpLoad && !lt[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(lt[i]))
                             {
@@ -612,10 +629,10 @@ namespace VelsaTo.Pages.Scan.Comm
                         }
                     }
                 }
-                // Failures for single files are gathered in the message, while the method still
-                // returns true.
+                // Failures for single files are gathered in the message, and the method returns
+                // false when any occurred.
                 m_strErrorMsg = strInfo;
-                return true;
+                return string.IsNullOrEmpty(strInfo);
             }
             catch (Exception e)
             {
@@ -1118,8 +1135,7 @@ namespace VelsaTo.Pages.Scan.Comm
                         zoom = (double)newHeight / videoCapability.FrameSize.Width;
                         newWidth = (int)(videoCapability.FrameSize.Height * zoom);
                     }
-                    // This method runs on the resize task's thread, so the host child's size is
-                    // set through the dispatcher.
+                    // The host child's size is set through the dispatcher.
                     this.Dispatcher.BeginInvoke(new Action(() =>
                     {
                         CameraHost.Child.Width = newWidth;
