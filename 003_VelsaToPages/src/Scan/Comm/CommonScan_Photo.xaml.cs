@@ -302,9 +302,8 @@ namespace VelsaTo.Pages.Scan.Comm
 
             string strCLID = drv["XM2"].ToString();
             var strDJBH = drv["DJBH"].ToString();
-            // Re-selecting the same material id does nothing. The same id under a different
-            // document number is also skipped, because only the id is compared.
-            if (m_strPreCLID.Equals(strCLID))
+            // Re-selecting the same material id under the same document number does nothing.
+            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
             {
                 return;
             }
@@ -491,6 +490,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     return false;
                 }
 
+                string strErrorMsg = string.Empty;
                 foreach (var localPathFileManageWPF in m_lsPFM)
                 {
                     var dicMainKeys = localPathFileManageWPF.DicImageList;
@@ -504,21 +504,27 @@ namespace VelsaTo.Pages.Scan.Comm
                         {
                             // Deletions run before uploads, so an entry marked both for deletion
                             // and for upload is removed from the server and the list, and is never
-                            // re-sent. Entries whose delete call fails keep both flags, so the
-                            // upload loop below still tries to save them.
+                            // re-sent. Entries whose delete call fails keep both flags and are
+                            // skipped by the upload loop below.
                             if (lsImageInfos[i].NeedUpLoad && lsImageInfos[i].DeleteFlag)
                             {//待删除文件
-                                // Deletes go by the server-side image id, not the local file name,
-                                // which may differ from what the server holds.
-                                if (m_cls.YW.DelFileImageWithImgid(lsImageInfos[i].IMGID))
+                                // Deletes go by the server-side image id when there is one, and
+                                // by the local file name otherwise.
+                                if (string.IsNullOrEmpty(lsImageInfos[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(localPathFileManageWPF.DJBH, lsImageInfos[i].CLID, Path.GetFileName(lsImageInfos[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lsImageInfos[i].IMGID))
                                 {
                                     lsImageInfos.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lsImageInfos[i].FilePath) + @"]删除出错。";
                                 }
                             }
                         }
                         for (int i = lsImageInfos.Count - 1; i >= 0; i--)
                         {
-                            if (lsImageInfos[i].NeedUpLoad)
+                            if (lsImageInfos[i].NeedUpLoad && !lsImageInfos[i].DeleteFlag)
                             {//待上传文件
                                 if (m_cls.YW.SaveFileImageWithFile(lsImageInfos[i]))
                                 {
@@ -528,13 +534,18 @@ namespace VelsaTo.Pages.Scan.Comm
                                     lsImageInfos[i].NeedUpLoad = false;
                                     localPathFileManageWPF.MoveImageInfo2Download(lsImageInfos[i]);
                                 }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lsImageInfos[i].FilePath) + @"]上传出错。";
+                                }
                             }
                         }
                     }
                 }
 
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strErrorMsg;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -598,7 +609,7 @@ namespace VelsaTo.Pages.Scan.Comm
                                 else
                                 {
                                     // Failures are collected rather than aborting, so one bad file
-                                    // does not stop the rest. The method still returns true, and
+                                    // does not stop the rest. The method then returns false, and
                                     // the collected text is left in m_strErrorMsg.
                                     strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + localFileName + @"]删除出错。";
                                 }
@@ -620,7 +631,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     // index reason.
                     for (int i = ilist.Count - 1; i >= 0; i--)
                     {
-                        if (ilist[i].NeedUpLoad)
+                        if (ilist[i].NeedUpLoad && !ilist[i].DeleteFlag)
                         {//待上传文件
                             //修改文件数据状态                                
                             if (m_cls.YW.SaveFileImageWithFile(ilist[i]))
@@ -636,7 +647,7 @@ namespace VelsaTo.Pages.Scan.Comm
                     }
                 }
                 m_strErrorMsg = strErrorMsg;
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -846,7 +857,7 @@ namespace VelsaTo.Pages.Scan.Comm
                 if (bFlag == false) return;
                 //记录文档文件信息
                 ImageInfo imageInfo = new ImageInfo();
-                imageInfo.DJBH = DJBH;
+                imageInfo.DJBH = m_LocalPathFileManage.DJBH;
                 imageInfo.CLID = m_strCurSelCLID;
                 imageInfo.FilePath = strCurImgFile;
                 imageInfo.XH = int.Parse(strMax);
