@@ -85,9 +85,9 @@ namespace VelsaTo.Pages.Scan.Comm
             }
 
 
-            // The rotation shown always comes from slot 0, while saving writes it at the main
-            // camera's index.
-            cbxRotate.SelectedItem = config.CameraRotate[0].ToString();
+            // The rotation is shown from, and saved to, the main camera's slot, because the camera
+            // pages look it up by device index; slot 0 is used when that index has no slot.
+            cbxRotate.SelectedItem = config.CameraRotate[cbxCamera.SelectedIndex > 0 && cbxCamera.SelectedIndex < config.CameraRotate.Length ? cbxCamera.SelectedIndex : 0].ToString();
         }
 
         private void btnSave_Click(object sender, RoutedEventArgs e)
@@ -95,9 +95,9 @@ namespace VelsaTo.Pages.Scan.Comm
             //主摄
             config.CameraIndex[0] = cbxCamera.SelectedIndex;
             config.ResultionIndex[0] = cbxResolution.SelectedIndex;
-            // Throws when no main camera is selected (index -1), for example when there are no
-            // devices.
-            config.Name[0] = videoDevices[cbxCamera.SelectedIndex].Name;
+            // "NULL" is stored as the name when no main camera is selected (index -1), for example
+            // when there are no devices.
+            config.Name[0] = cbxCamera.SelectedIndex == -1 ? "NULL" : videoDevices[cbxCamera.SelectedIndex].Name;
 
             //辅摄
             config.CameraIndex[1] = cbxCamera_S.SelectedIndex;
@@ -106,7 +106,7 @@ namespace VelsaTo.Pages.Scan.Comm
             config.Name[1] = cbxCamera_S.SelectedIndex == -1 ? "NULL" : videoDevices[cbxCamera_S.SelectedIndex].Name;
 
             //旋转
-            config.CameraRotate[cbxCamera.SelectedIndex] = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), cbxRotate.SelectedItem.ToString());
+            config.CameraRotate[cbxCamera.SelectedIndex > 0 && cbxCamera.SelectedIndex < config.CameraRotate.Length ? cbxCamera.SelectedIndex : 0] = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), cbxRotate.SelectedItem.ToString());
 
             if (!MySetting.Save(config, Name, "Camera"))
             {
