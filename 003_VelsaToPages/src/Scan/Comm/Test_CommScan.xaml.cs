@@ -181,16 +181,16 @@ namespace VelsaTo.Pages.Scan.Comm
                 // factor is 1.5.
                 double dpiTemp = currentGraphics.DpiX / 96f;
 
-                //画面是否旋转了90或180度
+                //画面是否旋转了90或270度
                 //CameraRotate 顺时针
-                if (camera.config.CameraRotate[camera.CameraIndex] == 摄像头旋转._90度 || camera.config.CameraRotate[camera.CameraIndex] == 摄像头旋转._180度)
+                if (camera.config.CameraRotate[camera.CameraIndex] == 摄像头旋转._90度 || camera.config.CameraRotate[camera.CameraIndex] == 摄像头旋转._270)
                 {
                     int bakValue = 0;
                     int bakValue2 = 0;
                     double transWide = 1;
 
                     bakValue = (int)(border_camera.ActualWidth * dpiTemp);
-                    // For 90 or 180 degrees the frame's width and height are swapped: the frame
+                    // For 90 or 270 degrees the frame's width and height are swapped: the frame
                     // height is fitted to the border width. Example: a 1920x1080 frame in a
                     // 1000-pixel-wide border gives a scale of about 0.926 and a height of 1777.
                     transWide = bakValue / (double)temp.FrameSize.Height;
@@ -276,11 +276,11 @@ namespace VelsaTo.Pages.Scan.Comm
             }
 
             TALNOTIXApiService.Route(TinyTerminalServiceApi.DataMode.RouteType.DocCamera);
-            // A timer that already exists and is stopped is restarted rather than replaced, which
-            // avoids subscribing IsVisibleChanged again.
-            if (timerTask != null && timerTask.IsStop)
+            // A timer that already exists is reused (restarted if stopped) rather than replaced,
+            // which avoids subscribing IsVisibleChanged again.
+            if (timerTask != null)
             {
-                timerTask.Start();
+                if (timerTask.IsStop) timerTask.Start();
                 return;
             }
 
