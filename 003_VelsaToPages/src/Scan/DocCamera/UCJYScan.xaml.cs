@@ -278,19 +278,22 @@ namespace VelsaTo.Pages.Scan.DocCamera
                             djbh = drv["DJBH"].ToString();
 
                             // Re-selecting the material already open skips the download and list
-                            // refresh; m_strPreCLID is compared by material ID only, so the same
-                            // CLID under another DJBH is also skipped.
-                            if (m_strPreCLID.Equals(clid))
+                            // refresh; both the material ID and the DJBH must match.
+                            if (m_strPreCLID.Equals(clid) && m_strPreDJBH.Equals(djbh))
                             {
                                 return;
                             }
                             string value = drv["YS"].ToString();
 
 
-                            // Switches the file manager to the case the row belongs to; Find
-                            // returns null when DJBHList held no matching DJBH, and later calls
-                            // then throw.
+                            // Switches the file manager to the case the row belongs to; a case
+                            // with no manager yet gets one here.
                             m_curPFM = m_lsPFM.Find(o => o.DJBH == djbh);
+                            if (m_curPFM == null)
+                            {
+                                SetArgs(new object[] { m_dtData, new LocalPathFileManageWPF(djbh) });
+                                m_lsPFM.Add(m_curPFM);
+                            }
                             bool isSuccess = DownLoadImages(djbh, clid);
                             // A failed download still opens the material, so the operator can keep
                             // scanning with whatever is held locally.
@@ -461,6 +464,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     ErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string msg = string.Empty;
                 foreach (LocalPathFileManageWPF PFM in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> dicImage = PFM.DicImageList;
@@ -473,29 +477,40 @@ namespace VelsaTo.Pages.Scan.DocCamera
                         {
                             if (lstImageInfo[i].NeedUpLoad && lstImageInfo[i].DeleteFlag)
                             {
-                                // Only entries with a server-side IMGID are deleted here; a failed
+                                // Entries without an IMGID are deleted by file name; a failed
                                 // delete keeps the entry with its flags, so the next upload
-                                // retries it.
-                                if (m_cls.YW.DelFileImageWithImgid(lstImageInfo[i].IMGID))
+                                // retries it, and is reported through ErrorMsg.
+                                bool deleted = string.IsNullOrEmpty(lstImageInfo[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(PFM.DJBH, lstImageInfo[i].CLID, Path.GetFileName(lstImageInfo[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lstImageInfo[i].IMGID);
+                                if (deleted)
                                 {
                                     lstImageInfo.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    msg += Environment.NewLine + "文件[" + Path.GetFileName(lstImageInfo[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         //处理需要上传的影像
                         for (int i = lstImageInfo.Count - 1; i >= 0; i--)
                         {
-                            if (lstImageInfo[i].NeedUpLoad)
+                            if (lstImageInfo[i].NeedUpLoad && !lstImageInfo[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(lstImageInfo[i]))
                                 {
                                     // Clearing NeedUpLoad only on success keeps failed pages
                                     // counted by HasFileNotUpload and retried on the next upload.
                                     lstImageInfo[i].NeedUpLoad = false;
-                                    // Every error inside the loops falls to the outer catch, so
+                                    // Every exception inside the loops falls to the outer catch, so
                                     // one exception stops the rest of the batch and reports
                                     // failure for the whole call.
                                     PFM.MoveImageInfo2Download(lstImageInfo[i]);
+                                }
+                                else
+                                {
+                                    msg += Environment.NewLine + "文件[" + Path.GetFileName(lstImageInfo[i].FilePath) + "]上传出错。";
                                 }
                             }
                         }
@@ -503,6 +518,9 @@ namespace VelsaTo.Pages.Scan.DocCamera
 
                 }
                 m_imgList.SelectedFileName = "";
+                // As in UploadSelectedImages, per-file errors go to ErrorMsg and the click handler
+                // shows them instead of "全部上传完成".
+                ErrorMsg = msg;
                 return true;
             }
             catch (Exception e)
@@ -592,7 +610,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     {
                         
 
-                        if (lstImageInfo[i].NeedUpLoad)
+                        if (lstImageInfo[i].NeedUpLoad && !lstImageInfo[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(lstImageInfo[i]))
                             {
@@ -607,8 +625,8 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     }
                 }
 
-                // Returns true even when msg holds per-file errors; the caller then shows "上传完成",
-                // so partial failures surface only through ErrorMsg.
+                // Returns true even when msg holds per-file errors; the click handler then shows
+                // ErrorMsg instead of "上传完成", so partial failures surface through ErrorMsg.
                 ErrorMsg = msg;
                 return true;
 
@@ -922,7 +940,10 @@ namespace VelsaTo.Pages.Scan.DocCamera
             else
             {
                 OpenPic();
-                MessageHelper.instanse.Info("扫描", "当前材料上传完成");
+                if (string.IsNullOrEmpty(ErrorMsg))
+                    MessageHelper.instanse.Info("扫描", "当前材料上传完成");
+                else
+                    MessageHelper.instanse.Info("上传", ErrorMsg);
             }
             this.Cursor = Cursors.Arrow;
         }
@@ -938,7 +959,10 @@ namespace VelsaTo.Pages.Scan.DocCamera
             else
             {
                 OpenPic();
-                MessageHelper.instanse.Info("扫描", "全部上传完成");
+                if (string.IsNullOrEmpty(ErrorMsg))
+                    MessageHelper.instanse.Info("扫描", "全部上传完成");
+                else
+                    MessageHelper.instanse.Error("上传", ErrorMsg);
             }
             this.Cursor = Cursors.Arrow;
         }
