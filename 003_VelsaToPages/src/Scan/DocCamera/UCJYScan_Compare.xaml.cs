@@ -26,6 +26,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
 		/// </summary>
 		private AxDOCCAMERAOCXLib.AxDoccameraOcx m_camera = new AxDOCCAMERAOCXLib.AxDoccameraOcx();
 		private bool m_bIsConnected = false;
+		private int m_livingLoopActive = 0;
 		private bool isLoad = false;
 		private string m_strErrorMsg;
 		public int WinKey;
@@ -282,8 +283,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
 						btnTakePhoto.IsEnabled = true;
 						return;
 					}
-					// Starts another background capture loop alongside any loop already running
-					// from load.
+					// Starts the background capture loop unless one is already running.
 					Task.Factory.StartNew(() =>
 					{
 						TakeLivingPhoto();
@@ -309,6 +309,8 @@ namespace VelsaTo.Pages.Scan.DocCamera
 		//活体拍照
 		private void TakeLivingPhoto()
 		{
+			if (Interlocked.CompareExchange(ref m_livingLoopActive, 1, 0) != 0)
+				return;
 			try
 			{
 				ListBox_AddMsg("正在进行活体检测拍照，请正对摄像头");
@@ -345,6 +347,10 @@ namespace VelsaTo.Pages.Scan.DocCamera
 				{
 					btnTakePhoto.IsEnabled = true;
 				}));
+			}
+			finally
+			{
+				Interlocked.Exchange(ref m_livingLoopActive, 0);
 			}
 		}
 
