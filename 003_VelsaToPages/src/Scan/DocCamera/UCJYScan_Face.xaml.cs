@@ -77,12 +77,12 @@ namespace VelsaTo.Pages.Scan.DocCamera
 			if (!isLoad)
 			{
 				isLoad = true;
-				Task.Factory.StartNew(() =>
+				this.Dispatcher.BeginInvoke(new Action(() =>
 				{
 					if (ConnectCamera())
 					{
 					}
-				});
+				}));
 			}
         }
 		#region 私有方法
