@@ -31,6 +31,8 @@ namespace VelsaTo.Pages.Scan.DocCamera
 
         private string m_strPreDJBH = string.Empty;
 
+        private bool m_bPollStarted = false;
+
         #endregion 变量
 
         #region 属性
@@ -77,6 +79,9 @@ namespace VelsaTo.Pages.Scan.DocCamera
 
         private void UserControl_Loaded(object sender, RoutedEventArgs e)
         {
+            if (m_bPollStarted)
+                return;
+            m_bPollStarted = true;
             // Polls on a worker thread so the UI stays responsive while waiting for the camera
             // login.
             Task.Factory.StartNew(() =>
