@@ -261,9 +261,9 @@ namespace VelsaTo.Pages.Scan.DocCamera
             DataRowView drv = this.dgSJCL.SelectedItem as DataRowView;
             string strCLID = drv["XM2"].ToString();
             string strDJBH = drv["DJBH"].ToString();
-            // Only the material id is compared, so the same id under a different case number is
-            // treated as already open and nothing is reloaded.
-            if (m_strPreCLID.Equals(strCLID))
+            // The material id and the case number are both compared, so only the same material of
+            // the same case is treated as already open and not reloaded.
+            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
             {
                 return;
             }
@@ -433,6 +433,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strAllErrorMsg = string.Empty;
                 foreach (var pFileManage in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> dicData = pFileManage.DicImageList;
@@ -448,12 +449,19 @@ namespace VelsaTo.Pages.Scan.DocCamera
                             // pending upload is removed from the list and never uploaded.
                             if (lsImageInfo[i].NeedUpLoad && lsImageInfo[i].DeleteFlag)
                             {
-                                if (this.m_cls.YW.DelFileImageWithImgid(lsImageInfo[i].IMGID))
+                                string strDelFile = Path.GetFileName(lsImageInfo[i].FilePath);
+                                bool bDeleted = string.IsNullOrEmpty(lsImageInfo[i].IMGID)
+                                    ? this.m_cls.YW.DelFileImageWithFileName(pFileManage.DJBH, lsImageInfo[i].CLID, strDelFile)
+                                    : this.m_cls.YW.DelFileImageWithImgid(lsImageInfo[i].IMGID);
+                                if (bDeleted)
                                 {
                                     // A failed server delete leaves the item in the list with both
-                                    // flags set, so the upload loop below will then try to upload
-                                    // it.
+                                    // flags set; the upload loop below skips it.
                                     lsImageInfo.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strAllErrorMsg = strAllErrorMsg + Environment.NewLine + "文件[" + strDelFile + "]删除出错。";
                                 }
 
                             }
@@ -462,7 +470,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                         // of this same list.
                         for (int i = lsImageInfo.Count - 1; i >= 0; i--)
                         {
-                            if (lsImageInfo[i].NeedUpLoad)
+                            if (lsImageInfo[i].NeedUpLoad && !lsImageInfo[i].DeleteFlag)
                             {
                                 if (this.m_cls.YW.SaveFileImageWithFile(lsImageInfo[i]))
                                 {
@@ -471,13 +479,18 @@ namespace VelsaTo.Pages.Scan.DocCamera
                                     lsImageInfo[i].NeedUpLoad = false;
                                     pFileManage.MoveImageInfo2Download(lsImageInfo[i]);
                                 }
+                                else
+                                {
+                                    strAllErrorMsg = strAllErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(lsImageInfo[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
               
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strAllErrorMsg;
+                return string.IsNullOrEmpty(strAllErrorMsg);
             }
             catch (Exception ex)
             {
@@ -561,7 +574,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
 
                     for (int i = lsImageInfo.Count - 1; i >= 0; i--)
                     {
-                        if (lsImageInfo[i].NeedUpLoad)
+                        if (lsImageInfo[i].NeedUpLoad && !lsImageInfo[i].DeleteFlag)
                         {
                             strCurFile = Path.GetFileName(lsImageInfo[i].FilePath);
                             if (this.m_cls.YW.SaveFileImageWithFile(lsImageInfo[i]))
@@ -577,9 +590,9 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     }
                 }
                 m_strErrorMsg = strAllErrorMsg;
-                // Returns true even when single files failed; the collected messages in
-                // m_strErrorMsg are then not shown, because the caller only shows them on false.
-                return true;
+                // Returns false when single files failed, so the caller shows the collected
+                // messages in m_strErrorMsg.
+                return string.IsNullOrEmpty(strAllErrorMsg);
             }
             catch (Exception ex)
             {
