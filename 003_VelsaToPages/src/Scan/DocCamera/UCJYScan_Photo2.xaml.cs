@@ -378,6 +378,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strMsg = string.Empty;
                 foreach (var pfm in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> diclist = pfm.DicImageList;
@@ -392,30 +393,42 @@ namespace VelsaTo.Pages.Scan.DocCamera
                         {
                             if (itemimageinfos[i].NeedUpLoad && itemimageinfos[i].DeleteFlag)
                             {
-                                if (m_cls.YW.DelFileImageWithImgid(itemimageinfos[i].IMGID))
+                                bool bDeleted = string.IsNullOrEmpty(itemimageinfos[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, itemimageinfos[i].CLID, Path.GetFileName(itemimageinfos[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(itemimageinfos[i].IMGID);
+                                if (bDeleted)
                                 {
                                     itemimageinfos.RemoveAt(i);
                                 }
+                                else
+                                {
+                                    strMsg += Environment.NewLine + "文件[" + Path.GetFileName(itemimageinfos[i].FilePath) + "]删除出错。";
+                                }
                             }
                         }
-                        // Anything still pending after deletions is uploaded, including flagged
-                        // deletes whose server delete failed. Per-file failures are not reported
-                        // here, and the method still returns true.
+                        // Anything still pending after deletions is uploaded, except flagged
+                        // deletes whose server delete failed. Per-file failures are collected,
+                        // and the method then returns false.
                         for (int i = itemimageinfos.Count - 1; i >= 0; i--)
                         {
-                            if (itemimageinfos[i].NeedUpLoad)
+                            if (itemimageinfos[i].NeedUpLoad && !itemimageinfos[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(itemimageinfos[i]))
                                 {
                                     itemimageinfos[i].NeedUpLoad = false;
                                     pfm.MoveImageInfo2Download(itemimageinfos[i]);
                                 }
+                                else
+                                {
+                                    strMsg += Environment.NewLine + "文件[" + Path.GetFileName(itemimageinfos[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
                 m_imgList.SelectedFileName = "";
-                return true;
+                m_strErrorMsg = strMsg;
+                return string.IsNullOrEmpty(strMsg);
             }
             catch (Exception ex)
             {
@@ -488,7 +501,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     }
                     for (int i = itemimageinfos.Count - 1; i >= 0; i--)
                     {
-                        if (itemimageinfos[i].NeedUpLoad)
+                        if (itemimageinfos[i].NeedUpLoad && !itemimageinfos[i].DeleteFlag)
                         {
                             strFileName = Path.GetFileName(itemimageinfos[i].FilePath);
                             if (m_cls.YW.SaveFileImageWithFile(itemimageinfos[i]))
@@ -503,10 +516,10 @@ namespace VelsaTo.Pages.Scan.DocCamera
                         }
                     }
                 }
-                // Per-file failures are collected into the message, yet the method returns true,
-                // so the caller shows success and this text is not shown.
+                // Per-file failures are collected into the message, and the method returns false
+                // when any occurred, so the caller shows this text.
                 m_strErrorMsg = strMsg;
-                return true;
+                return string.IsNullOrEmpty(strMsg);
             }
             catch (Exception ex)
             {
@@ -575,7 +588,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                     return false;
                 }
                 DataRowView drv = dgSJCL.SelectedItem as DataRowView;
-                string strCLID = drv["clid"].ToString();
+                string strCLID = drv["IMGID"].ToString();
                 string strDJBH = drv["djbh"].ToString();
                 if (string.IsNullOrEmpty(strCLID))
                 {
@@ -860,9 +873,14 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 if (personPicture.ShowDialog().Value)
                 {
                     YW_PERSONPICTURES person = personPicture.DATA;
-                    // The service result is ignored; the list is reloaded and the last row is
+                    // A failed add is reported; otherwise the list is reloaded and the last row is
                     // selected as the new person.
                     bool blnRet=m_cls.YW.SePersonPicture(person, "add");
+                    if (!blnRet)
+                    {
+                        m_strErrorMsg = m_cls.YW.m_strErrorMsg;
+                        return false;
+                    }
                     RefrashData();
                     dgSJCL.SelectedItem = m_dtData.DefaultView[m_dtData.Rows.Count - 1];
                 }
@@ -905,7 +923,7 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 }
                 // The person is removed on the server first; the local scan folder is deleted only
                 // after the server call succeeds.
-                if (!m_cls.YW.DeletePersonPicture(DJBH, imageid))
+                if (!m_cls.YW.DeletePersonPicture(drv["DJBH"].ToString(), imageid))
                 {
                     m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
