@@ -244,13 +244,19 @@ namespace VelsaTo.Pages.Scan.DocCamera
                 string strCLID = drv["CLID"].ToString();
                 string strDJBH = drv["DJBH"].ToString();
                 string strSJMC = drv["SJMC"].ToString();
-                // Selecting the same CLID again does nothing, so the thumbnails and PDF list are
-                // not reloaded.
-                if (m_strPreCLID.Equals(strCLID)) return;
+                // Selecting the same CLID of the same DJBH again does nothing, so the thumbnails
+                // and PDF list are not reloaded.
+                if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH)) return;
                 string strYS = drv["YS"].ToString();
-                // Every DJBH shown in the grid needs a manager that was built in Init. Otherwise
-                // there is nothing to switch to.
+                // Every DJBH shown in the grid needs a manager. One that was not built in Init is
+                // created here.
                 m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+                if (m_curPFM == null)
+                {
+                    m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                    m_curPFM.FileType = "jpg";
+                    m_lsPFM.Add(m_curPFM);
+                }
                 m_curPFM.CLID = strCLID;
                 m_strPreCLID = strCLID;
                 SetIndexValue(new object[] { dgSJCL.SelectedIndex, strCLID, strYS, strSJMC });
