@@ -283,11 +283,17 @@ namespace VelsaTo.Pages.Scan.Eloam
             string strSJMC = dataRowView["SJMC"].ToString();
             // Re-selecting the material already open does nothing, so a cell change within the
             // same row does not reload it.
-            if (m_strPreCLID.Equals(strCLID)) { return; }
+            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH)) { return; }
             string strYS = dataRowView["YS"].ToString();
             // The manager is matched on the row's register number; a row whose DJBH has no manager
-            // leaves m_curPFM null.
+            // yet gets a new one.
             m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH); ;
+            if (m_curPFM == null)
+            {
+                m_curPFM = new LocalPathFileManageWPF(strDJBH);
+                m_lsPFM.Add(m_curPFM);
+                SetArgs(new object[] { m_dtData, m_curPFM });
+            }
             bool bResults = DownLoadImages(strDJBH, strCLID, strSJMC);
             // A failed download is reported, but the material still opens with whatever pages are
             // local.
@@ -445,6 +451,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false;
                 }
+                string strErrorMsg = string.Empty;
                 foreach (var pfm in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> imagelist = pfm.DicImageList;
@@ -457,21 +464,29 @@ namespace VelsaTo.Pages.Scan.Eloam
                         {
                             if (lst[i].NeedUpLoad && lst[i].DeleteFlag)
                             {
-                                // Unlike the single-material upload, this path always deletes by
-                                // IMGID and does not collect per-file failures; a page whose
-                                // delete returns false stays in the list, still flagged, and the
-                                // method still returns true.
-                                if (m_cls.YW.DelFileImageWithImgid(lst[i].IMGID))
+                                // As in the single-material upload, a page with no IMGID is
+                                // deleted by file name; a page whose delete returns false stays
+                                // in the list, still flagged, and its failure is collected.
+                                string strFileName = Path.GetFileName(lst[i].FilePath);
+                                bool bDeleted = string.IsNullOrEmpty(lst[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, lst[i].CLID, strFileName)
+                                    : m_cls.YW.DelFileImageWithImgid(lst[i].IMGID);
+                                if (bDeleted)
                                 {
                                     lst.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErrorMsg += Environment.NewLine + "文件[" + strFileName + "]删除出错。";
                                 }
                             }
                         }
                         // Upload pass: any page still flagged NeedUpLoad here is not a pending
-                        // delete whose call succeeded, since those were removed above.
+                        // delete whose call succeeded, since those were removed above; pages
+                        // whose delete failed are skipped.
                         for (int i = lst.Count - 1; i >= 0; i--)
                         {
-                            if (lst[i].NeedUpLoad)
+                            if (lst[i].NeedUpLoad && !lst[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(lst[i]))
                                 {
@@ -486,6 +501,10 @@ namespace VelsaTo.Pages.Scan.Eloam
                                     pfm.MoveImageInfo2Download(lst[i]);
                                     lst[i].CLID = tmpCLID;
                                 }
+                                else
+                                {
+                                    strErrorMsg += Environment.NewLine + "文件[" + Path.GetFileName(lst[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
@@ -493,6 +512,11 @@ namespace VelsaTo.Pages.Scan.Eloam
                 // Clears the selection because uploaded pages have moved and removed pages are
                 // gone from the lists.
                 m_imgList.SelectedFileName = "";
+                if (!string.IsNullOrEmpty(strErrorMsg))
+                {
+                    m_strErrorMsg = strErrorMsg;
+                    return false;
+                }
                 return true;
             }
             catch (Exception ex)
@@ -576,7 +600,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                     // reports them and a later upload retries them.
                     for (int i = lst.Count - 1; i >= 0; i--)
                     {
-                        if (lst[i].NeedUpLoad)
+                        if (lst[i].NeedUpLoad && !lst[i].DeleteFlag)
                         {
                             strFileName = Path.GetFileName(lst[i].FilePath);
                             if (m_cls.YW.SaveFileImageWithFile(lst[i]))
@@ -591,10 +615,10 @@ namespace VelsaTo.Pages.Scan.Eloam
                         }
                     }
                 }
-                // Returns true even when some files failed; the caller then shows the success
-                // message, and any per-file errors only remain in m_strErrorMsg.
+                // Returns false when some files failed, so the caller shows the per-file errors
+                // kept in m_strErrorMsg.
                 m_strErrorMsg = strErrorMsg;
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
