@@ -290,9 +290,9 @@ namespace VelsaTo.Pages.Scan.Eloam
 
                             string strDJBH = dr["DJBH"].ToString();
                             // SelectedCellsChanged can fire twice for one double click.
-                            // Reselecting the same CLID is ignored, so images are not downloaded
-                            // and reloaded twice.
-                            if (m_strPreCLID.Equals(strCLID))
+                            // Reselecting the same CLID of the same DJBH is ignored, so images
+                            // are not downloaded and reloaded twice.
+                            if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
                             {
                                 return;
                             }
@@ -491,6 +491,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                     return false;
                 }
 
+                string strError = string.Empty;
                 foreach (var pfm in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> dics = pfm.DicImageList;
@@ -504,16 +505,22 @@ namespace VelsaTo.Pages.Scan.Eloam
                         {
                             if (lsImageInfos[i].NeedUpLoad && lsImageInfos[i].DeleteFlag)
                             {
-                                // Here a deletion is sent by IMGID only. If it fails, the entry
+                                // A deletion is sent by IMGID, or by DJBH, CLID and file name when
+                                // there is no IMGID. If it fails, the entry
                                 // stays flagged and is retried on the next upload.
-                                if (m_cls.YW.DelFileImageWithImgid(lsImageInfos[i].IMGID))
+                                bool bDel = string.IsNullOrEmpty(lsImageInfos[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(pfm.DJBH, lsImageInfos[i].CLID, Path.GetFileName(lsImageInfos[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(lsImageInfos[i].IMGID);
+                                if (bDel)
                                     lsImageInfos.RemoveAt(i);
+                                else
+                                    strError += Environment.NewLine + "文件[" + Path.GetFileName(lsImageInfos[i].FilePath) + "]删除出错。";
                             }
                         }
                         //再上传文件
                         for (int i = lsImageInfos.Count - 1; i >= 0; i--)
                         {
-                            if (lsImageInfos[i].NeedUpLoad)
+                            if (lsImageInfos[i].NeedUpLoad && !lsImageInfos[i].DeleteFlag)
                             {
                                 if (m_cls.YW.SaveFileImageWithFile(lsImageInfos[i]))
                                 {
@@ -522,15 +529,20 @@ namespace VelsaTo.Pages.Scan.Eloam
                                     // downloaded copy, so it is not sent again.
                                     pfm.MoveImageInfo2Download(lsImageInfos[i]);
                                 }
+                                else
+                                {
+                                    strError += Environment.NewLine + "文件[" + Path.GetFileName(lsImageInfos[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
 
                 m_imgList.SelectedFileName = "";
-                // Individual delete or upload failures still return true. Only an exception
-                // returns false.
-                return true;
+                // Individual delete or upload failures are collected into m_strErrorMsg and
+                // return false, so the caller shows them.
+                m_strErrorMsg = strError;
+                return string.IsNullOrEmpty(strError);
             }
             catch (Exception ex)
             {
@@ -593,7 +605,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                                 {
                                     // Failures are collected, not thrown, so the rest of the
                                     // material is still processed. The collected text goes to
-                                    // m_strErrorMsg while the method returns true.
+                                    // m_strErrorMsg and the method returns false.
                                     strError += Environment.NewLine + "文件[" + strFileName + "]删除出错。";
                                 }
                             }
@@ -610,7 +622,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                     }                    //再上传文件
                     for (int i = lsTempImageInfos.Count - 1; i >= 0; i--)
                     {
-                        if (lsTempImageInfos[i].NeedUpLoad)
+                        if (lsTempImageInfos[i].NeedUpLoad && !lsTempImageInfos[i].DeleteFlag)
                         {
                             if (m_cls.YW.SaveFileImageWithFile(lsTempImageInfos[i]))
                             {
@@ -627,7 +639,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                 }
                 m_strErrorMsg =
                     strError;
-                return true;
+                return string.IsNullOrEmpty(strError);
             }
             catch (Exception ex)
             {
