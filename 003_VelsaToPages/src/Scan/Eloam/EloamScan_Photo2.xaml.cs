@@ -631,6 +631,7 @@ namespace VelsaTo.Pages.Scan.Eloam
                     return false;
                 }
 
+                string strError = string.Empty;
                 //遍历所有管理类
                 foreach (LocalPathFileManageWPF file in m_lsPFM)
                 {
@@ -645,21 +646,27 @@ namespace VelsaTo.Pages.Scan.Eloam
                         {
                             if (listImg[i].NeedUpLoad && listImg[i].DeleteFlag)
                             {
-                                // Deletes go by IMGID only. A delete that fails leaves the image
-                                // in the list, still flagged.
-                                if (m_cls.YW.DelFileImageWithImgid(listImg[i].IMGID))
+                                // Images with no IMGID are deleted by file name. A delete that
+                                // fails leaves the image in the list, still flagged.
+                                if (string.IsNullOrEmpty(listImg[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(file.DJBH, listImg[i].CLID, System.IO.Path.GetFileName(listImg[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(listImg[i].IMGID))
                                 {
                                     listImg.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strError += Environment.NewLine + "文件[" + System.IO.Path.GetFileName(listImg[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         for (int i = listImg.Count - 1; i >= 0; i--)
                         {
-                            if (listImg[i].NeedUpLoad)
+                            if (listImg[i].NeedUpLoad && !listImg[i].DeleteFlag)
                             {
                                 // A failed upload leaves NeedUpLoad set, so the next upload
-                                // retries it. Failures here are not collected, and the method
-                                // still returns true.
+                                // retries it. Failures here are collected, and the method then
+                                // returns false.
                                 if (m_cls.YW.SaveFileImageWithFile(listImg[i]))
                                 {
                                     listImg[i].NeedUpLoad = false;
@@ -668,6 +675,10 @@ namespace VelsaTo.Pages.Scan.Eloam
                                     // images fetched from the server are stored.
                                     file.MoveImageInfo2Download(listImg[i]);
                                 }
+                                else
+                                {
+                                    strError += Environment.NewLine + "文件[" + System.IO.Path.GetFileName(listImg[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
@@ -675,7 +686,8 @@ namespace VelsaTo.Pages.Scan.Eloam
 
                 m_imgList.SelectedFileName = "";
 
-                return true;
+                this.m_strErrorMsg = strError;
+                return string.IsNullOrEmpty(strError);
             }
             catch (Exception ex)
             {
@@ -776,11 +788,11 @@ namespace VelsaTo.Pages.Scan.Eloam
                     }
                 }
 
-                // Per-file failures are joined into the message, but the method still returns
-                // true. The caller therefore shows its success notice even when some files failed.
+                // Per-file failures are joined into the message, and the method then returns
+                // false so the caller shows them.
                 this.m_strErrorMsg = strError;
 
-                return true;
+                return string.IsNullOrEmpty(strError);
             }
             catch (Exception ex)
             {
@@ -860,11 +872,11 @@ namespace VelsaTo.Pages.Scan.Eloam
                     return false;
                 }
                 DataRowView row = dgSJCL.SelectedItem as DataRowView;
-                // Column names are lower-case here ("clid", "djbh") while other methods use
-                // "IMGID" and "DJBH". DataRow column lookup falls back to a case-insensitive
+                // The "djbh" column name is lower-case here while other methods use
+                // "DJBH". DataRow column lookup falls back to a case-insensitive
                 // match, so each read resolves to whichever column the table holds under that
                 // name.
-                string strCLID = row["clid"].ToString();
+                string strCLID = row["IMGID"].ToString();
                 string DJBH = row["djbh"].ToString();
                 if (string.IsNullOrEmpty(strCLID))
                 {
@@ -1226,8 +1238,13 @@ namespace VelsaTo.Pages.Scan.Eloam
                 if ((bool)win.ShowDialog())
                 {
                     Common.Models.YW_PERSONPICTURES data = win.DATA;
-                    // The result is not checked. The list is refreshed either way.
+                    // A failed add is reported and the list is left as it was.
                     bool bResult = m_cls.YW.SePersonPicture(data, "add");
+                    if (!bResult)
+                    {
+                        m_strErrorMsg = m_cls.YW.m_strErrorMsg;
+                        return false;
+                    }
                     this.RefrashData();
                     // Selects the last row, expecting the new person to be last. This selection
                     // opens the person through the selection handler. With an empty table the
@@ -1278,7 +1295,7 @@ namespace VelsaTo.Pages.Scan.Eloam
 
                 // Removes the record on the server first. Local images are deleted only after the
                 // server confirms.
-                if (!m_cls.YW.DeletePersonPicture(DJBH, strCLID))
+                if (!m_cls.YW.DeletePersonPicture(row["DJBH"].ToString(), strCLID))
                 {
                     m_strErrorMsg = m_cls.YW.m_strErrorMsg;
                     return false;
