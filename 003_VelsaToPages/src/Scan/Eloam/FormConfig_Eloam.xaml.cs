@@ -101,12 +101,12 @@ namespace VelsaTo.Pages.Scan.Eloam
             // ResultionIndex and Name.
             config.CameraIndex[0] = cbxCamera.SelectedIndex;
             config.ResultionIndex[0] = cbxResolution.SelectedIndex;
-            // Throws if no camera is selected, which happens when no devices are listed.
-            config.Name[0] = cbxCamera.SelectedValue.ToString();
+            // Stores an empty name if no camera is selected, which happens when no devices are listed.
+            config.Name[0] = Convert.ToString(cbxCamera.SelectedValue);
 
             config.CameraIndex[1] = cbxCamera_S.SelectedIndex;
             config.ResultionIndex[1] = cbxResolution_S.SelectedIndex;
-            config.Name[1] = cbxCamera_S.SelectedValue.ToString();
+            config.Name[1] = Convert.ToString(cbxCamera_S.SelectedValue);
             // The rotate box text must match a member name of 摄像头旋转 exactly, or Enum.Parse throws.
             config.MainCameraRotate = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), cbxRotate.SelectedItem.ToString());
 
