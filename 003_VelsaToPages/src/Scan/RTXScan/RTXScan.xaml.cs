@@ -41,6 +41,7 @@ namespace VelsaTo.Pages.Scan.RTXScan
         private bool IsLoad { get; set; } = false;
         private ScanWork m_cls = null;
         private string m_strPreCLID = string.Empty;
+        private string m_strPreDJBH = string.Empty;
         private string m_strCurSelCLID = string.Empty;
         private string m_strCurSelSJMC = "";
 
@@ -242,18 +243,23 @@ namespace VelsaTo.Pages.Scan.RTXScan
                     object jectValue = drv["SJMC"];
                     string tmpSJMC = jectValue == null ? "" : jectValue.ToString();
 
-                    // Re-selecting the same material is ignored; m_strPreCLID is updated only
-                    // after the download attempt, even when it failed.
-                    if (m_strPreCLID.Equals(strCLID))
+                    // Re-selecting the same material of the same case is ignored; m_strPreCLID is
+                    // updated only after the download attempt, even when it failed.
+                    if (m_strPreCLID.Equals(strCLID) && m_strPreDJBH.Equals(strDJBH))
                     {
                         return;
                     }
                     object obj2 = drv["YS"];
                     string strYS = (obj2 == null ? "" : obj2.ToString());
 
-                    // Each row's case number selects its own file manager; if none matches,
-                    // m_curPFM becomes null and the calls below throw.
+                    // Each row's case number selects its own file manager; a case with no manager
+                    // yet gets one here.
                     m_curPFM = m_lsPFM.Find(o => o.DJBH == strDJBH);
+                    if (m_curPFM == null)
+                    {
+                        SetArgs(new object[] { m_dtData, new LocalPathFileManageWPF(strDJBH) });
+                        m_lsPFM.Add(m_curPFM);
+                    }
                     bool bResult = DownLoadImages(strCLID, tmpSJMC);
                     if (!bResult)
                     {
@@ -261,6 +267,7 @@ namespace VelsaTo.Pages.Scan.RTXScan
                     }
                     m_curPFM.CLID = strCLID;
                     m_strPreCLID = strCLID;
+                    m_strPreDJBH = strDJBH;
 
                     SetIndexValue(new object[] { dgSJCL.SelectedIndex, strCLID, strYS, tmpSJMC });
                     ScanEnable(true);
@@ -391,6 +398,7 @@ namespace VelsaTo.Pages.Scan.RTXScan
                     m_strErrorMsg = "您无权访问后台服务。请登陆或者重连。";
                     return false; // 未登录的情况下无法操作
                 }
+                string strErrorMsg = string.Empty;
                 foreach (LocalPathFileManageWPF tmpGlobalFileManager in m_lsPFM)
                 {
                     Dictionary<string, List<ImageInfo>> tmpDic = tmpGlobalFileManager.DicImageList;
@@ -403,22 +411,29 @@ namespace VelsaTo.Pages.Scan.RTXScan
                         {
                             if (tmpLsImage[i].NeedUpLoad && tmpLsImage[i].DeleteFlag)
                             {
-                                // Deletes by IMGID only; an entry removed locally stays in the
+                                // Deletes by IMGID, or by case number, material ID and file name
+                                // when no IMGID exists; an entry removed locally stays in the
                                 // list, and is retried next time, when the server call returns
                                 // false.
-                                if (m_cls.YW.DelFileImageWithImgid(tmpLsImage[i].IMGID))
+                                bool bDeleted = string.IsNullOrEmpty(tmpLsImage[i].IMGID)
+                                    ? m_cls.YW.DelFileImageWithFileName(tmpGlobalFileManager.DJBH, tmpLsImage[i].CLID, Path.GetFileName(tmpLsImage[i].FilePath))
+                                    : m_cls.YW.DelFileImageWithImgid(tmpLsImage[i].IMGID);
+                                if (bDeleted)
                                 {
                                     tmpLsImage.RemoveAt(i);
+                                }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(tmpLsImage[i].FilePath) + "]删除出错。";
                                 }
                             }
                         }
                         //再上传新增的
                         for (int i = tmpLsImage.Count - 1; i >= 0; i--)
                         {
-                            // Entries still flagged for deletion after a failed delete also have
-                            // NeedUpLoad set, so this pass can send them to SaveFileImageWithFile
-                            // as well.
-                            if (tmpLsImage[i].NeedUpLoad)
+                            // Entries still flagged for deletion after a failed delete are
+                            // skipped here.
+                            if (tmpLsImage[i].NeedUpLoad && !tmpLsImage[i].DeleteFlag)
                             {
                                 //插入或更新当前文件图片
                                 if (m_cls.YW.SaveFileImageWithFile(tmpLsImage[i]))
@@ -435,12 +450,17 @@ namespace VelsaTo.Pages.Scan.RTXScan
                                     tmpGlobalFileManager.MoveImageInfo2Download(tmpLsImage[i]);
                                     tmpLsImage[i].CLID = tt;
                                 }
+                                else
+                                {
+                                    strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + Path.GetFileName(tmpLsImage[i].FilePath) + "]上传出错。";
+                                }
                             }
                         }
                     }
                 }
                 m_imgList.SelectedFileName = string.Empty;
-                return true;
+                m_strErrorMsg = strErrorMsg;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
@@ -498,8 +518,8 @@ namespace VelsaTo.Pages.Scan.RTXScan
                                 else
                                 {
                                     // Per-file failures are collected, not thrown; the method
-                                    // still returns true, so the caller reports success and the
-                                    // accumulated text in m_strErrorMsg is not shown.
+                                    // then returns false so the caller shows the accumulated
+                                    // text in m_strErrorMsg.
                                     strErrorMsg = strErrorMsg + Environment.NewLine + "文件[" + strFileName + "]删除出错。";
                                 }
                             }
@@ -519,7 +539,7 @@ namespace VelsaTo.Pages.Scan.RTXScan
                     //再上传新增的
                     for (int i = tmpLsImages.Count - 1; i >= 0; i--)
                     {
-                        if (tmpLsImages[i].NeedUpLoad)
+                        if (tmpLsImages[i].NeedUpLoad && !tmpLsImages[i].DeleteFlag)
                         {
                             strFileName = Path.GetFileName(tmpLsImages[i].FilePath);
                             //插入或更新当前文件图片
@@ -536,7 +556,7 @@ namespace VelsaTo.Pages.Scan.RTXScan
                     }
                 }
                 m_strErrorMsg = strErrorMsg;
-                return true;
+                return string.IsNullOrEmpty(strErrorMsg);
             }
             catch (Exception ex)
             {
