@@ -177,6 +177,7 @@ namespace VelsaTo.Pages.Scan.Work
                     read.Close();
                     read.Dispose();
 
+                    if (v_DataSet.Tables.Count == 0) return new List<SouthCameraScan.ImageInfo>();
                     DataTable v_ResDT = v_DataSet.Tables[0];
                     v_ResDT.AcceptChanges();
 
@@ -201,12 +202,17 @@ namespace VelsaTo.Pages.Scan.Work
                                 MyLog.Log("扫描件文件名无效：" + strFileName);
                                 continue;
                             }
-                            // The download result is ignored, so a missing file still gets an
-                            // entry.
+                            // A failed download is logged and skipped, so no entry points at a
+                            // missing file.
                             bool flag = HttpHelper.GetFile(v_url, "imgid=" + strIMGID, strFile);
+                            if (!flag)
+                            {
+                                MyLog.Log("扫描件下载失败：" + strFileName);
+                                continue;
+                            }
                             SouthCameraScan.ImageInfo v_info = new SouthCameraScan.ImageInfo()
                             {
-                                DJBH = m_strDJBH,
+                                DJBH = strDJBH,
                                 CLID = clid,
                                 NeedUpLoad = false,
                                 FilePath = strFile,
