@@ -185,6 +185,7 @@ namespace VelsaTo.Pages.Scan.Work
                     read.Close();
                     read.Dispose();
 
+                    if (v_DataSet.Tables.Count == 0) return new List<SouthCameraScan.ImageInfo>();
                     DataTable v_ResDT = v_DataSet.Tables[0];
                     v_ResDT.AcceptChanges();
 
@@ -211,12 +212,16 @@ namespace VelsaTo.Pages.Scan.Work
                                 MyLog.Log("扫描件文件名无效：" + strFileName);
                                 continue;
                             }
-                            // The download result is not checked, so an entry is added even when
-                            // the file was not written.
+                            // A failed download is skipped, so no entry is added for a file that
+                            // was not written.
                             bool flag = HttpHelper.GetFile(v_url, "imgid=" + strIMGID, strFile);
+                            if (!flag)
+                            {
+                                continue;
+                            }
                             SouthCameraScan.ImageInfo v_info = new SouthCameraScan.ImageInfo()
                             {
-                                DJBH = m_strDJBH,
+                                DJBH = strDJBH,
                                 CLID = clid,
                                 NeedUpLoad = false,
                                 FilePath = strFile,
@@ -277,7 +282,7 @@ namespace VelsaTo.Pages.Scan.Work
                 
                 SouthCameraScan.ImageInfo v_info = new SouthCameraScan.ImageInfo()
                 {
-                    DJBH = m_strDJBH,
+                    DJBH = strDJBH,
                     CLID = IMGID,
                     NeedUpLoad = false,
                     FilePath = strFile,
