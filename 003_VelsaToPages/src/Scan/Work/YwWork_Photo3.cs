@@ -112,6 +112,7 @@ namespace VelsaTo.Pages.Scan.Work
                     stream.Close();
                     stream.Dispose();
 
+                    if (dsTemp.Tables.Count == 0) return new List<ImageInfo>();
                     DataTable dtTEMP = dsTemp.Tables[0];
                     dtTEMP.AcceptChanges();
 
@@ -134,11 +135,15 @@ namespace VelsaTo.Pages.Scan.Work
                             {
                                 throw new InvalidDataException("影像文件名无效：" + strFile);
                             }
-                            HttpHelper.GetFile(urlTemp1, "imgid=" + strTemp_IMGID, strTemp_FilePath);
+                            // A failed download is skipped, so no entry points at a missing file.
+                            if (!HttpHelper.GetFile(urlTemp1, "imgid=" + strTemp_IMGID, strTemp_FilePath))
+                            {
+                                continue;
+                            }
 
                             ImageInfo imgInfo = new ImageInfo
                             {
-                                DJBH = m_strDJBH,
+                                DJBH = strDJBH,
                                 CLID = clid,
                                 NeedUpLoad = false,
                                 FilePath = strTemp_FilePath,
