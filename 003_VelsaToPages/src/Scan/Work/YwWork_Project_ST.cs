@@ -125,6 +125,7 @@ namespace VelsaTo.Pages.Scan.Work
                     ds.ReadXml(strReader, XmlReadMode.Auto);
                     strReader.Close();
                     strReader.Dispose();
+                    if (ds.Tables.Count == 0) return new List<ImageInfo>();
                     DataTable dt = ds.Tables[0];
                     dt.AcceptChanges();
                     List<ImageInfo> imgInfos = new List<ImageInfo>();
@@ -157,7 +158,7 @@ namespace VelsaTo.Pages.Scan.Work
                                 }
                                 var imgInfo = new ImageInfo()
                                 {
-                                    DJBH = this.DJBH,
+                                    DJBH = strDJBH,
                                     CLID = clid,
                                     NeedUpLoad = false,//不需要上传到服务器
                                     FilePath = FilePath,
