@@ -60,7 +60,7 @@ namespace VelsaTo.Pages.Tools
                     {
                         // The continuation runs on a pool thread, so the Func result is posted
                         // back to the dispatcher before it becomes DialogResult.
-                        this.Dispatcher.BeginInvoke(new Action(() => { this.DialogResult = t.Result; }));
+                        this.Dispatcher.BeginInvoke(new Action(() => { this.DialogResult = t.Status == TaskStatus.RanToCompletion && t.Result; }));
                     });
             }
             else if (Action != null)
