@@ -114,8 +114,9 @@ namespace VelsaTo
                     // next.
                     m_isCancelClose = false;
                     ldp.Children[i].Close();
-                    // Only the last tab's veto survives, because each pass overwrites e.Cancel.
-                    e.Cancel = m_isCancelClose;
+                    // Any tab's veto cancels the close; later tabs cannot clear it.
+                    if (m_isCancelClose)
+                        e.Cancel = true;
                 }
             }
 
@@ -126,6 +127,10 @@ namespace VelsaTo
                 e.Cancel = true;
                 lastWindowState = WindowState;
                 Hide();
+            }
+            else if (e.Cancel)
+            {
+                m_isReallyExit = false;
             }
             else
             {
