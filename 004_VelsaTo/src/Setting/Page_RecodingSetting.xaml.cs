@@ -67,8 +67,8 @@ namespace VelsaTo.Setting
             TB_EVS_NetIP.Text = setting.DAHUATECH_CONFIG.EVS?.NetIP;
         }
         /// <summary>
-        /// int.Parse throws FormatException on an empty or non-numeric channel box. Any field
-        /// assigned before that box keeps its new value, and MySetting.Save is not reached.
+        /// An empty or non-numeric channel box keeps the stored channel number; the other fields
+        /// are still updated and saved.
         /// </summary>
         public void Save()
         {
@@ -78,7 +78,7 @@ namespace VelsaTo.Setting
             setting.HKVISION_CONFIG.HKVISION_NVR.DevicePort = TB_NVR_DevicePort.Text;
             setting.HKVISION_CONFIG.HKVISION_NVR.UserName = TB_NVR_UserName.Text;
             setting.HKVISION_CONFIG.HKVISION_NVR.Password = TB_NVR_Password.Password;
-            setting.HKVISION_CONFIG.HKVISION_NVR.ChannelNum = int.Parse(TB_NVR_ChannelNum.Text);
+            setting.HKVISION_CONFIG.HKVISION_NVR.ChannelNum = int.TryParse(TB_NVR_ChannelNum.Text, out int nvrChannel) ? nvrChannel : setting.HKVISION_CONFIG.HKVISION_NVR.ChannelNum;
             setting.HKVISION_CONFIG.HKVISION_NVR.StreamID=TB_NVR_DeviceIP.Text+"_"+ TB_NVR_ChannelNum.Text;
 
 
@@ -86,7 +86,7 @@ namespace VelsaTo.Setting
             setting.HKVISION_CONFIG.HKVISION_CVR.DevicePort = TB_CVR_DevicePort.Text;
             setting.HKVISION_CONFIG.HKVISION_CVR.UserName = TB_CVR_UserName.Text;
             setting.HKVISION_CONFIG.HKVISION_CVR.Password = TB_CVR_Password.Password;
-            setting.HKVISION_CONFIG.HKVISION_CVR.ChannelNum = int.Parse(TB_CVR_ChannelNum.Text);
+            setting.HKVISION_CONFIG.HKVISION_CVR.ChannelNum = int.TryParse(TB_CVR_ChannelNum.Text, out int cvrChannel) ? cvrChannel : setting.HKVISION_CONFIG.HKVISION_CVR.ChannelNum;
             setting.HKVISION_CONFIG.HKVISION_CVR.NetIP = TB_CVR_NetIP.Text;
 
 
@@ -94,7 +94,7 @@ namespace VelsaTo.Setting
             setting.DAHUATECH_CONFIG.EVS.DevicePort = TB_EVS_DevicePort.Text;
             setting.DAHUATECH_CONFIG.EVS.UserName = TB_EVS_UserName.Text;
             setting.DAHUATECH_CONFIG.EVS.Password = TB_EVS_Password.Password;
-            setting.DAHUATECH_CONFIG.EVS.ChannelNum = int.Parse(TB_EVS_ChannelNum.Text);
+            setting.DAHUATECH_CONFIG.EVS.ChannelNum = int.TryParse(TB_EVS_ChannelNum.Text, out int evsChannel) ? evsChannel : setting.DAHUATECH_CONFIG.EVS.ChannelNum;
             setting.DAHUATECH_CONFIG.EVS.NetIP = TB_EVS_NetIP.Text;
             MySetting.Save(setting);
         }
@@ -178,7 +178,7 @@ namespace VelsaTo.Setting
             IntPtr ptrIpAccessCfgV40 = Marshal.AllocHGlobal((Int32)dwSize);
             uint dwReturned = 0;
             // Only group 0 is read and written. A CVR ChannelNum beyond that group's array length
-            // goes out of range at the index below.
+            // is rejected below.
             int iGroupNo = 0;	//该Demo仅获取第一组64个通道，如果设备IP通道大于64路，需要按组号0~i多次调用NET_DVR_GET_IPPARACFG_V40获取
             //查询当前通道是否已绑定子机
             if (CHCNetSDK.NET_DVR_GetDVRConfig(iUserID, CHCNetSDK.NET_DVR_GET_IPPARACFG_V40, iGroupNo, ptrIpAccessCfgV40, dwSize, ref dwReturned))
@@ -187,6 +187,15 @@ namespace VelsaTo.Setting
                 // The structure has already been copied out of unmanaged memory, so the buffer can
                 // be freed here. That free only happens on the success branch.
                 Marshal.FreeHGlobal(ptrIpAccessCfgV40);
+                if (cvr.ChannelNum < 1 || cvr.ChannelNum > IPAccessCfg_V40.struIPDevInfo.Length)
+                {
+                    Message = "CVR通道号超出范围：" + cvr.ChannelNum;
+                    MyLog.Log(Message);
+                    System.Windows.Forms.MessageBox.Show(Message, "绑定失败");
+                    CHCNetSDK.NET_DVR_Logout(iUserID);
+                    CHCNetSDK.NET_DVR_Cleanup();
+                    return;
+                }
                 CHCNetSDK.NET_DVR_IPDEVINFO_V31 struIPDevInfoV31 = IPAccessCfg_V40.struIPDevInfo[cvr.ChannelNum - 1];
 
                 // The default button is Cancel (Button2), so pressing Enter does not overwrite an
