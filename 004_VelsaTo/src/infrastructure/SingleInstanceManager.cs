@@ -58,6 +58,7 @@ namespace VelsaTo.infrastructure
             if (e.Exception is System.Runtime.InteropServices.COMException)
             {
                 MessageHelper.instanse.Warning("驱动异常","请安装正确的硬件驱动！"+ e.Exception.Message);
+                e.Handled = true;
             }
             else
             {
