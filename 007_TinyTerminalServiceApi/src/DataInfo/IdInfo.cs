@@ -48,7 +48,7 @@ namespace TinyTerminalServiceApi.DataInfo
             }
         }
 
-        public bool HasFingerData() { return FingerData.Length != 0 && (FingerData[0] != 0 || FingerData[1] != 0); }
+        public bool HasFingerData() { return FingerData != null && FingerData.Length != 0 && (FingerData[0] != 0 || (FingerData.Length > 1 && FingerData[1] != 0)); }
 
         public byte[] FingerData;
     }
