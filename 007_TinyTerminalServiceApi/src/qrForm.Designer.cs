@@ -10,6 +10,11 @@ namespace TinyTerminalServiceApi
             {
                 components.Dispose();
             }
+            if (disposing && (timer1 != null))
+            {
+                timer1.Stop();
+                timer1.Dispose();
+            }
             base.Dispose(disposing);
         }
 
