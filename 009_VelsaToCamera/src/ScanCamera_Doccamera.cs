@@ -256,10 +256,9 @@ namespace VelsaTo.Camera
                 if (config.SetImgQuality) m_camera.vSetImageQuality(config.ImgQualityPercent);
                 if (config.SetContrast) m_camera.vSetContrast(config.ContrastPercent);
                 if (config.SetExposure) m_camera.vSetExposure(config.ExposurePercent);
-                isConnected = true;
-                // Switch returns true whenever no exception occurs, even if the stream failed to
-                // start.
-                return true;
+                isConnected = bStatus;
+                // Switch returns whether the stream started.
+                return bStatus;
             }
             catch (Exception ex)
             {
