@@ -15,7 +15,7 @@ namespace VelsaTo.Common.Helpers
 
         public static string GetSJCL { get; } = "/api/ClientAPI/GetSJCL";
 
-        public static string DelSJCL = "/api/ClientAPI/GetSJCL";
+        public static string DelSJCL = "/api/ClientAPI/DelSJCL";
 
         #endregion
 
