@@ -332,7 +332,7 @@ namespace VelsaTo.Common.Helpers
 
                 try
                 {
-                    oStream = new FileStream(sFilePath, FileMode.Open);
+                    oStream = new FileStream(sFilePath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
                 }
                 catch (Exception ex)
                 {
