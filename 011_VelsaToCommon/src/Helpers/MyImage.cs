@@ -6,6 +6,7 @@ using System.Text;
 using System.Windows;
 using System.Windows.Media.Imaging;
 using System.Windows.Interop;
+using System.Runtime.InteropServices;
 using static System.Drawing.Drawing2D.CompositingMode;
 using static System.Drawing.Drawing2D.CompositingQuality;
 using static System.Drawing.Drawing2D.InterpolationMode;
@@ -18,6 +19,9 @@ namespace VelsaTo.Common.Helpers
 {
     public class MyImage
     {
+        [DllImport("gdi32.dll")]
+        [return: MarshalAs(UnmanagedType.Bool)]
+        private static extern bool DeleteObject(IntPtr hObject);
         /// <summary>
         /// 将Bitmap转ImageSource
         /// </summary>
@@ -25,10 +29,18 @@ namespace VelsaTo.Common.Helpers
         /// <returns></returns>
         public static ImageSource BitmapToImageSource(System.Drawing.Bitmap bitmap)
         {
-            // GetHbitmap creates a GDI handle that this method never releases.
-            return Imaging.CreateBitmapSourceFromHBitmap(
-                       bitmap.GetHbitmap(), IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions()
-                       );
+            // GetHbitmap creates a GDI handle that is released once the source is created.
+            IntPtr hBitmap = bitmap.GetHbitmap();
+            try
+            {
+                return Imaging.CreateBitmapSourceFromHBitmap(
+                           hBitmap, IntPtr.Zero, Int32Rect.Empty, BitmapSizeOptions.FromEmptyOptions()
+                           );
+            }
+            finally
+            {
+                DeleteObject(hBitmap);
+            }
         }
 
         /// <summary>
@@ -332,10 +344,10 @@ namespace VelsaTo.Common.Helpers
         public static System.Drawing.Image GetImgByBase64String(string imgStr)
         {
             byte[] arr = Convert.FromBase64String(imgStr);
-            using (MemoryStream ms = new MemoryStream(arr))
+            MemoryStream ms = new MemoryStream(arr);
             {
-                // The stream is disposed on return while GDI+ may still need it for a
-                // stream-backed Image; callers should expect lazy access to fail.
+                // The stream is left open because GDI+ needs it for the lifetime of a
+                // stream-backed Image.
                 System.Drawing.Image img = System.Drawing.Image.FromStream(ms);
                 return img;
             }
