@@ -701,7 +701,7 @@ namespace VelsaTo.Common.Helpers
         public static string GetQueryString(string sSource, string sItem)
         {
             //匹配str1串中是否包含str2,区分大小写
-            string strPattern = @"(^|\\?|&)" + sItem + @"=([^&]*)(\\s|&|$)";
+            string strPattern = @"(^|\?|&)" + sItem + @"=([^&]*)(\s|&|$)";
             Regex re = new Regex(strPattern, RegexOptions.Compiled);
             Match m = re.Match(sSource);
 
@@ -714,7 +714,8 @@ namespace VelsaTo.Common.Helpers
         public static string GetQueryString(string sSource, string sItem, char chFirstChar)
         {
             //匹配str1串中是否包含str2,区分大小写
-            string strPattern = @"(^|\\?|" + chFirstChar + @")" + sItem + @"=([^" + chFirstChar + @"]*)(\\s|" + chFirstChar + @"|$)";
+            string sSep = Regex.Escape(chFirstChar.ToString());
+            string strPattern = @"(^|\?|" + sSep + @")" + sItem + @"=([^" + sSep + @"]*)(\s|" + sSep + @"|$)";
             Regex re = new Regex(strPattern, RegexOptions.Compiled);
             Match m = re.Match(sSource);
 
@@ -1040,9 +1041,8 @@ namespace VelsaTo.Common.Helpers
         {
             string sValue = HttpContext.Current.Request.QueryString[sItemName];
             if (sValue == null) { return ""; }
-            // The QueryString collection is already decoded, so this decodes a second time. For
-            // example, a literal "%2B" arrives as "+" and then becomes a space.
-            return HttpContext.Current.Server.UrlDecode(sValue);
+            // The QueryString collection is already decoded, so the value is returned as is.
+            return sValue;
         }
 
         /// <summary>
