@@ -73,14 +73,14 @@ namespace VelsaTo.Common.Helpers
         {
             // Each call creates a new timeout timer, and the previous one is not stopped. End only
             // stops the most recent one.
-            _OutTimer = new Timer();
+            var outTimer = _OutTimer = new Timer();
 
             _OutTimer.Elapsed += new ElapsedEventHandler((obj, args) =>
             {
                 // The timeout stops the task before running its action, and stops itself so that
                 // the action runs only once per timeout.
                 Stop();
-                _OutTimer.Stop();
+                outTimer.Stop();
                 action();
             });
             _OutTimer.Interval = outTime;
