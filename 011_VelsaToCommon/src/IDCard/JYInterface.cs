@@ -53,25 +53,28 @@ namespace VelsaTo.Common.IDCard
 
         /// <summary>
         /// Starts the SDK read on a worker task and polls every second until the callback sets
-        /// callback_completed or 60 seconds pass. On timeout ErroeCode keeps whatever the previous
-        /// call left in it, since this method does not reset it.
+        /// callback_completed or 60 seconds pass. On timeout ErroeCode keeps the non-success value
+        /// it is reset to at the start of this method.
         /// </summary>
         private bool ReadIDCardInfo(ref IDCardInfo info)
         {
             var start_dt = DateTime.Now;
             callback_completed = false;
+            ErroeCode = 1;
             info_tmp = new IDCardInfo();
+            var current = info_tmp;
             info = info == null ? new IDCardInfo() : info;
             var result = 0;
-            // The task is not awaited, so result is usually still 0 when it is tested below. A
-            // nonzero return from GWQ_ReadID is seen here only if the task has already finished by
-            // then.
+            // The task is not awaited, so result is checked again on each pass of the wait loop
+            // below.
             Task.Factory.StartNew(() =>
             {
                 try
                 {
                     result = GWQDll.GWQ_ReadID((code, json) =>
                       {
+                          if (!ReferenceEquals(current, info_tmp))
+                              return;
                           try
                           {
                               ErroeCode = code;
@@ -92,13 +95,10 @@ namespace VelsaTo.Common.IDCard
                                   // ends up in the catch below, which leaves ErroeCode at 0 but
                                   // never fills the photo fields.
                                   info_tmp.PhotoOfByte = System.Convert.FromBase64String(data.base64_ID);
-                                  // The stream is disposed right after Image.FromStream, so
-                                  // PhotoOfImage may fail when it is drawn later. GDI+ images
-                                  // loaded from a stream need that stream to stay open.
-                                  using (MemoryStream ms = new MemoryStream(info_tmp.PhotoOfByte))
-                                  {
-                                      info_tmp.PhotoOfImage = Image.FromStream(ms);
-                                  }
+                                  // The stream is left open after Image.FromStream, since GDI+
+                                  // images loaded from a stream need that stream to stay open.
+                                  MemoryStream ms = new MemoryStream(info_tmp.PhotoOfByte);
+                                  info_tmp.PhotoOfImage = Image.FromStream(ms);
                                   // PhotoPath always names the fixed file zp.bmp under the base
                                   // directory. This method never writes that file itself.
                                   info_tmp.PhotoPath = strPhotoPath + "\\zp.bmp";
@@ -127,11 +127,16 @@ namespace VelsaTo.Common.IDCard
             {
                 while (true)
                 {
-                    if (callback_completed)
+                    if (callback_completed || result != 0)
                         break;
                     if ((DateTime.Now - start_dt).TotalSeconds > 60)
                         break;
                     Thread.Sleep(1000);
+                }
+                if (result != 0)
+                {
+                    m_sLastError = new YWMessage() { Type = 消息类型.错误, Message = "柜外清错误代码：" + GWQErrorCode.GetMsg(result) };
+                    return false;
                 }
             }
             else
@@ -141,7 +146,7 @@ namespace VelsaTo.Common.IDCard
             }
 
             // Success is decided by the callback's code and not by the start call. After a timeout
-            // this still reads the field's old value, which starts at 1.
+            // this reads the value 1 set at the start of this method.
             if (ErroeCode == 0)
             {
                 info = info_tmp;
@@ -162,7 +167,9 @@ namespace VelsaTo.Common.IDCard
         {
             var start_dt = DateTime.Now;
             callback_completed = false;
+            ErroeCode = 1;
             IDCardInfo_JY info_tmp = new IDCardInfo_JY();
+            this.info_tmp = info_tmp;
             info = info == null ? new IDCardInfo_JY() : info;
             var result = 0;
             Task.Factory.StartNew(() =>
@@ -171,6 +178,8 @@ namespace VelsaTo.Common.IDCard
                 {
                     result = GWQDll.GWQ_ReadID((code, json) =>
                     {
+                        if (!ReferenceEquals(info_tmp, this.info_tmp))
+                            return;
                         try
                         {
                             ErroeCode = code;
@@ -242,7 +251,9 @@ namespace VelsaTo.Common.IDCard
         {
             var start_dt = DateTime.Now;
             callback_completed = false;
+            ErroeCode = 1;
             IDCardInfo_JY info_tmp = new IDCardInfo_JY();
+            this.info_tmp = info_tmp;
             info = info == null ? new IDCardInfo_JY() : info;
             var result = 0;
             Task.Factory.StartNew(() =>
@@ -251,6 +262,8 @@ namespace VelsaTo.Common.IDCard
                 {
                     result = GWQDll.GWQ_StartFace((code, json) =>
                     {
+                        if (!ReferenceEquals(info_tmp, this.info_tmp))
+                            return;
                         try
                         {
                             if (code == 0)
