@@ -20,8 +20,8 @@ namespace VelsaTo.Common.IDCard
         private bool result = false;
         private bool isCompleted = false;
         /// <summary>
-        /// time and isCompleted are never reset. A second call on the same instance goes straight
-        /// through the wait and returns the first call's result.
+        /// time, isCompleted and result are reset at the start of each read, so every call on the
+        /// same instance waits for its own callback.
         /// </summary>
         private int time = 0;
         private IDCardAndCompareModel IDCardInfo;
@@ -60,6 +60,9 @@ namespace VelsaTo.Common.IDCard
 
         public bool ReadIDCardInfoExt(ref IDCardInfo info)
         {
+            time = 0;
+            isCompleted = false;
+            result = false;
             IReadIDCardAndCompareDispatch cb = new ReadIDCardAndCompareDispatch(ReadIDCardAndCompareCallBackIMP);
             var reader = new ConnectComLib.ConnClassClass();
             MyLog.Log("开始读卡");
@@ -131,7 +134,7 @@ namespace VelsaTo.Common.IDCard
 
     /// <summary>
     /// Plain card read through the COM component, without face comparison. It uses the same
-    /// one-shot polling as the comparison class.
+    /// polling as the comparison class.
     /// </summary>
     public class M30A_HBCA_CardReaderImp : IIDCardService
     {
@@ -175,6 +178,9 @@ namespace VelsaTo.Common.IDCard
 
         public bool ReadIDCardInfoExt(ref IDCardInfo info)
         {
+            time = 0;
+            isCompleted = false;
+            result = false;
             IReadIDCardDispatch cb = new ReadIDCardDispatch(ReadIDCardCallBackIMP);
             var reader = new ConnectComLib.ConnClassClass();
             reader.ReadIDCard(cb);
