@@ -168,6 +168,7 @@ namespace VelsaTo.Common.ReadKey
                 epas_DeleteContext(hContextHandle);
                 pInfo.application = "";
                 keyInfo = pInfo;
+                isSucess = true;
                 return isSucess;
 
             }
