@@ -93,6 +93,18 @@ namespace VelsaTo.Common.ReadKey
                 return false;
             }
 
+            int iCertNumber = ccx.Load();
+            if (iCertNumber < 1)
+            {
+                LastError = "对不起，未能获取到数字证书！";
+                return false;
+            }
+            cx = (iCertNumber == 1) ? ccx.GetAt(0) : ccx.SelectCertificateDialog();
+            if (cx == null)
+            {
+                return false;
+            }
+
             string alg = cx.Algorithm;
             if ((alg == "RSA") && (iRereshPWDCount == -1))
             {
