@@ -58,7 +58,7 @@ namespace VelsaTo.Common.SDK.DAHUA
     public delegate void fDownLoadPosCallBack(nint lPlayHandle, uint dwTotalSize, uint dwDownLoadSize, nint dwUser);
 
     // 人脸搜索回调
-    public delegate void fFaceFindStateCallBack(nint lLoginID, nint lAttachHandle, nint pstStates, int nStateNum, uint dwUser);
+    public delegate void fFaceFindStateCallBack(nint lLoginID, nint lAttachHandle, nint pstStates, int nStateNum, nint dwUser);
 
     // 设备重连回调，设备正常登陆之后,由于网络原因等引起的异常断线，SDK内部会自动重连设备，连接成功之后，如果
     // 用户设置了设备重连回调，则会触发设备重连回调函数，通知用户设备已经重连上。
