@@ -20,11 +20,11 @@ namespace VelsaTo.Common.SDK.DAHUA
         /// </summary>
         /// <param name="errorCode"></param>
         /// <param name="message"></param>
-        public NETClientExcetion(int errorCode, string message)
+        public NETClientExcetion(int errorCode, string message) : base(message)
         {
             this.ErrorCode = errorCode;
-            // Hides the base Exception.Message rather than overriding it, so a handler that holds
-            // this as Exception reads the base message, not this one.
+            // Hides the base Exception.Message rather than overriding it, so the message is also
+            // passed to the base constructor for a handler that holds this as Exception.
             this.Message = message;
         }
     }
