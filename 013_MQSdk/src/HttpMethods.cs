@@ -54,39 +54,55 @@ namespace MQSdk
         /// <param name="jsonData">Json data.</param>
         public static string Post(string url, string jsonData)
         {
-            HttpClient httpClient = CreateHttpClient(url);
-            var content = new StringContent(jsonData);
-            content.Headers.ContentType = MediaTypeHeaderValue.Parse("application/json");
-            // Blocks on Result; the status code is ignored, so error bodies are returned as text.
-            var r = httpClient.PostAsync(url, content).Result.Content.ReadAsStringAsync();
-            return r.Result;
+            using (HttpClient httpClient = CreateHttpClient(url))
+            using (var content = new StringContent(jsonData))
+            {
+                content.Headers.ContentType = MediaTypeHeaderValue.Parse("application/json");
+                // Blocks on Result; the status code is ignored, so error bodies are returned as text.
+                using (var response = httpClient.PostAsync(url, content).Result)
+                {
+                    var r = response.Content.ReadAsStringAsync();
+                    return r.Result;
+                }
+            }
         }
 
         public static string Post(string url)
         {
-            HttpClient httpClient = CreateHttpClient(url);
+            using (HttpClient httpClient = CreateHttpClient(url))
             // Sends an empty body labelled as JSON.
-            var content = new StringContent("");
-            content.Headers.ContentType = MediaTypeHeaderValue.Parse("application/json");
-            var r = httpClient.PostAsync(url, content).Result.Content.ReadAsStringAsync();
-            return r.Result;
+            using (var content = new StringContent(""))
+            {
+                content.Headers.ContentType = MediaTypeHeaderValue.Parse("application/json");
+                using (var response = httpClient.PostAsync(url, content).Result)
+                {
+                    var r = response.Content.ReadAsStringAsync();
+                    return r.Result;
+                }
+            }
         }
 
         public static string Post(string url, byte[] req)
         {
-            HttpClient httpClient = CreateHttpClient(url);
+            using (HttpClient httpClient = CreateHttpClient(url))
             // No content type is set for raw bytes.
-            var content = new ByteArrayContent(req);
-            var r = httpClient.PostAsync(url, content).Result.Content.ReadAsStringAsync();
-            return r.Result;
+            using (var content = new ByteArrayContent(req))
+            using (var response = httpClient.PostAsync(url, content).Result)
+            {
+                var r = response.Content.ReadAsStringAsync();
+                return r.Result;
+            }
         }
 
         public static string Get(string url)
         {
-            HttpClient httpClient = CreateHttpClient(url);
+            using (HttpClient httpClient = CreateHttpClient(url))
             // Blocks the calling thread; the status code is not checked.
-            var r = httpClient.GetAsync(url).Result.Content.ReadAsStringAsync();
-            return r.Result;
+            using (var response = httpClient.GetAsync(url).Result)
+            {
+                var r = response.Content.ReadAsStringAsync();
+                return r.Result;
+            }
         }
 
 
