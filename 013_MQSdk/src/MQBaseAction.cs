@@ -84,6 +84,7 @@ namespace MQSdk
                 this.cts.Cancel();
             }
             this.cts = new System.Threading.CancellationTokenSource();
+            var token = this.cts.Token;
             // Flags are reset under the same lock used by RaiseError and RaiseComplete.
             lock (this)
             {
@@ -110,9 +111,12 @@ namespace MQSdk
                     // ms.
                     while (Math.Abs(System.Environment.TickCount - this.startRequestTick) < req.Duration * 1000)
                     {
-                        if (this.cts.IsCancellationRequested)
+                        if (token.IsCancellationRequested)
                         {
-                            this.isWaitmode = false;
+                            if (this.cts.Token == token)
+                            {
+                                this.isWaitmode = false;
+                            }
                             TResponse r = new TResponse();
                             r.Code = 999;
                             r.Message = "操作已取消";
@@ -153,7 +157,7 @@ namespace MQSdk
                     r.Message = exc.Message;
                     return r;
                 }
-            }, cts.Token);
+            }, token);
         }
 
         public void Cancel()
