@@ -1162,7 +1162,13 @@ namespace SmartScan
         {
             // This runs only when Dispose was never called, because Dispose suppresses
             // finalization. It disconnects whatever helpers are still in the list.
-            ReleaseSinks();
+            try
+            {
+                ReleaseSinks();
+            }
+            catch (global::System.Exception)
+            {
+            }
         }
 
         /// <summary>
