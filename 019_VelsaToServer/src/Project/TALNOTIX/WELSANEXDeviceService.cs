@@ -29,9 +29,8 @@ namespace VelsaTo.Server.Project.TALNOTIX
             while (msg == "")
             {
                 TinyTerminalServiceApi.ResponseResult<object> irs = TALNOTIXApiService.ScanQrCode(10);
-                // Result is read before the status check, so a null Result throws here even on
-                // failure.
-                msg = irs.Result.ToString();
+                // Result is read before the status check; a missing Result is treated as empty.
+                msg = irs.Result == null ? "" : irs.Result.ToString();
                 VelsaTo.Common.MyLog.Log(msg);
                 if(irs.Status != TinyTerminalServiceApi.ResponseStatus.Success)
                 {
