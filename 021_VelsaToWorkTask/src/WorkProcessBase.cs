@@ -71,6 +71,7 @@ namespace VelsaTo.WorkTask
         /// </summary>
         public bool Work(object args)
         {
+            m_bSuccess = false;
             try
             {
                 // Steps run in order PreDoWork, DoWork, PostWork; PostWork only runs after DoWork
