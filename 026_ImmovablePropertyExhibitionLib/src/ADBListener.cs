@@ -68,12 +68,12 @@ namespace ImmovablePropertyExhibitionLib
                     appName = "com.android.settings/com.android.settings.Settings ";
                     break;
                 case AppType.ActivityPicker:
-                    // ActivityPicker and TextToSpeechSettings have no package/ prefix, so "am
-                    // start" gets a bare class name here.
-                    appName = "com.android.settings.ActivityPicker ";
+                    // ActivityPicker and TextToSpeechSettings are started with their package/
+                    // prefix, like Settings above.
+                    appName = "com.android.settings/com.android.settings.ActivityPicker ";
                     break;
                 case AppType.TextToSpeechSettings:
-                    appName = "com.android.settings.TextToSpeechSettings ";
+                    appName = "com.android.settings/com.android.settings.TextToSpeechSettings ";
                     break;
                 // For CloseApp only the package name is set, because "am force-stop" takes a
                 // package, not an activity.
@@ -863,8 +863,8 @@ namespace ImmovablePropertyExhibitionLib
                 if (value)
                 {
                     // Starting needs an open socket and a callback; otherwise the flag is turned
-                    // back off. If Socket is null this line throws, because it has no null check.
-                    if (!Socket.IsOpen || ScreenViewCallback == null)
+                    // back off, including when Socket is null.
+                    if (Socket == null || !Socket.IsOpen || ScreenViewCallback == null)
                     {
                         screenView = false;
                         return;
@@ -894,7 +894,16 @@ namespace ImmovablePropertyExhibitionLib
                         }
                         // The stream uses its own connection on PORT+1, so frames never mix with
                         // the command replies on PORT.
-                        SocketTool Socket = new SocketTool(ip, PORT + 1);
+                        SocketTool Socket;
+                        try
+                        {
+                            Socket = new SocketTool(ip, PORT + 1);
+                        }
+                        catch (SocketException)
+                        {
+                            screenView = false;
+                            return;
+                        }
                         try
                         {
                             while (screenView)
