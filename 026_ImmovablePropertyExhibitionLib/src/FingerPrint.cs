@@ -337,9 +337,12 @@ namespace ImmovablePropertyExhibitionLib
                 throw new Exception(GetErrMessage(ChannelCount));
             }
             // The capture window read here fixes mWidth and mHeight, which size every capture
-            // buffer; its result is not checked, so if the call fails both stay 0 and Capture
-            // returns an empty array.
+            // buffer; if the call fails the constructor throws.
             result = GetCaptWindow(mChannel, ref mOriginX, ref mOriginY, ref mWidth, ref mHeight);
+            if (result != 1)
+            {
+                throw new Exception(GetErrMessage(result));
+            }
             // The matching library is started after the device; the finalizer shuts it down before
             // closing the device, the reverse order.
             F_Begin();
