@@ -149,9 +149,9 @@ namespace ImmovablePropertyExhibitionLib
         {
 
             PDF oper = new PDF(pdfFile);
-            // Width is 75 and height keeps the image's proportions. A 300x120 image gives 300/75 =
-            // 4 and 120/4 = 30.
-            oper.SetStamp(435, 405, 75, image.Height / (image.Width / 75));
+            // Width is 75 and height keeps the image's proportions. A 300x120 image gives
+            // 120 * 75 / 300 = 30.
+            oper.SetStamp(435, 405, 75, image.Height * 75f / image.Width);
             oper.Draw(image, -1, -1, 0);
             oper.Save(saveFile);
         }
@@ -160,7 +160,7 @@ namespace ImmovablePropertyExhibitionLib
 
             PDF oper = new PDF(pdfFile);
             var image = Tools.ReadImageFile(imageFile);
-            oper.SetStamp(435, 405, 75, image.Height / (image.Width / 75));
+            oper.SetStamp(435, 405, 75, image.Height * 75f / image.Width);
             oper.Draw(image, -1, -1, 0);
             oper.Save(saveFile);
         }
