@@ -51,8 +51,10 @@ namespace ImmovablePropertyExhibitionLib
             IAsyncResult res = Socket.BeginConnect(ServerIP, ServerPort, null, null) ;
             if (!res.AsyncWaitHandle.WaitOne(300))
             {
-                Socket.EndConnect(res);
+                Socket.Close();
+                throw new SocketException((int)SocketError.TimedOut);
             }
+            Socket.EndConnect(res);
         }
         ~SocketTool()
         {
