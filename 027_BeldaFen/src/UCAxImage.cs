@@ -320,6 +320,10 @@ namespace BeldaFen
 
                 DoEdit();
 
+                if (!m_bEnableUndo && DoSave(m_strTmpFileName, m_ImgFormat))
+                {
+                    m_b90Angle = false;
+                }
 
                 // After a crop the picture has a new size, so the fit factor is worked out again
                 // from the snapshot just taken.
@@ -525,6 +529,7 @@ namespace BeldaFen
             {
                 // The edits are written to the temp copy first and then copied over the original.
                 // Only after that is AfterImageSaved told the original's path.
+                m_b90Angle = false;
                 File.Copy(m_strTmpFileName, m_strFileName, true);
 
                 if (null != AfterImageSaved)
@@ -827,8 +832,8 @@ namespace BeldaFen
             int iWidth;
 
             // With undo on, the size is read from the current snapshot, which already holds any
-            // rotation. With undo off, it is read from the file on disk, which is never changed
-            // before saving, so m_b90Angle is used to swap width and height.
+            // rotation. With undo off, it is read from the working copy, which holds no quarter
+            // turn made since the last save or crop, so m_b90Angle is used to swap width and height.
             if (m_bEnableUndo)
             {
                 // Returns 1.0 when no picture is loaded, so a call made before opening does not
@@ -859,7 +864,7 @@ namespace BeldaFen
             iHeight = pnlScan.Height;
             iWidth = pnlScan.Width;
 
-            Image img1 = Image.FromFile(m_strFileName);
+            Image img1 = Image.FromFile(m_strCurImagePath);
             int iPic_Height1 = 0;
             int iPic_Width1 = 0;
             if (!m_b90Angle)
@@ -906,6 +911,12 @@ namespace BeldaFen
             int iPic_Height = img.Height;
             int iPic_Width = img.Width;
             img.Dispose();
+            if (!m_bEnableUndo && m_b90Angle)
+            {
+                int iSwap = iPic_Height;
+                iPic_Height = iPic_Width;
+                iPic_Width = iSwap;
+            }
 
 
             int iPicResized_Height = (int)(iPic_Height * dFactor);
