@@ -372,7 +372,7 @@ namespace BelreMex
                     channelMessage = socketClient.sendMessages(channelMessage);
                     if (channelMessage != null)
                     {
-                        channelMessage.setStatusCode(System.Text.Encoding.Default.GetString(channelMessage.getHead()).Trim());
+                        channelMessage.setStatusCode(System.Text.Encoding.UTF8.GetString(channelMessage.getHead()).IndexOf("{") != -1 ? "200" : System.Text.Encoding.Default.GetString(channelMessage.getHead()).Trim());
                     }
 
                 }
