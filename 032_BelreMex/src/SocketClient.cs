@@ -45,8 +45,7 @@ namespace BelreMex
 
         /// <summary>
         /// Returns null when the reply body length is zero or less, even though the header was
-        /// read. If any step throws, the error goes to the console and a partly filled message is
-        /// returned, so callers must handle both outcomes.
+        /// read. If any step throws, the error goes to the console and is thrown on to the caller.
         /// </summary>
         public ChannelMessage sendMessages(ChannelMessage message)
         {
@@ -83,8 +82,7 @@ namespace BelreMex
                     switch (i)
                     {
                         case 0://读取报文头长度，
-                            lenBytes = new byte[4];
-                            networkStreamRev.Read(lenBytes, 0, 4);
+                            lenBytes = readFully(networkStreamRev, 4);
                             headBodyLen = ChannelUtil.byteToInt(lenBytes);
                             headLen = headBodyLen;
                             break;
@@ -93,8 +91,7 @@ namespace BelreMex
                             respMessage.setHead(lenBytes);
                             break;
                         case 2://读取报文体的长度
-                            lenBytes = new byte[4];
-                            networkStreamRev.Read(lenBytes, 0, 4);
+                            lenBytes = readFully(networkStreamRev, 4);
                             headBodyLen = ChannelUtil.byteToInt(lenBytes);
                             respMessage.setBodyLength(headBodyLen);
                             break;
@@ -110,6 +107,7 @@ namespace BelreMex
             catch (Exception ex)
             {
                 Console.WriteLine(ex.ToString());
+                throw;
             }
             finally
             {
@@ -181,13 +179,13 @@ namespace BelreMex
                 networkStreamRev = tcpClient.GetStream();
                 int stateId = 1;
                 int headSize = 4;
-                // One 4-byte buffer is reused for every header field, so each field must be
-                // decoded before the next Read.
+                // Each header field is read into a 4-byte buffer and must be decoded before the
+                // next read.
                 byte[] byteSource = new byte[headSize];
 
                 for (int i = 0; i < 4; i++)
                 {
-                    networkStreamRev.Read(byteSource, 0, headSize);
+                    byteSource = readFully(networkStreamRev, headSize);
                     switch (i)
                     {
                         case 0:
@@ -223,11 +221,11 @@ namespace BelreMex
                 }
                 // On success the header is followed by the parameter count, the parameter byte
                 // length, and that many bytes.
-                networkStreamRev.Read(byteSource, 0, headSize);
+                byteSource = readFully(networkStreamRev, headSize);
                 Array.Reverse(byteSource);
                 int paramNum = BitConverter.ToInt32(byteSource, 0);
                 respMessage.setParamNum(paramNum);
-                networkStreamRev.Read(byteSource, 0, headSize);
+                byteSource = readFully(networkStreamRev, headSize);
                 Array.Reverse(byteSource);
                 int paramLen = BitConverter.ToInt32(byteSource, 0);
                 respMessage.setParamLen(paramLen);
@@ -242,6 +240,7 @@ namespace BelreMex
             catch (Exception ex)
             {
                 Console.WriteLine(ex.ToString());
+                throw;
             }
             finally
             {
