@@ -7,10 +7,10 @@ namespace BelreMex.anysign
 		private const long serialVersionUID = 2228304657456887645L;
 
 		/// <summary>
-		/// In .NET custom formats "hh" is the 12-hour clock, and this pattern has no AM/PM marker.
-		/// So 14:05 renders as "02时05分".
+		/// In .NET custom formats "HH" is the 24-hour clock, so no AM/PM marker is needed.
+		/// So 14:05 renders as "14时05分".
 		/// </summary>
-		private string Format = "yyyy年MM月dd日 hh时mm分";
+		private string Format = "yyyy年MM月dd日 HH时mm分";
 
 		private string Pos = "2";
 
