@@ -342,7 +342,16 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
                 });
                 #endregion
 
-            });
+            }).ContinueWith(t =>
+            {
+                Exception taskEx = t.Exception.GetBaseException();
+                MyLog.Log("推送签章材料异常:" + taskEx.ToString());
+                this.Dispatcher.BeginInvoke(new Action(() =>
+                {
+                    _loading.Visibility = Visibility.Collapsed;
+                    MessageHelper.instanse.Show("异常", "推送签章材料异常：" + taskEx.Message, NotificationImage.Error);
+                }));
+            }, TaskContinuationOptions.OnlyOnFaulted);
         }
         catch (Exception ex)
         {
@@ -622,8 +631,8 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
 
                 #region 给OA发送短信
                 // The SMS step runs even when the upload failed or the dialog was cancelled. It
-                // uses the first row's WCBSMS column, and the host must have set sendMessage
-                // before this point.
+                // uses the first row's WCBSMS column; an empty table, a missing message or an
+                // unset sendMessage sends nothing.
                 Task.Run(() => PushTip.Dispatcher.BeginInvoke(new Action(() =>
                 {
                     #region 调用WebAPI的“GetYwxx”接口获取业务信息
@@ -642,7 +651,8 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
                     #endregion
 
                     DataTable dtYwxx = JsonConvert.DeserializeObject(dataResult.Result, typeof(DataTable)) as DataTable;
-                    sendMessage((string)dtYwxx.Rows[0]["WCBSMS"]);
+                    string wcbsms = dtYwxx != null && dtYwxx.Rows.Count > 0 ? dtYwxx.Rows[0]["WCBSMS"] as string : null;
+                    if (wcbsms != null) sendMessage?.Invoke(wcbsms);
                 })));
 
                 #endregion
@@ -750,7 +760,8 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
                             #endregion
 
                             DataTable dtYwxx = JsonConvert.DeserializeObject(dataResult.Result, typeof(DataTable)) as DataTable;
-                            sendMessage((string)dtYwxx.Rows[0]["WCBSMS"]);
+                            string wcbsms = dtYwxx != null && dtYwxx.Rows.Count > 0 ? dtYwxx.Rows[0]["WCBSMS"] as string : null;
+                            if (wcbsms != null) sendMessage?.Invoke(wcbsms);
                         })));
                         #endregion
                     }
@@ -1012,7 +1023,8 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
 
                                 DataTable dtYwxx = JsonConvert.DeserializeObject(dataResult.Result, typeof(DataTable)) as DataTable;
 
-                                sendMessage((string)dtYwxx.Rows[0]["WCBSMS"]);
+                                string wcbsms = dtYwxx != null && dtYwxx.Rows.Count > 0 ? dtYwxx.Rows[0]["WCBSMS"] as string : null;
+                                if (wcbsms != null) sendMessage?.Invoke(wcbsms);
                             })));
                             #endregion
                         }
@@ -1036,7 +1048,16 @@ public partial class PrintSignatureUI : System.Windows.Controls.UserControl
                 {
                     _loading.Visibility = Visibility.Collapsed;
                 })));
-            });
+            }).ContinueWith(t =>
+            {
+                Exception taskEx = t.Exception.GetBaseException();
+                MyLog.Log("取回签章材料异常:" + taskEx.ToString());
+                this.Dispatcher.BeginInvoke(new Action(() =>
+                {
+                    _loading.Visibility = Visibility.Collapsed;
+                    MessageHelper.instanse.Show("异常", "取回签章材料异常：" + taskEx.Message, NotificationImage.Error);
+                }));
+            }, TaskContinuationOptions.OnlyOnFaulted);
             #endregion
 
         }

@@ -96,9 +96,10 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
 
         private void Btn_ShowDetails_Click(object sender, RoutedEventArgs e)
         {
-            // The button's row must be the selected row; the index is read from SelectedIndex, not
-            // from the button's DataContext, and -1 throws when nothing is selected.
-            UserInfoModel model = ((ObservableCollection<UserInfoModel>)this.dataGrid.DataContext)[this.dataGrid.SelectedIndex];
+            // The row is read from the clicked button's DataContext, so neither the selection nor
+            // the sort order matters.
+            UserInfoModel model = (sender as FrameworkElement)?.DataContext as UserInfoModel;
+            if (model == null) return;
 
             OneUserCertificationInfoUI SettingUI = new OneUserCertificationInfoUI
             {
