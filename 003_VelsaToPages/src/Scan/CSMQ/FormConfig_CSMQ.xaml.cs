@@ -93,13 +93,13 @@ namespace VelsaTo.Pages.Scan.CSMQ
         {
             this.config.CameraIndex[0] = this.cbxCamera.SelectedIndex;
             this.config.ResultionIndex[0] = this.cbxResolution.SelectedIndex;
-            // Needs a selection in both camera boxes, since SelectedValue is dereferenced; the
-            // same applies below.
-            this.config.Name[0] = this.cbxCamera.SelectedValue.ToString();
+            // Stores an empty name if no camera is selected, which happens when no devices are
+            // listed; the same applies below.
+            this.config.Name[0] = Convert.ToString(this.cbxCamera.SelectedValue);
 
             this.config.CameraIndex[1] = this.cbxCamera_S.SelectedIndex;
             this.config.ResultionIndex[1] = this.cbxResolution_S.SelectedIndex;
-            this.config.Name[1] = this.cbxCamera_S.SelectedValue.ToString();
+            this.config.Name[1] = Convert.ToString(this.cbxCamera_S.SelectedValue);
 
             // Enum.Parse throws if no rotation is selected or the text is not an enum name.
             this.config.MainCameraRotate = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), this.cbxRotate.SelectedItem.ToString());
