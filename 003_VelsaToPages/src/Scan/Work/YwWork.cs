@@ -91,6 +91,7 @@ namespace VelsaTo.Pages.Scan.Work
                     dStest.ReadXml(System.Xml.XmlReader.Create(strReader, new System.Xml.XmlReaderSettings { DtdProcessing = System.Xml.DtdProcessing.Prohibit, XmlResolver = null }), XmlReadMode.Auto);
                     strReader.Close();
                     strReader.Dispose();
+                    if (dStest.Tables.Count == 0) return new List<ImageInfo>();
                     System.Data.DataTable dt = dStest.Tables[0];
                     dt.AcceptChanges();
                     var listImages = new List<ImageInfo>();
@@ -121,7 +122,7 @@ namespace VelsaTo.Pages.Scan.Work
                                     MessageHelper.instanse.Warning("失败", HttpHelper.LastError + "【" + fn + "】");
                                     continue;
                                 }
-                                ImageInfo imgInfo = new ImageInfo { DJBH = DJBH, CLID = clid, NeedUpLoad = false, FilePath = localFileName, IMGID = imgid, XH = int.Parse(dr["xh"].ToString()) };
+                                ImageInfo imgInfo = new ImageInfo { DJBH = strDJBH, CLID = clid, NeedUpLoad = false, FilePath = localFileName, IMGID = imgid, XH = int.Parse(dr["xh"].ToString()) };
                                 listImages.Add(imgInfo);
                             }
                         }
