@@ -98,9 +98,9 @@ namespace ImmovablePropertyExhibitionLib
 
             public bool HasFingerData()
             {
-                // An empty array counts as no finger data, and so does data whose first two bytes
-                // are both zero.
-                return FingerData.Length != 0 && (FingerData[0] != 0 || FingerData[1] != 0);
+                // A missing or empty array counts as no finger data, and so does data whose first
+                // two bytes are both zero.
+                return FingerData != null && FingerData.Length != 0 && (FingerData[0] != 0 || (FingerData.Length > 1 && FingerData[1] != 0));
             }
             public byte[] FingerData;
         }

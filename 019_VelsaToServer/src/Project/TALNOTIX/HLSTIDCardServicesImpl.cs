@@ -90,12 +90,10 @@ namespace VelsaTo.Server.Project.TALNOTIX
             info.PhotoB64 = module.photo;
             // The photo must be valid Base64, or FormatException is thrown.
             info.PhotoOfByte = Convert.FromBase64String(module.photo);
-            using (MemoryStream ms = new MemoryStream(info.PhotoOfByte))
-            {
-                // Image.FromStream needs its stream kept open while the image is in use, and this
-                // stream is closed when the using block ends.
-                info.PhotoOfImage = Image.FromStream(ms);
-            }
+            // Image.FromStream needs its stream kept open while the image is in use, so this
+            // stream is left open.
+            MemoryStream ms = new MemoryStream(info.PhotoOfByte);
+            info.PhotoOfImage = Image.FromStream(ms);
             // Every read writes to the same file, so each card's photo replaces the one before.
             info.PhotoPath = strPhotoPath + @"temp\photo\talnotix.bmp";
             MyIO.SaveFile(info.PhotoPath, info.PhotoOfByte);
