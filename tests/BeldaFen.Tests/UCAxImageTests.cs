@@ -66,6 +66,27 @@ public class UCAxImageTests : IDisposable
     }
 
     [Fact]
+    public void Crop_SizesThePictureToTheCroppedPart()
+    {
+        Assert.True(m_view.OpenPic(m_file));
+        Click("toolBtnClip");
+        ClickPicture(10, 10);
+        ClickPicture(70, 50);
+
+        Assert.Equal(new Size(60, 40), Field<Control>(m_view, "m_aximg").Size);
+    }
+
+    [Fact]
+    public void RotateThenOriginalSize_KeepsTheTurnedShape()
+    {
+        Assert.True(m_view.OpenPic(m_file));
+        Click("toolBtnRotateR");
+        Click("toolBtnZoomOri");
+
+        Assert.Equal(new Size(100, 200), Field<Control>(m_view, "m_aximg").Size);
+    }
+
+    [Fact]
     public void DeskewByVerticalLine_TurnsAQuarter()
     {
         Assert.True(m_view.OpenPic(m_file));

@@ -79,6 +79,25 @@ namespace BelreMex.Tests
         }
 
         [Fact]
+        public void ReplyLengthsInTwoSegments_AreReadWhole()
+        {
+            using (var peer = new SignServerPeer { SplitLengths = true })
+            {
+                ChannelMessage reply = new AnySignClientTool("127.0.0.1", peer.Port).anyWriteEncPackage(new byte[] { 1, 2, 3 });
+
+                Assert.Equal("200", reply.getStatusCode());
+                Assert.Equal(new byte[] { 1, 2, 3 }, reply.getMessageBodyReferenceList().Single().getFileBty());
+            }
+        }
+
+        [Fact]
+        public void ReplyCutBeforeBody_Is408()
+        {
+            using (var peer = new SignServerPeer { CutBeforeBody = true })
+                Assert.Equal("408", new AnySignClientTool("127.0.0.1", peer.Port).anyWriteEncPackage(new byte[] { 1, 2, 3 }).getStatusCode());
+        }
+
+        [Fact]
         public void AnyWriteEncPackage_OverTheConfiguredSize_IsRefusedUnsent()
         {
             // PDFClientSysConfig.properties beside the tests sets maxEncryptPackageSize=1 (MB).

@@ -24,6 +24,10 @@ namespace BelreMex.Tests
         readonly Dictionary<string, byte[]> pdfs = new Dictionary<string, byte[]>();
         public readonly List<JObject> Requests = new List<JObject>();
         public int Port => ((IPEndPoint)listener.LocalEndpoint).Port;
+        /// <summary>Each reply length field goes out in two pieces, 100 ms apart.</summary>
+        public bool SplitLengths;
+        /// <summary>The reply ends after the body length: the connection closes before the body.</summary>
+        public bool CutBeforeBody;
 
         public SignServerPeer()
         {
@@ -101,15 +105,24 @@ namespace BelreMex.Tests
             return data;
         }
 
-        static void Write(NetworkStream stream, string head, string body) => Write(stream, head, Encoding.UTF8.GetBytes(body));
+        void Write(NetworkStream stream, string head, string body) => Write(stream, head, Encoding.UTF8.GetBytes(body));
 
-        static void Write(NetworkStream stream, string head, byte[] body)
+        void Write(NetworkStream stream, string head, byte[] body)
         {
             foreach (byte[] block in new[] { Encoding.UTF8.GetBytes(head), body })
             {
                 byte[] length = BitConverter.GetBytes(block.Length);
                 Array.Reverse(length);
-                stream.Write(length, 0, 4);
+                if (SplitLengths)
+                {
+                    stream.Write(length, 0, 2);
+                    Thread.Sleep(100);
+                    stream.Write(length, 2, 2);
+                }
+                else
+                    stream.Write(length, 0, 4);
+                if (CutBeforeBody && block == body)
+                    return;
                 stream.Write(block, 0, block.Length);
             }
         }

@@ -108,6 +108,16 @@ namespace ImmovablePropertyExhibitionLib.Tests
             Send(() => result = Listener.ServiceEvaluation, "not json");
             Assert.Equal(ServiceEvaluationType.None, result);
         }
+
+        [Fact]
+        public void ScreenView_StreamPortNotListening_TurnsOff()
+        {
+            // The tablet answers the start; nothing listens on the stream port (InstancePort + 1).
+            Listener.ScreenViewCallback = b => { };
+            Send(() => Listener.ScreenView = true, "");
+            for (int i = 0; i < 50 && Listener.ScreenView; i++) Thread.Sleep(100);
+            Assert.False(Listener.ScreenView);
+        }
     }
 
     public class PdfTests

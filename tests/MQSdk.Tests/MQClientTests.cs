@@ -137,6 +137,18 @@ namespace MQSdk.Tests
         }
 
         [Fact]
+        public void StartAsyncAgainCancelsTheEarlierWait()
+        {
+            terminal.Push = null;
+            var action = MQClient.Instane.CreateAction<MQIdCardReadAction>();
+            var first = action.StartAsync(new MQIdCardReadRequest { DocNo = "C001", Duration = 3 });
+            Thread.Sleep(500);
+            var second = action.StartAsync(new MQIdCardReadRequest { DocNo = "C002", Duration = 1 });
+            Assert.Equal(999, first.Result.Code);
+            Assert.Equal(500, second.Result.Code);
+        }
+
+        [Fact]
         public void StartAsyncGives999OnLocalError()
         {
             // Nothing listens on port 1: the command itself fails on this side.

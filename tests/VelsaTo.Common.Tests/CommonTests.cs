@@ -169,6 +169,22 @@ namespace VelsaTo.Common.Tests
         }
 
         [Fact]
+        public void MyString_GetQueryString_DoesNotMatchAKeyEndingInTheName()
+        {
+            Assert.Equal("7", MyString.GetQueryString("userid=5&id=7", "id"));
+        }
+
+        [Fact]
+        public void MyIO_ReadFileAByte_ReadsAFileOpenForReadingElsewhere()
+        {
+            File.WriteAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "open.pdf"), new byte[] { 1, 2, 3 });
+            using (new FileStream(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "open.pdf"), FileMode.Open, FileAccess.Read, FileShare.Read))
+            {
+                Assert.Equal(new byte[] { 1, 2, 3 }, MyIO.ReadFileAByte("open.pdf"));
+            }
+        }
+
+        [Fact]
         public void BJCA_ErrorCode_GetMsg_MatchesExactCodes()
         {
             Assert.Equal("连接服务器错误", VelsaTo.Common.Models.Project.XX_BJCA.BJCA_ErrorCode.GetMsg("400"));

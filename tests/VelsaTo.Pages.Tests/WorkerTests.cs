@@ -86,6 +86,28 @@ namespace VelsaTo.Pages.Tests
         }
 
         [Fact]
+        public void Photo_ImagesOfARelatedCaseCarryThatCase_AndAFailedDownloadIsLeftOut()
+        {
+            const string list = "<NewDataSet><Table><imgid>p1</imgid><picturename>1.jpg</picturename><xh>1</xh></Table><Table><imgid>p2</imgid><picturename>2.jpg</picturename><xh>2</xh></Table></NewDataSet>";
+            using (var server = new Loopback((c, body) => c.Request.Url.AbsolutePath.EndsWith("GetScanPhotoList")
+                ? "{\"State\":1,\"Result\":\"" + list + "\"}" : c.Request.Url.Query.Contains("p2") ? null : "JPEGDATA"))
+            {
+                string dir = Path.Combine(Path.GetTempPath(), "photo" + Guid.NewGuid().ToString("N"));
+                Directory.CreateDirectory(dir);
+                try
+                {
+                    var yw = new YwWork_Photo(HttpUtility.ParseQueryString("DJBH=D001")) { m_strDJBH = "D001", m_strHost = server.Url };
+                    // The page asks for a related case's images; uploads later go to the case each entry carries.
+                    var images = yw.GetFileImages(dir, "D002", "XM1");
+                    Assert.Single(images);
+                    Assert.Equal("p1", images[0].IMGID);
+                    Assert.Equal("D002", images[0].DJBH);
+                }
+                finally { Directory.Delete(dir, true); }
+            }
+        }
+
+        [Fact]
         public void WorkerHost_FromOriginElseHostnameAndPort_AndOneRunningWorkerAType()
         {
             var byOrigin = new WorkBase.WorkBase { QueryString = Query("http://127.0.0.1:8080") };
