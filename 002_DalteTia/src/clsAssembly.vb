@@ -14,8 +14,7 @@ Public Class clsAssembly
             Dim t As Type = curAss.GetType("DalteTia.WebService.DynamicWebCalling" & "." & ClassName, True, True)
             Dim c As Object = Activator.CreateInstance(t)
             Dim method As System.Reflection.MethodInfo = t.GetMethod(MethodName)
-            Dim value As Object = method.Invoke(c, args)
-            Return value
+            Return method.Invoke(c, args)
         Catch ex As Exception
             Return Nothing
         End Try

@@ -824,9 +824,7 @@ Public Class clsDataSource
         ' A fresh view has no filter, and the default row state filter leaves out deleted
         ' rows. Distinctness covers the listed columns together.
         Dim dv As New DataView(dataTable)
-        Dim dtDistinct As DataTable
-        dtDistinct = dv.ToTable(True, strCols)
-        Return dtDistinct
+        Return dv.ToTable(True, strCols)
     End Function
     ''' <summary>
     '''从Datarview获得不重复的列值

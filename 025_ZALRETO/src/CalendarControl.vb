@@ -165,9 +165,7 @@ Public Class CalendarControl
     ''' <remarks></remarks>
     Private Function GetFirstDayOfMonth(ByVal dateT As Date) As Date
         '返回某个月的第一天
-        Dim dateB As Date
-        dateB = Date.Parse(dateT.Year.ToString + "-" + dateT.Month.ToString + "-01")
-        Return dateB
+        Return Date.Parse(dateT.Year.ToString + "-" + dateT.Month.ToString + "-01")
     End Function
     ''' <summary>
     '''  获取指定日期的那个月的最后一天日期 
@@ -178,9 +176,7 @@ Public Class CalendarControl
     Private Function GetLastDayOfMonth(ByVal dateT As Date) As Date
         '返回某个月的最后一天
         Dim days As Integer = DateTime.DaysInMonth(dateT.Year, dateT.Month)
-        Dim dateD As Date
-        dateD = Date.Parse(dateT.Year.ToString + "-" + dateT.Month.ToString + "-" + days.ToString)
-        Return dateD
+        Return Date.Parse(dateT.Year.ToString + "-" + dateT.Month.ToString + "-" + days.ToString)
     End Function
 
     ''' <summary>

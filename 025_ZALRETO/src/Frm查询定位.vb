@@ -237,8 +237,7 @@ Public Class Frm查询定位
 
 #Region "获得当前查询列"
     Private Function GetSearchColIndex() As String
-        Dim strColIndex As String = CStr(cboSearchCol.SelectedValue)
-        Return strColIndex
+        Return CStr(cboSearchCol.SelectedValue)
     End Function
 #End Region
 

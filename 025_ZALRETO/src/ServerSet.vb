@@ -230,8 +230,7 @@ Public Class ServerSet
         Get
             ' This returns the raw INI value with no default, so it is empty until the
             ' settings have been saved once.
-            Dim strHost As String = GetIniKey(m_strServerSetFile, Section, Host)
-            Return strHost
+            Return GetIniKey(m_strServerSetFile, Section, Host)
         End Get
     End Property
 

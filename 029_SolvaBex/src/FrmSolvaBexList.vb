@@ -56,8 +56,7 @@ Public Class FrmSolvaBexList
     ''' </summary>
     Protected Overridable Function GetCellFileName(ByVal pNode As TreeNode) As String
         Dim aryTag As Object() = pNode.Tag
-        Dim strFileName As String = aryTag(1)
-        Return strFileName
+        Return aryTag(1)
     End Function
     ''' <summary>
     ''' Stops at the first failure and copies the operation's error into LastError.

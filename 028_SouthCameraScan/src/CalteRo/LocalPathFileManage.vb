@@ -500,8 +500,7 @@ Public Class LocalPathFileManage
     ''' PDF合成中,扫描临时文件目录
     ''' </summary>
     Public Function GetScanTempFolder() As String
-        Dim strFolder As String = String.Format("{0}\temp\", GetLocalFileDir(String.Empty))
-        Return strFolder
+        Return String.Format("{0}\temp\", GetLocalFileDir(String.Empty))
     End Function
 
     ''' <summary>
