@@ -368,7 +368,7 @@ Public Class Frm数据修改
         ' Splits the form width into three equal gaps around the two buttons. With a width of 400
         ' and buttons of 75, the gap is (400 - 150) / 3 = 83, so OK sits at 83 and Cancel at 83 *
         ' 2 + 75 = 241.
-        iStartPosX = (m_iMaxWidth - (CType(btnOKSize.Width, Integer) * 2)) / 3
+        iStartPosX = (m_iMaxWidth - (btnOKSize.Width * 2)) / 3
         With Me.btnOK
             .Location = New Drawing.Point(iStartPosX, iStartPosY)
             .Visible = True
@@ -378,7 +378,7 @@ Public Class Frm数据修改
         End With
 
         With Me.btnCancel
-            .Location = New Drawing.Point((CType(iStartPosX, Integer) * 2) + btnOKSize.Width, iStartPosY)
+            .Location = New Drawing.Point((iStartPosX * 2) + btnOKSize.Width, iStartPosY)
             .Visible = True
         End With
 
