@@ -62,8 +62,8 @@ namespace VelsaTo.infrastructure
             {
                 // The argument must be an absolute URI; anything else throws here and is reported
                 // through the generic "异常" message below.
-                Uri mojum = new Uri(strArgs);
-                string strQuery = mojum.Query;
+                Uri uri = new Uri(strArgs);
+                string strQuery = uri.Query;
                 NameValueCollection nvcQuery =
                     HttpUtility.ParseQueryString(strQuery);
                 // User and token are stored before the command is checked, so even an unknown
