@@ -90,7 +90,6 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
         /// <param name="e"></param>
         private void Btn_ShowDetails_Click(object sender, RoutedEventArgs e)
         {
-            ObservableCollection<UserInfoModel> obLst = dataGrid.DataContext as ObservableCollection<UserInfoModel>;
             // The clicked button sits in a row, and that row's item is read from the button's
             // data context, so neither the selection nor the sort order matters.
             UserInfoModel model = (sender as FrameworkElement)?.DataContext as UserInfoModel;
