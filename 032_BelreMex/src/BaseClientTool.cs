@@ -323,7 +323,7 @@ namespace BelreMex
                 Console.WriteLine(e.ToString());
                 // "400" marks a connect failure, kept apart from the "408" used for send or
                 // receive failures.
-                channelMessage.setStatusCode("400");
+                channelMessage.setStatusCode(ErrorCode.CONNECT_TIMEOUT_ERROR);
                 return channelMessage;
             }
             try
@@ -345,7 +345,7 @@ namespace BelreMex
                 if (System.Text.Encoding.UTF8.GetString(channelMessage.getHead()).IndexOf("{") != -1)
                 {
 
-                    channelMessage.setStatusCode("200");
+                    channelMessage.setStatusCode(ErrorCode.SUCCESS);
 
 
                 }
@@ -372,14 +372,14 @@ namespace BelreMex
                     channelMessage = socketClient.sendMessages(channelMessage);
                     if (channelMessage != null)
                     {
-                        channelMessage.setStatusCode(System.Text.Encoding.UTF8.GetString(channelMessage.getHead()).IndexOf("{") != -1 ? "200" : System.Text.Encoding.Default.GetString(channelMessage.getHead()).Trim());
+                        channelMessage.setStatusCode(System.Text.Encoding.UTF8.GetString(channelMessage.getHead()).IndexOf("{") != -1 ? ErrorCode.SUCCESS : System.Text.Encoding.Default.GetString(channelMessage.getHead()).Trim());
                     }
 
                 }
                 catch (Exception e1)
                 {
                     Console.WriteLine(e1.ToString());
-                    channelMessage.setStatusCode("408");
+                    channelMessage.setStatusCode(ErrorCode.REQUEST_TIMEOUT_ERROR);
                 }
             }
 
@@ -398,7 +398,7 @@ namespace BelreMex
             catch (Exception e)
             {
                 Console.WriteLine(e.ToString());
-                responseMessage_data.setStatusCode("400");
+                responseMessage_data.setStatusCode(ErrorCode.CONNECT_TIMEOUT_ERROR);
                 return responseMessage_data;
             }
             try
@@ -459,7 +459,7 @@ namespace BelreMex
             catch (Exception e)
             {
                 Console.WriteLine(e.ToString());
-                responseMessage_data.setStatusCode("408");
+                responseMessage_data.setStatusCode(ErrorCode.REQUEST_TIMEOUT_ERROR);
             } 
             return responseMessage_data;
         }
@@ -475,7 +475,7 @@ namespace BelreMex
             catch (Exception e)
             {
                 Console.WriteLine(e.ToString());
-                responseMessage_data.setStatusCode("400");
+                responseMessage_data.setStatusCode(ErrorCode.CONNECT_TIMEOUT_ERROR);
                 return responseMessage_data;
             }
             try
@@ -537,7 +537,7 @@ namespace BelreMex
             catch (Exception e)
             {
                 Console.WriteLine(e.ToString());
-                responseMessage_data.setStatusCode("408");
+                responseMessage_data.setStatusCode(ErrorCode.REQUEST_TIMEOUT_ERROR);
             }
 
             return responseMessage_data;
