@@ -125,7 +125,6 @@ namespace BelreMex
                     tcpClient.Close();
                 }
             }
-            return respMessage;
         }
         public void setRespTimeout(int respTimeout)
         {
@@ -181,7 +180,7 @@ namespace BelreMex
                 int headSize = 4;
                 // Each header field is read into a 4-byte buffer and must be decoded before the
                 // next read.
-                byte[] byteSource = new byte[headSize];
+                byte[] byteSource;
 
                 for (int i = 0; i < 4; i++)
                 {
@@ -258,7 +257,6 @@ namespace BelreMex
                     tcpClient.Close();
                 }
             }
-            return respMessage;
         }
     }
 }
