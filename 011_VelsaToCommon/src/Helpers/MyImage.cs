@@ -345,12 +345,10 @@ namespace VelsaTo.Common.Helpers
         {
             byte[] arr = Convert.FromBase64String(imgStr);
             MemoryStream ms = new MemoryStream(arr);
-            {
-                // The stream is left open because GDI+ needs it for the lifetime of a
-                // stream-backed Image.
-                System.Drawing.Image img = System.Drawing.Image.FromStream(ms);
-                return img;
-            }
+            // The stream is left open because GDI+ needs it for the lifetime of a
+            // stream-backed Image.
+            System.Drawing.Image img = System.Drawing.Image.FromStream(ms);
+            return img;
         }
     }
 }
