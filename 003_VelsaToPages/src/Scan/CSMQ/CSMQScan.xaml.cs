@@ -585,7 +585,7 @@ namespace VelsaTo.Pages.Scan.CSMQ
 
                 string strErrorMsg = string.Empty;
 
-                Dictionary<string, List<ImageInfo>> imageDicList = m_curPFM.DicImageList as Dictionary<string, List<ImageInfo>>;
+                Dictionary<string, List<ImageInfo>> imageDicList = m_curPFM.DicImageList;
                 string strDJBH = m_curPFM.DJBH;
 
                 // Only the selected CLID of the current DJBH manager is processed. A material with
