@@ -142,7 +142,6 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                     {
                         Task.Run(() =>
                         {
-                            ((Action)(() =>
                             {
                                 string url = HttpHelper.Origin + ApiUrl.WriteRzbdxx;
                                 // Sends the raw reader output unchanged as xmlrzbd; the photos are
@@ -197,7 +196,7 @@ namespace VelsaTo.Pages.Project.ObveBex.MianQian
                                     });
 
                                 }
-                            }))();
+                            }
                         });
                     }
                     else

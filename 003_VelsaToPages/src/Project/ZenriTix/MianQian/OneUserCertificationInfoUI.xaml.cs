@@ -161,7 +161,6 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                         {
                             // This block runs on the pool thread, so the synchronous POST does
                             // not hold the window; screen updates go through the Dispatcher.
-                            ((Action)(() =>
                             {
 
                                 var urlDevice = HttpHelper.Origin + ApiUrl.XX_WriteRzbdxx;
@@ -232,7 +231,7 @@ namespace VelsaTo.Pages.Project.ZenriTix.MianQian
                                         });
                                    });
                                 }
-                            }))();
+                            }
                         });
                     }
                     else
