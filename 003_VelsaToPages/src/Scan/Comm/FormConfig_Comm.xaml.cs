@@ -87,8 +87,11 @@ namespace VelsaTo.Pages.Scan.Comm
 
             // The rotation is shown from, and saved to, the main camera's slot, because the camera
             // pages look it up by device index; slot 0 is used when that index has no slot.
-            cbxRotate.SelectedItem = config.CameraRotate[cbxCamera.SelectedIndex > 0 && cbxCamera.SelectedIndex < config.CameraRotate.Length ? cbxCamera.SelectedIndex : 0].ToString();
+            cbxRotate.SelectedItem = config.CameraRotate[RotateSlot].ToString();
         }
+
+        // The main camera's slot in CameraRotate, or slot 0 when that index has no slot.
+        private int RotateSlot => cbxCamera.SelectedIndex > 0 && cbxCamera.SelectedIndex < config.CameraRotate.Length ? cbxCamera.SelectedIndex : 0;
 
         private void btnSave_Click(object sender, RoutedEventArgs e)
         {
@@ -106,7 +109,7 @@ namespace VelsaTo.Pages.Scan.Comm
             config.Name[1] = cbxCamera_S.SelectedIndex == -1 ? "NULL" : videoDevices[cbxCamera_S.SelectedIndex].Name;
 
             //旋转
-            config.CameraRotate[cbxCamera.SelectedIndex > 0 && cbxCamera.SelectedIndex < config.CameraRotate.Length ? cbxCamera.SelectedIndex : 0] = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), cbxRotate.SelectedItem.ToString());
+            config.CameraRotate[RotateSlot] = (摄像头旋转)Enum.Parse(typeof(摄像头旋转), cbxRotate.SelectedItem.ToString());
 
             if (!MySetting.Save(config, Name, "Camera"))
             {
