@@ -17,9 +17,9 @@ Public Class ArrayUtility
         Dim iCount As Integer
         Dim intIndex As Integer
 
-        ' iRank is used as the column index. A negative value or one above aArray.Rank returns
+        ' iRank is used as the column index. A negative value or one past the last column returns
         ' -1 without scanning.
-        If iRank > aArray.Rank OrElse iRank < 0 Then
+        If iRank > aArray.GetLength(1) - 1 OrElse iRank < 0 Then
             iTemp = 1
         Else
             iTemp = 0
@@ -62,7 +62,7 @@ Public Class ArrayUtility
 
                 Dim j As Integer
                 For j = 0 To DirectCast(val, Array).Length - 1
-                    If val(j) <> obj(j) Then
+                    If Not TypeOf obj Is Array OrElse j >= DirectCast(obj, Array).Length OrElse val(j) <> obj(j) Then
                         bIsOk = False
                         Exit For
                     End If
