@@ -15,6 +15,7 @@ Public Class BatchApplication
     ''' <returns>布尔值，表示操作是否成功</returns>
     Public Shared Function ExeBatCmd(ByVal strCmd As String) As Boolean
         Dim p As New Process
+        Dim bOk As Boolean = False
         With p
             With .StartInfo
                 .FileName = Environment.GetEnvironmentVariable("ComSpec")
@@ -30,15 +31,22 @@ Public Class BatchApplication
                 ' The command is written to the interpreter's redirected input rather than passed
                 ' as an argument.
                 .WriteLine((strCmd & vbCrLf))
+                .WriteLine("exit %ERRORLEVEL%")
+                .Close()
             End With
-            ' Closing does not wait for the command to finish.
+            ' The error output is read alongside, so neither full pipe can stall the command.
+            Dim tErr As Threading.Tasks.Task(Of String) = .StandardError.ReadToEndAsync()
+            .StandardOutput.ReadToEnd()
+            ' Waits for the command to finish before the exit code is read.
+            .WaitForExit()
+            bOk = (.ExitCode = 0 AndAlso tErr.Result.Trim().Length = 0)
             .Close()
             .Dispose()
         End With
 
-        ' True is returned whenever Start succeeds. Output, errors and the exit code are never
-        ' read.
-        Return True
+        ' True is returned only when the exit code is zero and nothing was written to the
+        ' error output.
+        Return bOk
     End Function
 
 
