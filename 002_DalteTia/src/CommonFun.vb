@@ -211,7 +211,7 @@ Public Class CommonFun
         strXXJE = CheckData.checkJE(strXXJE)
         Dim j As Integer, c As String
         If strXXJE = String.Empty Then strXXJE = 0
-        If CInt(strXXJE) = 0 Then Return String.Empty
+        If CDbl(Format(CDbl(strXXJE), "0.00")) = 0 Then Return String.Empty
         c = Format(CDbl(strXXJE), "0.00")
         ' Scaling by 100 makes every digit, including jiao and fen, one character of c.
         c = (CDbl(c) * 100).ToString
@@ -227,11 +227,16 @@ Public Class CommonFun
                         ' A zero in the fen place ends the loop, because it is the last digit.
                         Exit For
                     Case 3
-                        ' The 元, 万 and 亿 unit words are written even when that digit is zero, so
-                        ' the scale stays readable.
+                        ' The 元 and 亿 unit words are written even when that digit is zero, and 万
+                        ' when its group is not all zeros (else 零 before a nonzero 仟), so the
+                        ' scale stays readable.
                         iRmbDx = iRmbDx + "元"
                     Case 7
-                        iRmbDx = iRmbDx + "万"
+                        If Val(Mid(c, 8, 3)) <> 0 Then
+                            iRmbDx = iRmbDx + "万"
+                        ElseIf Mid(c, 6, 1) <> "0" Then
+                            iRmbDx = iRmbDx + "零"
+                        End If
                     Case 11
                         iRmbDx = iRmbDx + "亿"
                     Case Else
@@ -305,12 +310,16 @@ Public Class CommonFun
         If ValueTmp > 10 Then
             '10-999
             Dim i As Integer
-            ' Only values above 10 are split into tens and units, so 15 gives 十五 and 25 gives 二十五.
+            ' Only values above 10 are split into hundreds, tens and units, so 15 gives 十五 and 25 gives 二十五.
             ' A value of 10 uses Value(10).
-            i = ValueTmp \ 10 '十位数
-            If i = 1 Then '是否'10-19'
+            i = (ValueTmp \ 10) Mod 10 '十位数
+            If ValueTmp >= 100 Then
+                returnStr.Append(Value(ValueTmp \ 100) + "百")
+                If i = 0 AndAlso ValueTmp Mod 10 > 0 Then returnStr.Append("零")
+            End If
+            If i = 1 AndAlso ValueTmp < 100 Then '是否'10-19'
                 returnStr.Append("十")
-            Else
+            ElseIf i > 0 Then
                 returnStr.Append(Value(i) + "十")
             End If
             i = ValueTmp Mod 10 '个位数
@@ -344,6 +353,7 @@ Public Class CommonFun
             Do While Not .HasExited
                 Call Threading.Thread.Sleep(500)
             Loop
+            .Dispose()
         End With
         Return True
     End Function
