@@ -74,17 +74,19 @@ Public Class FtpProcess
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function DownLoadServerFile(ByVal strServerFileName As String, ByVal strClientFileName As String) As Boolean
+        Dim response As WebResponse = Nothing
+        Dim ftpStream As Stream = Nothing
+        Dim fs As FileStream = Nothing
         Try
             Dim strPath As String = "ftp://" + m_strServerIP + "/" + strServerFileName
 
             Connect(strPath)
             reqFtpRequest.Method = WebRequestMethods.Ftp.DownloadFile
-            Dim ftpStream As Stream
-            Dim response As WebResponse = reqFtpRequest.GetResponse()
+            response = reqFtpRequest.GetResponse()
             ftpStream = response.GetResponseStream()
             Dim fi As FileInfo = New FileInfo(strClientFileName)
             ' FileMode.Create overwrites an existing local file.
-            Dim fs As FileStream = fi.Open(FileMode.Create)
+            fs = fi.Open(FileMode.Create)
             Dim bufferSize = 1024
             Dim buffer(bufferSize) As Byte
             Dim readLen As Integer = 0
@@ -107,6 +109,17 @@ Public Class FtpProcess
 
             Return False
         Finally
+            ' Closing after a failed write or a dropped connection can throw again, which must
+            ' not replace the False result.
+            Try
+                If fs IsNot Nothing Then fs.Close()
+            Catch
+            End Try
+            Try
+                If ftpStream IsNot Nothing Then ftpStream.Close()
+                If response IsNot Nothing Then response.Close()
+            Catch
+            End Try
         End Try
 
 
@@ -120,6 +133,8 @@ Public Class FtpProcess
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function UpLoadFile(ByVal strServerFileName As String, ByVal strClientFileName As String) As Boolean
+        Dim ftpStream As Stream = Nothing
+        Dim fs As FileStream = Nothing
         Try
             ' Parent folders are made first, with backslashes turned into slashes, e.g.
             ' "a\b\f.dat" gives "a/b".
@@ -130,8 +145,8 @@ Public Class FtpProcess
             ' The control connection closes when this upload finishes.
             reqFtpRequest.KeepAlive = False
             reqFtpRequest.Method = WebRequestMethods.Ftp.UploadFile
-            Dim ftpStream As Stream = reqFtpRequest.GetRequestStream()
-            Dim fs As FileStream = fileInfo.Open(FileMode.Open)
+            ftpStream = reqFtpRequest.GetRequestStream()
+            fs = fileInfo.Open(FileMode.Open)
             Dim bufferSize = 1024
             Dim buffer(bufferSize) As Byte
             Dim contenLen As Integer
@@ -149,6 +164,14 @@ Public Class FtpProcess
             m_sLastError.DetailMsg = ex
 
             Return False
+        Finally
+            If fs IsNot Nothing Then fs.Close()
+            If ftpStream IsNot Nothing Then
+                Try
+                    ftpStream.Close()
+                Catch
+                End Try
+            End If
         End Try
     End Function
     Public Function DeleteServerFile(ByVal strServerFileName As String) As Boolean
@@ -169,14 +192,15 @@ Public Class FtpProcess
         End Try
     End Function
     Public Function GetFileList(ByVal strServerPath As String) As String()
+        Dim response As FtpWebResponse = Nothing
+        Dim sr As StreamReader = Nothing
         Try
 
             Connect("ftp://" + m_strServerIP + "/" + strServerPath)
             reqFtpRequest.Method = WebRequestMethods.Ftp.ListDirectory
-            Dim response As FtpWebResponse
             response = CType(reqFtpRequest.GetResponse(), FtpWebResponse)
             ' Entry names are decoded as UTF-8.
-            Dim sr As StreamReader = New StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
+            sr = New StreamReader(response.GetResponseStream(), System.Text.Encoding.UTF8)
             Dim strLine As String = sr.ReadLine()
             Dim lstFiles As List(Of String) = New List(Of String)
             ' Nothing = "" is True in VB, so the listing stops at end of stream or at the first
@@ -192,6 +216,12 @@ Public Class FtpProcess
             m_sLastError.DetailMsg = ex
 
             Return Nothing
+        Finally
+            Try
+                If sr IsNot Nothing Then sr.Close()
+                If response IsNot Nothing Then response.Close()
+            Catch
+            End Try
         End Try
 
     End Function
