@@ -104,7 +104,10 @@ Public Class clsDataSource
         End Select
         ' Moving the first row up or the last row down returns the index unchanged. With 3
         ' rows, index 2 moved down gives intOpp 3, which equals Count.
-        If intOpp < 0 OrElse intOpp = dvAffect.Count Then Return intOrig
+        If intOpp < 0 OrElse intOpp = dvAffect.Count Then
+            dvAffect.AllowEdit = bAlloEdit
+            Return intOrig
+        End If
         Dim values() As Object
         With dvAffect
             ' Only the values are swapped and the DataRow objects stay in place. The first
@@ -141,7 +144,7 @@ Public Class clsDataSource
 
 
         End Select
-        If intOpp < 0 OrElse intOpp >= dtImag.Rows.Count Then Return intOrig
+        If intOpp < 0 OrElse intOpp >= dvAffect.Count Then Return intOrig
         intOpp = dtImag.Rows.IndexOf(dvAffect.Item(intOpp).Row)
         Dim dr As DataRow
         dr = dtImag.NewRow
@@ -150,8 +153,9 @@ Public Class clsDataSource
             ' intOpp 2. A copy of B is inserted at 2+1=3, behind the still-present deleted B,
             ' giving A,B(deleted),C,B'. AcceptChanges then gives A,C,B.
             dr.ItemArray = CType(dtImag.Rows(Math.Min(intOpp, intOrig)).ItemArray.Clone, Object())
+            Dim bAdded As Boolean = (dtImag.Rows(Math.Min(intOpp, intOrig)).RowState = DataRowState.Added)
             dtImag.Rows(Math.Min(intOpp, intOrig)).Delete()
-            dtImag.Rows.InsertAt(dr, Math.Max(intOpp, intOrig) + 1)
+            dtImag.Rows.InsertAt(dr, Math.Max(intOpp, intOrig) + If(bAdded, 0, 1))
         End With
         ' AcceptChanges removes the deleted original, and it also commits every other pending
         ' change in the whole table, so all row states become Unchanged.
@@ -259,8 +263,9 @@ Public Class clsDataSource
             Dim objTotalVal As Object = 0
             Dim dr As DataRow
             For Each dr In dt.Rows
-                ' Reading a column of a Deleted row throws, which falls into the catch, so the
-                ' whole total comes back as 0. A missing column does the same.
+                ' Deleted rows are skipped. A missing column throws, which falls into the
+                ' catch, so the whole total comes back as 0.
+                If dr.RowState = DataRowState.Deleted Then Continue For
                 objTotalVal += CommonFun.Obj2Dbl(dr(strColName))
             Next
             Return objTotalVal
@@ -361,6 +366,7 @@ Public Class clsDataSource
         Dim i As Integer
         For i = 0 To strColNames.Length - 1
             iXH = 1
+            iMaxXH = -1
             ' Numbering happens only when the value is a boxed 编号设置方式 member. A plain Integer
             ' 0 or 1 is written into the column as an ordinary value.
             If TypeOf objColVals(i) Is 编号设置方式 Then
@@ -485,8 +491,8 @@ Public Class clsDataSource
                 End If
             Next
         Next
-        For i = 0 To dt.Rows.Count - 1
-            If Not bKeep(i) Then dt.Rows(i).Delete()
+        For i = dt.Rows.Count - 1 To 0 Step -1
+            If Not bKeep(i) AndAlso dt.Rows(i).RowState <> DataRowState.Deleted Then dt.Rows(i).Delete()
         Next
         If bAcceptChg Then dt.AcceptChanges()
     End Sub
@@ -638,7 +644,7 @@ Public Class clsDataSource
             Next
         Next
         If bAcceptChange Then dt.AcceptChanges()
-        Return False
+        Return True
     End Function
     ''' <summary>
     ''' 拷贝一行的某列的值到另外一行
@@ -1021,8 +1027,10 @@ Public Class clsDataSource
         Dim dr As DataRow = Nothing
         ' DM and MC both hold the font family name, so a selected code is the name itself.
         Dim ds As DataSet = GetStrBMBDS()
-        Dim pfc As New System.Drawing.Text.InstalledFontCollection()
-        Dim afFonts As System.Drawing.FontFamily() = pfc.Families
+        Dim afFonts As System.Drawing.FontFamily()
+        Using pfc As New System.Drawing.Text.InstalledFontCollection()
+            afFonts = pfc.Families
+        End Using
         With ds.Tables(0)
             For i As Integer = 0 To afFonts.Length - 1
                 dr = .NewRow
@@ -1202,7 +1210,13 @@ Public Class clsDataSource
         ' columns the filter names. Rows already deleted are dropped by that commit, while
         ' with no filter they stay in the copy as pending deletions. The view's sort is not
         ' carried over.
-        Dim ds As DataSet = dv.Table.DataSet.Copy
+        Dim ds As DataSet
+        If dv.Table.DataSet Is Nothing Then
+            ds = New DataSet
+            ds.Tables.Add(dv.Table.Copy)
+        Else
+            ds = dv.Table.DataSet.Copy
+        End If
         Dim filter As String = dv.RowFilter
         If Not String.IsNullOrEmpty(filter) Then DeleteFilterRow(ds, String.Format("not ({0})", filter), True)
         Return ds
