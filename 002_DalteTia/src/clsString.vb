@@ -135,7 +135,7 @@ Public Class clsString
     Public Overloads Shared Function ChangeDime2(ByVal ary As String(), ByVal strFilter As String) As String()()
         Dim maxCount As Integer = ary.Length
         Dim maxR As Integer
-        Dim rt(maxCount)() As String
+        Dim rt(maxCount - 1)() As String
         Dim strAry() As String
         For i As Integer = 0 To maxCount - 1
             ' Calls this class's String overload, which keeps empty entries, so "a,,b" gives a
@@ -177,7 +177,7 @@ Public Class clsString
     ''' <param name="strFilter">char</param>
     ''' <returns></returns>
     Public Shared Function CombineArray(ByVal str1() As String, ByVal strFilter As Char) As String
-        If str1 Is Nothing Then Return String.Empty
+        If str1 Is Nothing OrElse str1.Length = 0 Then Return String.Empty
 
         Dim value As String
 
@@ -707,7 +707,7 @@ Public Class clsString
         Try
             ' Returns False if either side is Nothing, even when both are.
             If obj1 Is Nothing OrElse obj2 Is Nothing Then Return False
-            ' Two non-Nothing values that are not both Object() arrays always return True.
+            ' Two non-Nothing values that are not both Object() arrays are compared with Object.Equals.
             If (TypeOf obj1 Is Object()) AndAlso (TypeOf obj2 Is Object()) Then
                 Dim objs1() As Object = CType(obj1, Object()), objs2() As Object = CType(obj2, Object())
                 If Not (objs1.Length = objs2.Length) Then Return False
@@ -716,6 +716,8 @@ Public Class clsString
                     ' that cannot be compared throw, and the Catch returns False.
                     If (objs1(i) <> objs2(i)) Then Return False
                 Next
+            Else
+                Return Object.Equals(obj1, obj2)
             End If
             Return True
         Catch e As Exception
