@@ -52,9 +52,16 @@ Public Class clsSystem
         ' sessions.
         ps = Process.GetProcessesByName(strAppName)
         If Not ps Is Nothing AndAlso ps.Length > iCount Then
-            ' ps(0) can be the calling process itself. The array order does not follow start
-            ' time.
+            ' Prefers a process other than the calling one. The array order does not follow
+            ' start time.
             p = ps(0)
+            Dim iSelfId As Integer = Process.GetCurrentProcess().Id
+            For Each q As Process In ps
+                If q.Id <> iSelfId Then
+                    p = q
+                    Exit For
+                End If
+            Next
             Return p
         End If
         Return Nothing
@@ -77,8 +84,10 @@ Public Class clsSystem
         ' in InstalledFontCollection order.
         Dim ds As DataSet = GetBMDS()
         Dim myDr As DataRow = Nothing
-        Dim ifc As New System.Drawing.Text.InstalledFontCollection
-        Dim myFonts() As FontFamily = ifc.Families
+        Dim myFonts() As FontFamily
+        Using ifc As New System.Drawing.Text.InstalledFontCollection
+            myFonts = ifc.Families
+        End Using
         With ds.Tables(0)
             For i As Integer = 0 To myFonts.Length - 1
                 myDr = .NewRow()
