@@ -50,25 +50,32 @@ Public Class CheckCode
                 Dim y1 As Integer = r.Next(bmp.Height)
                 Dim y2 As Integer = r.Next(bmp.Height)
 
-                g.DrawLine(New Pen(Color.Silver), x1, y1, x2, y2)
+                Using linePen As New Pen(Color.Silver)
+                    g.DrawLine(linePen, x1, y1, x2, y2)
+                End Using
 
                 ' 給驗證碼兩邊加個邊框
-                Dim font As New Font("Verdana", 12, FontStyle.Bold)
-                Dim rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
-                Dim brush As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.Blue, Color.DarkRed, 1.2F, True)
+                Using font As New Font("Verdana", 12, FontStyle.Bold)
+                    Dim rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
+                    Using brush As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.Blue, Color.DarkRed, 1.2F, True)
+                        Using borderPen As New Pen(Color.Silver)
 
-                g.DrawString(sCode, font, brush, 2, 2)
-                g.DrawRectangle(New Pen(Color.Silver), 0, 0, bmp.Width - 1, bmp.Height - 1)
+                            g.DrawString(sCode, font, brush, 2, 2)
+                            g.DrawRectangle(borderPen, 0, 0, bmp.Width - 1, bmp.Height - 1)
+                        End Using
+                    End Using
+                End Using
 
             Next
 
             Return bmp
 
         Catch e As Exception
-            g.Dispose()
             bmp.Dispose()
             ' m_sCode already holds the new code even when no image is returned.
             Return Nothing
+        Finally
+            g.Dispose()
         End Try
 
     End Function
