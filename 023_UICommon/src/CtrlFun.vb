@@ -10,6 +10,9 @@ Public Class CtrlFun
     ''' Passed to BitBlt as the raster operation.
     ''' </summary>
     Private Const SRCCOPY As Integer = 13369376
+    Private Declare Function GdiDeleteObject Lib "gdi32" Alias "DeleteObject" (ByVal hObject As Integer) As Integer
+    Private Declare Function GdiDeleteDC Lib "gdi32" Alias "DeleteDC" (ByVal hDC As Integer) As Integer
+    Private Declare Function UserReleaseDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As Integer, ByVal hDC As Integer) As Integer
 #End Region
 #Region "成员变量"
     ''' <summary>
@@ -164,13 +167,16 @@ Public Class CtrlFun
             End If
             With dv
                 combo.BeginUpdate()
-                combo.Items.Clear()
-                For i As Integer = 0 To .Count - 1
-                    ' Items are stored as plain strings, so ValueMember and SelectedValue carry
-                    ' nothing; read Text or SelectedItem. A DBNull field becomes an empty string.
-                    combo.Items.Add(dv(i)(strMember).ToString)
-                Next
-                combo.EndUpdate()
+                Try
+                    combo.Items.Clear()
+                    For i As Integer = 0 To .Count - 1
+                        ' Items are stored as plain strings, so ValueMember and SelectedValue carry
+                        ' nothing; read Text or SelectedItem. A DBNull field becomes an empty string.
+                        combo.Items.Add(dv(i)(strMember).ToString)
+                    Next
+                Finally
+                    combo.EndUpdate()
+                End Try
             End With
             SelDefComboBox(combo)
             Return True
@@ -461,7 +467,11 @@ Public Class CtrlFun
         'renew the bitmap
         hBitmap = SelectObject(hMemDC, hOldBitmap)
         Dim h As New IntPtr(hBitmap)
-        Return System.Drawing.Image.FromHbitmap(h)
+        Dim bmpResult As Drawing.Bitmap = System.Drawing.Image.FromHbitmap(h)
+        GdiDeleteObject(hBitmap)
+        GdiDeleteDC(hMemDC)
+        UserReleaseDC(0, hWnd)
+        Return bmpResult
     End Function
     ''' <summary>
     ''' 对当前窗体截屏
@@ -686,7 +696,8 @@ Public Class CtrlFun
         End With
     End Sub
     Public Shared Sub ClearControls(ByRef ctl As Control)
-        For Each child As Control In ctl.Controls
+        For i As Integer = ctl.Controls.Count - 1 To 0 Step -1
+            Dim child As Control = ctl.Controls(i)
             ' Controls with more than one child are recursed into and kept; controls with zero or
             ' one child are disposed.
             If child.Controls.Count > 1 Then
