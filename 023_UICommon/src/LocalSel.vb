@@ -91,6 +91,7 @@ Public Class LocalSel
             Dim r As DialogResult
             r = .ShowDialog()
             If r = Windows.Forms.DialogResult.Cancel Then
+                .Dispose()
                 Return String.Empty
             Else
                 SelectFile = .FileName
@@ -253,5 +254,6 @@ Public Class LocalSel
         Else
             SelectColor = iRgb
         End If
+        newColorDialog.Dispose()
     End Function
 End Class
