@@ -129,6 +129,21 @@ Partial Public Class ActNode
         Next
     End Function
 
+    Private Function IsActNodeInChain(ByVal pStart As ActNode, ByVal pActNode As ActNode) As Boolean
+        Dim pNode As ActNode = pStart
+        Dim i As Integer
+        For i = 0 To ParentPanel.Controls.Count
+            If pNode Is Nothing Then
+                Return False
+            End If
+            If pNode Is pActNode Then
+                Return True
+            End If
+            pNode = pNode.NextActNode
+        Next
+        Return False
+    End Function
+
     Private Function IsActNodeHasChild(ByVal pActNode As ActNode) As Boolean
         If pActNode.NextActNode Is Nothing Then
             Return False
@@ -180,9 +195,7 @@ Partial Public Class ActNode
                     Me.Parent.Invalidate()
                 End If
             Case ActPanel.ActOperation.JoinNode
-                If m_pGraphics Is Nothing Then
-                    m_pGraphics = ParentPanel.CreateGraphics
-                End If
+                m_pGraphics = ParentPanel.CreateGraphics
                 ' This erases the previous rubber band by redrawing it in the control colour,
                 ' which only blends in while the panel background is that colour. The line is
                 ' never kept across repaints.
@@ -192,6 +205,8 @@ Partial Public Class ActNode
                 m_pEndPoint.X = e.X + Me.Location.X
                 m_pEndPoint.Y = e.Y + Me.Location.Y
                 m_pGraphics.DrawLine(SystemPens.Highlight, m_pBeginPoint, m_pEndPoint)
+                m_pGraphics.Dispose()
+                m_pGraphics = Nothing
         End Select
     End Sub
 
@@ -208,7 +223,7 @@ Partial Public Class ActNode
                 Else
                     If IsActNodeHasChild(Me) Then
                         MessageShow.ShowMsg(String.Format("节点[{0}]已经包含了一个后继!", Me.Text), MessageShow.MsgStyle.ERROR)
-                    Else
+                    ElseIf Not IsActNodeInChain(pActNode, Me) Then
                         Me.NextActNode = pActNode
                     End If
 
