@@ -84,7 +84,7 @@ Public Class ActPanel
                     iYPointX = clsEnd.Location.X + clsEnd.Width / 2 - (clsEnd.Height * Math.Abs(x1 - x2)) / (2 * Math.Abs(y1 - y2))
                     pPoint = New Point(iYPointX, clsEnd.Location.Y + clsEnd.Height)
                 ElseIf Math.Abs(y1 - y2) / Math.Abs(x1 - x2) = clsEnd.Height / clsEnd.Width Then
-                    pPoint = New Point(clsEnd.Location.X + clsEnd.Width / 2, clsEnd.Location.Y + clsEnd.Height)
+                    pPoint = New Point(clsEnd.Location.X, clsEnd.Location.Y + clsEnd.Height)
                 Else
                     iYPointX = clsEnd.Location.Y + clsEnd.Height / 2 + (clsEnd.Width * Math.Abs(y1 - y2)) / (2 * Math.Abs(x1 - x2))
                     pPoint = New Point(clsEnd.Location.X, iYPointX)
@@ -148,11 +148,11 @@ Public Class ActPanel
                     leftSide = Math.Sqrt((x1 - x2) ^ 2 + (y1 - y2) ^ 2)
                     rightSide = Math.Sqrt((x - x2) ^ 2 + (y - y2) ^ 2)
                     bottomSide = Math.Sqrt((x1 - x) ^ 2 + (y1 - y) ^ 2)
-                    ' This takes the angle at the click point by the law of cosines, and x3 is
-                    ' bottomSide times its sine. Example: link (0,0)-(100,0), click (50,5): both
-                    ' short sides are 50.25, the sine is 0.198, and x3 = 9.95, under the limit of
+                    ' This takes the angle at the start point by the law of cosines, and x3 is
+                    ' bottomSide times its sine. Example: link (0,0)-(100,0), click (50,5):
+                    ' bottomSide is 50.25, the sine is 0.0995, and x3 = 5, under the limit of
                     ' 10.
-                    y3 = Math.Sin(Math.Acos((rightSide ^ 2 + bottomSide ^ 2 - leftSide ^ 2) / (2 * rightSide * bottomSide)))
+                    y3 = Math.Sin(Math.Acos((leftSide ^ 2 + bottomSide ^ 2 - rightSide ^ 2) / (2 * leftSide * bottomSide)))
                     x3 = bottomSide * y3
                     If x3 < 10 Then
                         pNextAct.LineSelected = True
@@ -260,6 +260,7 @@ Public Class ActPanel
         ' SetSelectedLine sets at most one flag, so one link is marked.
         If pSelLineStart IsNot Nothing Then
             pPlane = New Rectangle
+            myPen.Dispose()
             myPen = New Pen(Color.Red, 3)
             '绘制目标点
             pEndPoint = GetEndPoint(pSelLineStart, pSelLineStart.NextActNode)
