@@ -265,6 +265,7 @@ Public Class CalendarControl
         Dim pen2Border As Pen = New Pen(Color.Black, 1)
         Dim rec As Rectangle = New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
         e.DrawRectangle(pen2Border, rec)
+        pen2Border.Dispose()
     End Sub
 
     Private Sub PaintWeek(ByVal e As Graphics)
@@ -289,6 +290,7 @@ Public Class CalendarControl
         brushBK.Dispose()
         brushT.Dispose()
         penNull.Dispose()
+        strFmt.Dispose()
     End Sub
     ''' 绘制说明
     Private Sub PaintLegend(ByVal e As Graphics)
@@ -313,6 +315,11 @@ Public Class CalendarControl
         e.DrawRectangle(penNull, rec)
         e.FillRectangle(brushHoliday, rec)
         e.DrawString("工作", Me.Font, brushText, rec, strFmt)
+        brushHoliday.Dispose()
+        brushWeekDay.Dispose()
+        brushText.Dispose()
+        penNull.Dispose()
+        strFmt.Dispose()
     End Sub
 
     Private Sub PaintDays(ByVal e As Graphics)
@@ -337,6 +344,12 @@ Public Class CalendarControl
             e.DrawString(allDays(i).CurrentDate.Day.ToString(), Me.Font, brushT, allDays(i).Rec, strFmt)
 
         Next
+        brushBK.Dispose()
+        brushNoSelect.Dispose()
+        brushT.Dispose()
+        brushWeekend.Dispose()
+        pen2Border.Dispose()
+        strFmt.Dispose()
     End Sub
 
     Protected Overrides Sub OnDoubleClick(e As System.EventArgs) '使每月 的日期可以选择
