@@ -121,7 +121,7 @@ Inherits Panel                                 '定义可视对象容器基类
     Private m_iPerPageCount As Int32 = 5   '设置的每页显示的个数
     Private m_iPageCount As Int32         '总页数
     ''' <summary>
-    ''' Stays -1 until AddRange has run.
+    ''' Stays -1 until AddRange has run, and is -1 again after ClearRange.
     ''' </summary>
     Private m_iCurPage As Int32 = -1       '当前页号
     Private m_iCellSep As Int32 = 5       '元素间的左右间距
@@ -325,19 +325,22 @@ Inherits Panel                                 '定义可视对象容器基类
         Return Math.Ceiling(m_iCount / m_iPerPageCount)
     End Function
     ''' <summary>
-    ''' Only cells and selection are cleared. Counts, pages and cell sizes keep their values.
+    ''' Cells, selection, counts and pages are cleared. Cell sizes keep their values.
     ''' </summary>
     Public Sub ClearRange()
         Controls.Clear()
         m_aryCells.Clear()
         m_arySels.Clear()
         m_ctlSel = Nothing
+        m_iCount = 0
+        m_iPageCount = 0
+        m_iCurPage = -1
     End Sub
     Public Sub AddRange(ByVal pCells As Control())
+        ' Empty input returns before anything else, so the previous cells, selection and page stay
+        ' as they were.
+        If pCells.Length = 0 Then Return
         m_iCount = pCells.Length
-        ' Empty input returns before anything else. m_iCount is already 0, but the previous cells,
-        ' selection and page stay as they were.
-        If m_iCount = 0 Then Return
         m_aryCells.Clear()
         m_aryCells.AddRange(pCells)
         Dim dFirstX As Double = Double.Epsilon
@@ -363,6 +366,7 @@ Inherits Panel                                 '定义可视对象容器基类
             If m_bPageShow = True Then     '如果显示翻页控件
                 If m_bFixPerPageCount = False Then   '如果不固定一页显示的个数，则计算出一页显示几个
                     m_iPerPageCount = GetFitPerPageCount()
+                    If m_iPerPageCount < 1 Then m_iPerPageCount = 1
                     '计算总页数
                     m_iPageCount = GetPageCount()
                     dFirstX = m_iCellHSep
@@ -428,6 +432,11 @@ Inherits Panel                                 '定义可视对象容器基类
                 .Location = New Point(dX, dY)
                 .Size = New Size(m_iCellWidth, m_iCellHeight)
             End With
+            RemoveHandler cCurCell.Click, AddressOf Me.FCCellClick
+            RemoveHandler cCurCell.DoubleClick, AddressOf Me.FCCellDoubleClick
+            RemoveHandler cCurCell.MouseDown, AddressOf Me.FCCellMouseDown
+            RemoveHandler cCurCell.MouseMove, AddressOf Me.FCCellMouseMove
+            RemoveHandler cCurCell.MouseUp, AddressOf Me.FCCellMouseUp
             AddHandler cCurCell.Click, AddressOf Me.FCCellClick
             AddHandler cCurCell.DoubleClick, AddressOf Me.FCCellDoubleClick
             AddHandler cCurCell.MouseDown, AddressOf Me.FCCellMouseDown
@@ -510,7 +519,7 @@ Inherits Panel                                 '定义可视对象容器基类
             If Me.m_bPageShow Then
                 If Not Me.m_bFixPerPageCount Then
                     '显示新的分页
-                    AddControls(Me, alMove)
+                    Me.AddRange(alMove)
                 End If
             ElseIf Not Me.m_bFixWidth Then
                 ' 显示新的分页
@@ -554,6 +563,7 @@ Inherits Panel                                 '定义可视对象容器基类
             e.Effect = DragDropEffects.Move
             Dim pCurPoint As Point = Me.PointToClient(Control.MousePosition)
             CurPos = BlankContainPoint(pCurPoint)
+            If CurPos <> -1 Then CurPos += (Me.m_iCurPage - 1) * Me.m_iPerPageCount
             iDragPos = Me.SelectedIndex
             ' 等于原先的位置和原先的位置后面的索引
             If (CurPos = -1 Or (CurPos >= iDragPos AndAlso CurPos <= iDragPos + 1)) Then
@@ -578,6 +588,7 @@ Inherits Panel                                 '定义可视对象容器基类
                 End If
                 Me.m_pLastPoint = pCurPoint
                 Me.m_iDragPos = CurPos
+                g.Dispose()
             End If
         End If
         MyBase.OnDragOver(e)
@@ -597,7 +608,8 @@ Inherits Panel                                 '定义可视对象容器基类
                 Try
                     ' The cursor file is loaded by relative path. If loading throws, SizeAll is
                     ' used instead.
-                    c = New Cursor("3dwarro.cur")
+                    If m_curMove Is Nothing Then m_curMove = New Cursor("3dwarro.cur")
+                    c = m_curMove
                 Catch ex As Exception
                     c = Cursors.SizeAll
                 End Try
@@ -635,6 +647,7 @@ Inherits Panel                                 '定义可视对象容器基类
         Return -1
     End Function
     Private m_pScreenOffset As Point
+    Private m_curMove As Cursor
     Dim m_pDragBoxFromMouseDown As Rectangle
     Dim m_pLastPoint As Point                          '上一个位置
     '清除最后一条线
@@ -643,7 +656,9 @@ Inherits Panel                                 '定义可视对象容器基类
             Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
             ' The line is erased by painting over it in BackColor, so anything else drawn at that
             ' column is also overpainted.
-            g.DrawLine(New Pen(Me.BackColor), m_pLastPoint.X, 0, m_pLastPoint.X, Me.Height)
+            Using pnClear As New Pen(Me.BackColor)
+                g.DrawLine(pnClear, m_pLastPoint.X, 0, m_pLastPoint.X, Me.Height)
+            End Using
             g.Dispose()
         End If
     End Sub
@@ -687,7 +702,7 @@ Inherits Panel                                 '定义可视对象容器基类
     '选中的所有项索引数组
     Public Property SelectedIndexs() As Integer()
         Get
-            If Not m_arySels Is Nothing Then
+            If Me.MultiSelect OrElse m_ctlSel Is Nothing Then
                 Dim myIndex As New ArrayList
                 ' 将所有选中项的索引加入到列表
                 For Each ssl As Object In m_arySels
@@ -745,6 +760,7 @@ Inherits Panel                                 '定义可视对象容器基类
                 UnSelControl()
                 SetSelControlStyle(Value)
                 m_arySels.Add(Value)
+                m_ctlSel = Value
             End If
         End Set
     End Property
