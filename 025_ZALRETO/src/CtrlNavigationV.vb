@@ -377,7 +377,7 @@ Partial Public MustInherit Class CtrlNavigationV
     ''' <remarks></remarks>
     Public Property SelectedIndexs() As Integer()
         Get
-            If Not m_arySels Is Nothing Then
+            If m_bMultiSelect OrElse m_ctlSel Is Nothing Then
                 Dim arylst As New ArrayList
                 Dim obj As Object
                 ' Indexes come back in selection order, not sorted. An empty selection gives a
@@ -556,6 +556,7 @@ Partial Public MustInherit Class CtrlNavigationV
 
     Private m_pDragBoxFromMouseDown As System.Drawing.Rectangle
     Private m_pScreenOffset As System.Drawing.Point
+    Private m_curMove As System.Windows.Forms.Cursor
     Private m_pLastPoint As System.Drawing.Point
     Private m_iDragPos As Integer = -1
     Protected Sub FCCellMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -629,15 +630,18 @@ Partial Public MustInherit Class CtrlNavigationV
         m_aryCells.Clear()
         m_arySels.Clear()
         m_ctlSel = Nothing
+        m_iCount = 0
+        m_iPageCount = 0
+        m_iCurPage = -1
     End Sub
 
     Public Sub AddRange(ByVal pCells() As System.Windows.Forms.Control)
-        m_iCount = pCells.Length
         ' An empty array returns before anything changes, so the old cells, page count and current
         ' page remain.
-        If m_iCount = 0 Then
+        If pCells.Length = 0 Then
             Return
         End If
+        m_iCount = pCells.Length
         m_aryCells.Clear()
         m_aryCells.AddRange(pCells)
         Dim xSep As Double '水平始位置
@@ -672,6 +676,7 @@ Partial Public MustInherit Class CtrlNavigationV
             If m_bPageShow Then
                 If Not m_bFixPerPageCount Then
                     m_iPerPageCount = GetFitPerPageCount()
+                    If m_iPerPageCount < 1 Then m_iPerPageCount = 1
                     m_iPageCount = GetPageCount()
                     xSep = (Me.Width - m_iCellWidth) / 2
                 Else
@@ -720,6 +725,11 @@ Partial Public MustInherit Class CtrlNavigationV
                 .Size = New System.Drawing.Size(m_iCellWidth, m_iCellHeight)
             End With
             With ctl
+                RemoveHandler .Click, AddressOf FCCellClick
+                RemoveHandler .DoubleClick, AddressOf FCCellDoubleClick
+                RemoveHandler .MouseDown, AddressOf FCCellMouseDown
+                RemoveHandler .MouseMove, AddressOf FCCellMouseMove
+                RemoveHandler .MouseUp, AddressOf FCCellMouseUp
                 AddHandler .Click, AddressOf FCCellClick
                 AddHandler .DoubleClick, AddressOf FCCellDoubleClick
                 AddHandler .MouseDown, AddressOf FCCellMouseDown
@@ -794,7 +804,7 @@ Partial Public MustInherit Class CtrlNavigationV
             m_aryCells.CopyTo(ctls)
             If m_bPageShow Then '存在分页时
                 If Not m_bFixPerPageCount Then
-                    UICommon.CtrlFun.AddControls(Me, ctls)
+                    AddRange(ctls)
                 End If
             Else
                 If Not m_bFixWidth Then
@@ -839,6 +849,7 @@ Partial Public MustInherit Class CtrlNavigationV
             Dim p As Point = Me.PointToClient(System.Windows.Forms.Control.MousePosition)
             Dim iBlank As Integer = BlankContainPoint(p)
             Dim iSel As Integer = SelectedIndex
+            If iSel >= 0 Then iSel -= (m_iCurPage - 1) * m_iPerPageCount
             ' Gaps iSel and iSel + 1 border the last selected cell, so no marker is drawn there.
             If iBlank <> -1 AndAlso (iBlank < iSel OrElse iBlank > iSel + 1) Then
                 Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(Me.Handle)
@@ -858,6 +869,7 @@ Partial Public MustInherit Class CtrlNavigationV
                 End If
                 m_pLastPoint = p
                 m_iDragPos = iBlank
+                g.Dispose()
             Else
                 ClearLine()
                 m_pLastPoint = Point.Empty
@@ -884,7 +896,8 @@ Partial Public MustInherit Class CtrlNavigationV
             ' relative path, so if it cannot be loaded the SizeAll cursor is used.
             If (gfbevent.Effect = DragDropEffects.Move) Then
                 Try
-                    myCursor = New Cursor("3dwarro.cur")
+                    If m_curMove Is Nothing Then m_curMove = New Cursor("3dwarro.cur")
+                    myCursor = m_curMove
                 Catch ex As Exception
                     myCursor = Cursors.SizeAll
                 End Try
@@ -940,7 +953,9 @@ Partial Public MustInherit Class CtrlNavigationV
             Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(Me.Handle)
             ' Erases the marker by painting over it in the background colour, so the control does
             ' not need to repaint.
-            g.DrawLine(New Pen(Me.BackColor), m_pLastPoint.X, 0, m_pLastPoint.X, Me.Height)
+            Dim penBack As New Pen(Me.BackColor)
+            g.DrawLine(penBack, m_pLastPoint.X, 0, m_pLastPoint.X, Me.Height)
+            penBack.Dispose()
             g.Dispose()
         End If
     End Sub
