@@ -38,7 +38,7 @@ Public Class DataBaseSet
             If Me.m_pTestFun(strSID, strUser, strPwd) = True Then
                 Return Me.m_pGetFun(strSID, strUser, strPwd)
             Else
-                Dim frm As New FrmDataBaseSet
+                Using frm As New FrmDataBaseSet
                 frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
 
                 If frm.ShowDialog() = DialogResult.OK Then
@@ -55,6 +55,7 @@ Public Class DataBaseSet
                     Me.m_sLastError = New YWMessage
                     Return Nothing
                 End If
+                End Using
             End If
         Catch ex As Exception
             Me.m_sLastError.Type = 消息类型.错误提示
@@ -73,7 +74,7 @@ Public Class DataBaseSet
         If Not String.IsNullOrEmpty(strPwd) Then
             strPwd = DalteTia.SimpleEncrypt.DESDecrypt(strPwd)
         End If
-        Dim frm As New FrmDataBaseSet
+        Using frm As New FrmDataBaseSet
         frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
         frm.ShowInTaskbar = False
         If frm.ShowDialog() = DialogResult.OK Then
@@ -89,6 +90,7 @@ Public Class DataBaseSet
         Else
             Return False
         End If
+        End Using
     End Function
     ''' <summary>
     ''' 获取SID
