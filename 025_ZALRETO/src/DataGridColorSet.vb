@@ -30,7 +30,7 @@ Public Class DataGridColorSet
         'Format The Column
         Dim i As Integer
         Dim dataGridTableStyle As DataGridTableStyle = New DataGridTableStyle()
-        dataGridTableStyle.MappingName = dataGrid.DataMember
+        dataGridTableStyle.MappingName = dataTable.TableName
         For i = 0 To columnCount - 1
             Dim dgc As DataGridColorSet = New DataGridColorSet()
             ' HeaderText is the key that rules match in their Column field.
@@ -87,6 +87,10 @@ Public Class DataGridColorSet
             foreBrush = New SolidBrush(Color.FromArgb(Convert.ToInt32(dtColorInfo(0).Item(4).ToString())))
         End If
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
+        If dtColorInfo.Length > 0 Then
+            backBrush.Dispose()
+            foreBrush.Dispose()
+        End If
     End Sub
     ''' <summary>
     ''' Adds a rule to the table built by the grid constructor, which must run first so the columns
