@@ -76,6 +76,7 @@ Public Class DataGridComboBoxColumn
             .DataSource = DataSource
         End With
         Me.Combo.DropDownStyle = ComboBoxStyle.DropDownList
+        AddHandler Me.Combo.SelectionChangeCommitted, AddressOf SelectedEvent
     End Sub
 
     Protected Sub New()
@@ -241,9 +242,11 @@ Public Class DataGridComboBoxColumn
         Dim num2 As Integer = 0
         Dim str As String = Me.GetText(Value)
         While (currentIndex <> -1)
-            currentIndex = str.IndexOf("\r\n", (currentIndex + 1))
+            currentIndex = str.IndexOf(vbCrLf, currentIndex)
             num2 = (num2 + 1)
+            If (currentIndex <> -1) Then currentIndex = (currentIndex + vbCrLf.Length)
         End While
+        Return ((Me.FontHeight * num2) + Me.yMargin)
     End Function
 
     Protected Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size
@@ -278,6 +281,10 @@ Public Class DataGridComboBoxColumn
         ' Moves the combo from its old parent into the new grid's controls.
         If (Me.Combo.Parent IsNot Value) Then
             If (Me.Combo.Parent IsNot Nothing) Then
+                Dim oldGrid As DataGrid = TryCast(Me.Combo.Parent, DataGrid)
+                If (oldGrid IsNot Nothing) Then
+                    RemoveHandler oldGrid.ReadOnlyChanged, AddressOf Me.myDataGrid_ReadOnlyChanged
+                End If
                 Me.Combo.Parent.Controls.Remove(Me.Combo)
             End If
         End If
@@ -287,6 +294,7 @@ Public Class DataGridComboBoxColumn
             If Not Me.ReadOnly Then
                 Me.ReadOnly = Value.ReadOnly
             End If
+            RemoveHandler Value.ReadOnlyChanged, AddressOf Me.myDataGrid_ReadOnlyChanged
             AddHandler Value.ReadOnlyChanged, AddressOf Me.myDataGrid_ReadOnlyChanged
         End If
     End Sub
@@ -362,6 +370,8 @@ Public Class DataGridComboBoxColumn
         End If
         g.FillRectangle(backBrush, textBounds)
         Me.PaintText(g, Bounds, Text, backBrush, b, AlignToRight)
+        backBrush.Dispose()
+        b.Dispose()
     End Sub
 
     Private Sub PaintText(ByVal g As Graphics, ByVal TextBounds As Rectangle, ByVal Text As String, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
@@ -390,11 +400,17 @@ Public Class DataGridComboBoxColumn
         rect.Height = (rect.Height - Me.yMargin)
         ' Unset (Color.Empty) keeps the brush passed in. A set ForeColor wins, even on selected
         ' rows.
+        Dim ownBrush As Brush = Nothing
         If Not (Me.m_clrForeColor = Nothing) Then
-            ForeBrush = New SolidBrush(Me.m_clrForeColor)
+            ownBrush = New SolidBrush(Me.m_clrForeColor)
+            ForeBrush = ownBrush
         End If
+        layoutRectangle = rect
         g.DrawString(Text, Me.DataGridTableStyle.DataGrid.Font, ForeBrush, layoutRectangle, format)
         format.Dispose()
+        If (ownBrush IsNot Nothing) Then
+            ownBrush.Dispose()
+        End If
     End Sub
 
     '获取数据行的值
