@@ -46,10 +46,9 @@ Public Class DataGridNBComboBoxColumn
         MyBase.new()
         Me.Combo = New DataGridNBComboBox
         Me.Combo.DropDownStyle = ComboBoxStyle.DropDown
-        If dv1 Is Nothing Then Exit Sub
-
         ' Setup Combo Box Characteristics.
         Combo.Visible = False
+        If dv1 Is Nothing Then Exit Sub
 
         Dim i As Integer
         With Me.Combo.Items
@@ -68,10 +67,9 @@ Public Class DataGridNBComboBoxColumn
         MyBase.new()
         Me.Combo = New DataGridNBComboBox
         Me.Combo.DropDownStyle = ComboBoxStyle.DropDown
-        If dv2 Is Nothing Then Exit Sub
-
         ' Setup Combo Box Characteristics.
         Combo.Visible = False
+        If dv2 Is Nothing Then Exit Sub
 
         Dim i As Integer
         With Me.Combo.Items
@@ -148,6 +146,7 @@ Public Class DataGridNBComboBoxColumn
     ''' <summary>
     ''' When focus leaves while a new row is being edited, the combo text is written to that row.
     ''' The row edit is ended and then reopened on the same row view, so the row stays editable.
+    ''' NullText writes nothing and leaves the new row uncommitted.
     ''' </summary>
     Protected Overrides Sub ConcedeFocus()
         Dim drv As DataRowView
@@ -277,8 +276,9 @@ Public Class DataGridNBComboBoxColumn
         ' Counts lines by CRLF. For "a" & vbCrLf & "b" the count is 2, giving 2 * FontHeight + 1.
         Do Until ct = -1
             ' Look for first occurance.
-            ct = s.IndexOf(vbCrLf, ct + 1)
+            ct = s.IndexOf(vbCrLf, ct)
             CharCount += 1
+            If ct <> -1 Then ct += vbCrLf.Length
         Loop
 
         '- Return the height.
@@ -362,6 +362,10 @@ Public Class DataGridNBComboBoxColumn
         If Not (Combo.Parent Is Value) Then
             If Not (Combo.Parent Is Nothing) Then
                 '- Remove this control from the old parent.
+                If TypeOf Combo.Parent Is DataGrid Then
+                    Dim oldGrid As DataGrid = CType(Combo.Parent, DataGrid)
+                    RemoveHandler oldGrid.ReadOnlyChanged, AddressOf myDataGrid_ReadOnlyChanged
+                End If
                 Combo.Parent.Controls.Remove(Combo)
             End If
         End If
@@ -374,6 +378,7 @@ Public Class DataGridNBComboBoxColumn
             '- If the grid is ReadOnly, then this control should be ReadOnly.
             If (Me.ReadOnly = False) Then Me.ReadOnly = Value.ReadOnly
             '- Listen for the ReadOnly Changed event on the grid.
+            RemoveHandler Value.ReadOnlyChanged, AddressOf myDataGrid_ReadOnlyChanged
             AddHandler Value.ReadOnlyChanged, AddressOf myDataGrid_ReadOnlyChanged
         End If
 
@@ -472,6 +477,8 @@ Public Class DataGridNBComboBoxColumn
         ' Draw the requested row backcolor of first line.
         g.FillRectangle(BackBrush, r)
         PaintText(g, Bounds, Text, BackBrush, ForeBrush, AlignToRight)
+        BackBrush.Dispose()
+        ForeBrush.Dispose()
 
 
     End Sub ' CALL 3b (text only - no row level background color)
@@ -505,6 +512,7 @@ Public Class DataGridNBComboBoxColumn
         g.FillRectangle(BackBrush, r)
         r.Offset(0, yMargin)
         r.Height -= yMargin
+        rf = CType(r, RectangleF)
 
         g.DrawString(Text, Me.DataGridTableStyle.DataGrid.Font, ForeBrush, rf, sf)
 
