@@ -23,7 +23,7 @@ Public Class DataGridViewDateTimeCell : Inherits DataGridViewTextBoxCell
         Dim ctl As DataGridViewDateTimeEditingControl = DirectCast(DataGridView.EditingControl, DataGridViewDateTimeEditingControl)
         ' Value goes through GetValue below, so the editor starts with yyyyMMdd text for a
         ' Date.
-        ctl.Text = Value.ToString()
+        ctl.Text = If(Value Is Nothing, String.Empty, Value.ToString())
 
     End Sub
 
