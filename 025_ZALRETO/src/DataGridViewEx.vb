@@ -34,7 +34,7 @@ Public Class DataGridViewEx
     End Sub
 
     Private Function InitDropDownList(ByRef dt As DataTable, ByVal value As String) As Boolean
-        ' Any exception ends here and the function returns False.
+        ' Any exception ends here and the function returns True, so the caller selects nothing.
         Try
             Dim bFind As Boolean = False
 
@@ -70,6 +70,7 @@ Public Class DataGridViewEx
             End If
             Return bFind
         Catch
+            Return True
         End Try
     End Function
 End Class
