@@ -13,6 +13,7 @@ Public Class DataGridViewFun
     Private m_iCurRowIndex, m_iCurColIndex As Integer
     Private m_bDoubleClickModify As Boolean = True '双击修改
     Private m_bStlyeSaveFile As Boolean = True
+    Private m_cms As ContextMenuStrip
 
     Private Const DataGridDataFormat As String = "DataGridDataFormat"
 
@@ -81,7 +82,9 @@ Public Class DataGridViewFun
                     ' An empty view gets no menu.
                     Return
                 End If
+                If m_cms IsNot Nothing Then m_cms.Dispose()
                 Dim cms As New ContextMenuStrip
+                m_cms = cms
                 Dim item As ToolStripItem = Nothing
                 item = New ToolStripMenuItem("在前面插入", Nothing, AddressOf InsertBefore)
                 item.Enabled = bAddRow
@@ -112,7 +115,9 @@ Public Class DataGridViewFun
                 cms.Show(m_dgv, New Point(e.X, e.Y))
             Case DataGridViewHitTestType.ColumnHeader
                 If m_iCurColIndex < 0 Then Return
+                If m_cms IsNot Nothing Then m_cms.Dispose()
                 Dim cms As New ContextMenuStrip
+                m_cms = cms
                 Dim item As ToolStripItem = Nothing
                 item = New ToolStripMenuItem("批替代(&B)...", Nothing, AddressOf BatchReplace)
                 item.Enabled = bEdit
@@ -175,6 +180,7 @@ Public Class DataGridViewFun
         ' rows lining up.
         If m_dgv.SelectedRows Is Nothing = False Then
             For Each drv As DataGridViewRow In m_dgv.SelectedRows
+                If drv.IsNewRow Then Continue For
                 m_dvSrc.Item(drv.Index).Delete()
             Next
         End If
@@ -288,7 +294,6 @@ Public Class DataGridViewFun
                         cell.Value = IIf(String.IsNullOrEmpty(strValue), DBNull.Value, strValue)
                     End If
                 Next
-                iDgvRow += 1
             Next
         Catch ex As Exception
             ShowExceptionMsg(ex, 0)
@@ -384,6 +389,7 @@ Public Class DataGridViewFun
         Dim rows As New List(Of DataRow)
         Dim dv As DataView = CType(dgv.DataSource, DataView)
         For Each dgv_drv As DataGridViewRow In drvsSel
+            If dgv_drv.IsNewRow Then Continue For
             rows.Add(dv(dgv_drv.Index).Row)
         Next
         Return rows.ToArray
@@ -396,6 +402,7 @@ Public Class DataGridViewFun
         Dim rows As New List(Of DataRow)
         Dim dv As DataView = CType(dgv.DataSource, DataView)
         For Each dgv_drv As DataGridViewRow In drvs
+            If dgv_drv.IsNewRow Then Continue For
             rows.Add(dv(dgv_drv.Index).Row)
         Next
         Return rows.ToArray
