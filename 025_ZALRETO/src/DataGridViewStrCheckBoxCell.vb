@@ -27,7 +27,7 @@ Public Class DataGridViewStrCheckBoxCell
             ' unchanged.
             value = IIf(value, "1", "0")
         End If
-        MyBase.SetValue(rowIndex, value)
+        Return MyBase.SetValue(rowIndex, value)
     End Function
 
     Protected Overrides Function GetValue(ByVal rowIndex As Integer) As Object
