@@ -311,6 +311,7 @@ Public Class FCArchiveGrid
         If m_clrTopFillColor <> New Color() Then
             bg = New SolidBrush(m_clrTopFillColor)
             g.FillPolygon(bg, New PointF() {A, B, F, ptE})
+            bg.Dispose()
         End If
 
         pFrom = A : pTo = ptE : g.DrawLine(borderColor, pFrom, pTo)
@@ -325,6 +326,7 @@ Public Class FCArchiveGrid
         If m_clrSideFillColor <> New Color() Then
             bg = New SolidBrush(m_clrSideFillColor)
             g.FillPolygon(bg, New PointF() {B, D, C, F})
+            bg.Dispose()
         End If
 
         pFrom = F : pTo = C : g.DrawLine(borderColor, pFrom, pTo)
@@ -336,6 +338,7 @@ Public Class FCArchiveGrid
         If m_clrFrontFillColor <> New Color() Then
             fg = New SolidBrush(m_clrFrontFillColor)
             g.FillRectangle(fg, g1)
+            fg.Dispose()
         End If
         ' The front rectangle already draws the top and left edges, so the divider loops start at
         ' 2.
@@ -400,7 +403,7 @@ Public Class FCArchiveGrid
 
 
         '更新到格子数组 
-        m_aryLabs.AddRange(pCells)
+        If pCells IsNot Nothing Then m_aryLabs.AddRange(pCells)
 
         Dim lab As Control = Nothing
      
@@ -532,7 +535,7 @@ Public Class FCArchiveGrid
     Public Function FindCell(ByVal strTxt As String) As Control
         For Each amp As Control In m_aryLabs
             ' Returns the first cell whose Text matches, or Nothing when there is none.
-            If amp.Text = strTxt Then Return amp
+            If amp IsNot Nothing AndAlso amp.Text = strTxt Then Return amp
         Next
         Return Nothing
     End Function
