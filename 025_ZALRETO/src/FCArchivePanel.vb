@@ -215,7 +215,7 @@ Public Class FCArchivePanel
         dblFristCellX = (Me.Width - m_iPerPageCount * m_iCellWidth - (m_iPerPageCount - 1) * m_iCellSep) / 2
         If dblFristCellX < Double.Epsilon Then
             'cell宽度已经大于等于此面板默认宽度，取一行能显示的所有Cell为一页
-            m_iPerPageCount = Math.Floor((Me.Width - 2 * m_iCellSideSep + m_iCellSep) / (m_iCellWidth + m_iCellSep))
+            m_iPerPageCount = Math.Max(1.0, Math.Floor((Me.Width - 2 * m_iCellSideSep + m_iCellSep) / (m_iCellWidth + m_iCellSep)))
             dblFristCellX = m_iCellSideSep
         End If
         dblFirstCellY = (Me.Height - m_iCellHeight) / 2
