@@ -65,10 +65,9 @@ Public Class FCCXComboBox
         Me.DropDownStyle = ComboBoxStyle.DropDownList
         Dim strCXXM As String
         If Me.Items.Count > 0 Then
-            ' SelectedValue is the CXZDM of the selected row. It is passed together with the
-            ' stored m_strID.
+            ' SelectedValue is the CXZDM of the selected row. It is passed together with strID.
             strCXXM = Me.SelectedValue
-            Me.m_comboCXZ.SetComboBoxDataSource(Me.m_strID, strCXXM)
+            Me.m_comboCXZ.SetComboBoxDataSource(strID, strCXXM)
         End If
         Return True
     End Function
