@@ -101,11 +101,13 @@ Public Class FCCXZComboBox
                 ' The last row in ascending order has the highest number. For example, 0, 1, 2
                 ' gives 3.
                 iSerialNO = drs(iCount - 1)("CXZXH") + 1
-                ' Only an exact match with the limit drops the oldest row and the last list entry,
-                ' which is the oldest when the list was loaded for the same ID and code.
-                If iCount = iMaxValues Then
-                    drs(0).Delete()
-                    Me.Items.RemoveAt(Me.Items.Count - 1)
+                ' Reaching or passing the limit drops the oldest rows and as many last list entries,
+                ' which are the oldest when the list was loaded for the same ID and code.
+                If iMaxValues > 0 AndAlso iCount >= iMaxValues Then
+                    For i As Integer = 0 To iCount - iMaxValues
+                        drs(i).Delete()
+                        If Me.Items.Count > 0 Then Me.Items.RemoveAt(Me.Items.Count - 1)
+                    Next
                 End If
             End If
             Dim dr As DataRow = ds.Tables(0).NewRow()
@@ -124,7 +126,7 @@ Public Class FCCXZComboBox
             ' only by the next load.
             Me.Items.Insert(0, strValue)
         End If
-
+        Return True
     End Function
 #Region "公开方法或属性"
     ''' <summary>
