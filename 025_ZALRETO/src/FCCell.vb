@@ -285,6 +285,7 @@ Public Class FCCell
             Next
         End If
 
+        pen.Dispose()
         If m_clrCells IsNot Nothing AndAlso _
             m_clrCells.Length > 0 Then   '各部分设置颜色
             Dim iSepCount As Integer = m_clrCells.Length
@@ -298,6 +299,8 @@ Public Class FCCell
                 brush = New SolidBrush(m_clrCells(i))
                 reg = New Region(New Rectangle(1 + i * width, 1, width, Me.Height - 2))
                 e.Graphics.FillRegion(brush, reg)
+                brush.Dispose()
+                reg.Dispose()
             Next
             ' i is declared outside the loop, so here it equals n-1, or 0 when there is one
             ' colour. The last part takes the remaining width so the fill reaches the right
@@ -306,6 +309,8 @@ Public Class FCCell
             brush = New SolidBrush(m_clrCells(i))
             reg = New Region(New Rectangle(1 + i * width, 1, Me.Width - 2 - i * width, Me.Height - 2))
             e.Graphics.FillRegion(brush, reg)
+            brush.Dispose()
+            reg.Dispose()
         End If
 
         If m_bRightChar Then
@@ -437,7 +442,7 @@ Public Class FCCell
     End Sub
     Private Sub FCCellLabMouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim strText As String = String.Empty
-        If UICommon.CtrlFun.GetTextWidth(strText, Lab) > Lab.Width Then
+        If UICommon.CtrlFun.GetTextWidth(Lab.Text, Lab) > Lab.Width Then
             strText = Lab.Text
         End If
         If m_bRightChar Then
@@ -447,6 +452,9 @@ Public Class FCCell
                 strText = Me.m_strRightCharInfo
             End If
 
+        End If
+        If Not String.IsNullOrEmpty(strText) Then
+            SetToolTips(strText)
         End If
         ' Forwarded so the hover colour and CellSel follow the pointer over Lab.
         Me.OnMouseEnter(e)
