@@ -106,7 +106,7 @@ Public Class FCCell3
     ''' </summary>
     Private Sub FCCell_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim pen As New Pen(Color.Black)
-        e.Graphics.DrawRectangle(New Pen(Color.Black), 0, 0, Me.Size.Width - 1, Me.Size.Height - 1)
+        e.Graphics.DrawRectangle(pen, 0, 0, Me.Size.Width - 1, Me.Size.Height - 1)
 
         If m_iCols > 1 Then '分列
             Dim pointStart As New Point
@@ -132,8 +132,11 @@ Public Class FCCell3
                 brush = New SolidBrush(m_clrCells(i))
                 reg = New Region(New Rectangle(0 + i * width, 0, width, Me.Height))
                 e.Graphics.FillRegion(brush, reg)
+                brush.Dispose()
+                reg.Dispose()
             Next
         End If
+        pen.Dispose()
     End Sub
 
     Private Function GetLinePoint(ByVal iPointCount As Integer, ByVal iCurPoint As Integer) As Point
