@@ -110,11 +110,12 @@ Public Class FCComboBox
                 ' Rows are sorted ascending, so the last one has the highest number. For example,
                 ' 0, 1, 2 gives the new value 3.
                 iSerialNO = drs(iCount - 1)("CXZXH") + 1
-                ' Only an exact match with the limit drops the oldest row and the last list entry.
-                ' If the count is already above the limit, nothing is dropped.
-                If iCount = iMaxValues Then
-                    drs(0).Delete()
-                    Me.Items.RemoveAt(Me.Items.Count - 1)
+                ' Reaching or passing the limit drops the oldest rows and as many last list entries.
+                If iMaxValues > 0 AndAlso iCount >= iMaxValues Then
+                    For i As Integer = 0 To iCount - iMaxValues
+                        drs(i).Delete()
+                        If Me.Items.Count > 0 Then Me.Items.RemoveAt(Me.Items.Count - 1)
+                    Next
                 End If
             End If
             Dim dr As DataRow = ds.Tables(0).NewRow()
@@ -133,7 +134,7 @@ Public Class FCComboBox
             ' only by the next load.
             Me.Items.Insert(0, strValue)
         End If
-
+        Return True
     End Function
 #Region "公开方法或属性"
     Public Function SetComboBoxDataSource(ByVal strID As String) As Boolean
