@@ -346,7 +346,7 @@ Public Class FCDataGrid
 
         If m_strNotNullCols Is Nothing Then Return True
 
-        For i = 0 To FCDataSource.Table.Rows.Count - 1
+        For i = 0 To FCDataSource.Count - 1
             If CheckOneNotNullColumns(i) = False Then Return False
         Next i
         Return True
@@ -398,6 +398,7 @@ Public Class FCDataGrid
         If strRegExp Is Nothing Then Return True
 
         For Each row In FCDataSource.Table.Rows
+            If row.RowState = DataRowState.Deleted Then Continue For
             strValue = row(strColMapName).ToString
             Try
                 If Regex.IsMatch(strValue, strRegExp(0)) = False Then
@@ -641,7 +642,9 @@ Public Class FCDataGrid
         ' The cancel flag is reset here, so a cancel from an earlier export does not stop this
         ' one.
         m_bIsCancelExp = False
-        If pf.ShowDialog = DialogResult.OK Then
+        Dim bOK As Boolean = (pf.ShowDialog = DialogResult.OK)
+        pf.Dispose()
+        If bOK Then
             ' When audit logging is on, the whole exported file is passed to the log. If the log
             ' write fails, the file is deleted, so no export is kept without a log entry.
             If sharedParasLib.IsWriteExpXlsLog = True Then
@@ -666,6 +669,7 @@ Public Class FCDataGrid
 
     Public Function Exp2ExcelNoByExcel(ByVal FileName As String, ByVal pb As ProgressBar) As Boolean
         Dim xls As cExcelFile, alignment As cExcelFile.CellAlignment
+        Dim xlsOpen As cExcelFile = Nothing
         Dim dvs As DataView = FCDataSource
         Dim col As Integer, row As Integer, i As Integer
         Dim nColCount As Integer, nOutputColCount As Integer
@@ -696,6 +700,7 @@ Public Class FCDataGrid
 
             xls = New cExcelFile
             xls.CreateFile(FileName)
+            xlsOpen = xls
 
             With xls
                 .SetMargin(cExcelFile.MarginTypes.TopMargin, 1.5)
@@ -798,6 +803,7 @@ Public Class FCDataGrid
                     Return False
                 End If
                 .CloseFile()
+                xlsOpen = Nothing
                 pb.Value += 5
             End With
             Return True
@@ -807,6 +813,8 @@ Public Class FCDataGrid
             ' dialog closes.
             m_strLastError = "导出失败!" + vbCrLf + ex.ToString
             Return False
+        Finally
+            If xlsOpen IsNot Nothing Then xlsOpen.CloseFile()
         End Try
     End Function
 
@@ -1168,7 +1176,7 @@ Public Class FCDataGrid
 
         ' One style row is built per entry in colName. The other arrays are read at the same
         ' position, so the order of entries must stay aligned.
-        colName = New String() {"BTZDM", "BTZWM", "BTKD", "XSYS", "YSSX", "SFXS", "SFKX", "DQFS", "SFWK"}
+        colName = New String() {"BTZDM", "BTZWM", "BTKD", "XSYS", "YSSX", "SFXS", "SFKX", "DQFS", "SFWK", "YZBDS", "YZTS"}
         colcName = New String() {"字段名", "中文名", "宽度", "显示样式", "样式属性", "是否显示", "是否可写", "对齐方式", "是否为空", "验证表达式", "验证提示"}
         iColW = New Integer() {80, 120, 60, 200, 60, 60, 60, 60, 60, 120, 120}
         iXSYS = New Integer() {0, 0, 0, 3, 0, 3, 3, 3, 3, 0, 0}
@@ -1918,7 +1926,7 @@ Public Class FCDataGrid
     ''' </summary>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         '-------绑定数据表,保存列顺序-----------
-        If m_bStlyeSaveFile AndAlso m_strDGStyleFile <> String.Empty Then
+        If disposing AndAlso m_bStlyeSaveFile AndAlso m_strDGStyleFile <> String.Empty Then
             SaveDGStyle(m_strDGStyleFile, m_strDGID)
         End If
 
