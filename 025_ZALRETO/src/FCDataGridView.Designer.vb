@@ -6,7 +6,7 @@ Partial Class FCDataGridView
     ''' <param name="disposing"></param>
     ''' <remarks></remarks>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If m_bStlyeSaveFile AndAlso Not m_strDGStyleFile = String.Empty Then
+        If disposing AndAlso m_bStlyeSaveFile AndAlso Not m_strDGStyleFile = String.Empty Then
             SaveDGStyle(m_strDGStyleFile, m_strDGID)
             If AllowDGSorting Then
                 If SaveSort Then SaveDataGridViewSort()
