@@ -141,6 +141,7 @@ Public Class FCFunLabel
         End Get
         Set(ByVal Value As Integer)
             m_iLabNum = Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -205,9 +206,12 @@ Public Class FCFunLabel
             Dim rect1 As Rectangle = New Rectangle(iX, 2, iWidth, 20)
             ' One pixel narrower and shorter so the filled path stays inside rect1.
             Dim rect As Rectangle = New Rectangle(rect1.X, rect1.Y, rect1.Width - 1, rect1.Height - 1)
-            Dim abrush As Brush = New SolidBrush(Color.Red)
-            g.FillPath(abrush, GetRoundRectangle(rect, 6))
-            g.DrawString(m_iLabNum.ToString, New Font("Arial", 9, FontStyle.Bold), New SolidBrush(Color.White), iNumX, 4)
+            Using abrush As Brush = New SolidBrush(Color.Red), gp As GraphicsPath = GetRoundRectangle(rect, 6)
+                g.FillPath(abrush, gp)
+            End Using
+            Using f As New Font("Arial", 9, FontStyle.Bold), wb As New SolidBrush(Color.White)
+                g.DrawString(m_iLabNum.ToString, f, wb, iNumX, 4)
+            End Using
         Catch ex As Exception
         End Try
     End Sub
