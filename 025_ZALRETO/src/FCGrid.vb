@@ -343,7 +343,7 @@ Public Class FCGrid
         If e.Button = Windows.Forms.MouseButtons.None Then
             If m_pnlRoomIn.VerticalScroll.Visible Then
                 Dim iValue As Integer = m_pnlRoomIn.VerticalScroll.Value
-                pnlScroll(IIf(e.Delta < 0, iValue, -iValue), ScrollOrientation.VerticalScroll)
+                pnlScroll(iValue, ScrollOrientation.VerticalScroll)
             End If
         End If
     End Sub
@@ -848,7 +848,9 @@ Public Class FCGrid
                         ' share of 7 give 7 per line and 2 lines. A split floor takes the most
                         ' lines of any column.
                         iFloorCellCols(ia1, ia2) = Math.Min(iRoomCols, iCellWidth_Row(ia2))
-                        iFloorCellRows(ia1, ia2) = Math.Ceiling(iRoomCols / iCellWidth_Row(ia2))
+                        If iCellWidth_Row(ia2) > 0 Then
+                            iFloorCellRows(ia1, ia2) = Math.Ceiling(iRoomCols / iCellWidth_Row(ia2))
+                        End If
                         If m_bRowSplitByFirstRow(ia1) Then
                             iFloorRows(ia1) = Math.Max(iFloorRows(ia1), iFloorCellRows(ia1, ia2))
                         Else
@@ -889,15 +891,18 @@ Public Class FCGrid
     '设置值;
     Public Function SetCellValue(ByVal iRow As Integer, ByVal iCol As Integer, ByVal strDisplay As String, ByVal objValue As Object) As Boolean
         Dim lab As FCCell = GetCell(iRow, iCol)
+        If lab Is Nothing Then Return False
         With lab
             .Text = strDisplay
             .Data = objValue
         End With
+        Return True
     End Function
 
     '设置颜色;
     Public Function SetCellColor(ByVal iRow As Integer, ByVal iCol As Integer, ByVal color1 As System.Drawing.Color, ByVal bUnSel As Boolean) As Boolean
         Dim lab As FCCell = GetCell(iRow, iCol)
+        If lab Is Nothing Then Return False
         Return Me.SetCellsColor(New FCCell() {lab}, color1, bUnSel)
     End Function
 
@@ -1000,10 +1005,10 @@ Public Class FCGrid
         For ia As Integer = 0 To iCnt - 1
             lab = m_aryLabs(ia)
             If lab.Row = iRow AndAlso lab.Col = iCol Then
-                Exit For
+                Return lab
             End If
         Next
-        Return lab
+        Return Nothing
     End Function
 
     ''' <summary>
@@ -1098,12 +1103,12 @@ Public Class FCGrid
 
         lab.Focus()
         iVertScrollTo = m_pnlRoomIn.VerticalScroll.Value
-        If iVertScrollTo > 0 Then
+        If iVertScrollTo >= 0 Then
             SetFloorPanel(New Point(0, -iVertScrollTo))
         End If
 
         iHorizScrollTo = m_pnlRoomIn.HorizontalScroll.Value
-        If iHorizScrollTo > 0 Then
+        If iHorizScrollTo >= 0 Then
             SetCellPanel(New Point(-iHorizScrollTo, 0))
         End If
 
