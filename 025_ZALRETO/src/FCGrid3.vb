@@ -357,9 +357,9 @@ Public Class FCGrid3
         Dim ispaceNum1 As Int32 = 0
 
         For j = 2 To m_iFirstRowColNum + 1
-            ' X uses the width iColOtherMax holds at this point, which is the previous column's
-            ' width, times the column index.
-            iWidth0 = (iColOtherMax + m_iFirstRowColSep) * (j - 2)
+            ' X adds the width iColOtherMax holds at this point, which is the previous column's
+            ' width, and a separator to the previous column's X.
+            If j > 2 Then iWidth0 = iWidth0 + iColOtherMax + m_iFirstRowColSep
             icellWidth1 = 0
             For i = 2 To m_iRows + 1
                 If m_bRowSplitByFirstRow(i - 2) Then
@@ -370,9 +370,9 @@ Public Class FCGrid3
                 End If
             Next i
             ' With no split row using this column, the width left by the previous column is
-            ' reused. In the split case, before any column has a width, that value is 0.
+            ' reused. In the split case, before any column has a width, one sub-cell width is used.
             If icellWidth1 = 0 Then
-                iColOtherMax = iColOtherMax
+                If iColOtherMax = 0 Then iColOtherMax = iCols
             Else
                 iColOtherMax = icellWidth1 * iCols
             End If
@@ -557,15 +557,18 @@ Public Class FCGrid3
 
     Public Function SetCellValue(ByVal iRow As Int32, ByVal iCol As Int32, ByVal strDisplay As String, ByVal objValue As Object) As Boolean
         Dim cell As FCCell = GetCell(iRow, iCol)
+        If cell Is Nothing Then Return False
 
         With cell
             .Text = strDisplay
             .Data = objValue
         End With
+        Return True
     End Function
 
     Public Function SetCellColor(ByVal iRow As Int32, ByVal iCol As Int32, ByVal color1 As Color, ByVal bSel As Boolean) As Boolean
         Dim cell As FCCell = GetCell(iRow, iCol)
+        If cell Is Nothing Then Return False
         Return SetCellsColor(New FCCell() {cell}, color1, bSel)
     End Function
 
@@ -610,13 +613,12 @@ Public Class FCGrid3
         For i = 0 To cnt - 1
             lab = m_aryLabs(i)
             If lab.Row = iRow AndAlso lab.Col = iCol Then
-                Exit For
+                Return lab
             End If
         Next i
 
-        ' When nothing matches, this returns the last cell scanned rather than Nothing (Nothing
-        ' only when the list is empty), so a row and column that do not exist still yield a cell.
-        Return lab
+        ' When nothing matches, this returns Nothing.
+        Return Nothing
     End Function 'GetCell(Row,Col)
 
     Public Function GetSelCells() As FCCell()
@@ -654,7 +656,7 @@ Public Class FCGrid3
             ' Matching here uses the VB = operator on Object, a late-bound value comparison.
             ' GetCells uses Array.IndexOf, which uses Equals, so a boxed Integer 1 and a boxed
             ' Long 1 match here but not there.
-            If (lab.Data = obj) Then
+            If ((lab.Data Is Nothing) = (obj Is Nothing)) AndAlso (lab.Data = obj) Then
                 iFind = True
                 Exit For
             End If
