@@ -40,7 +40,7 @@ Public Class FCPageControl
     End Sub
     ''' <summary>
     ''' Fills the drop-down with 1 to iPageCount and returns to page 1 without raising
-    ''' PageSearchEvent. A single page disables every control.
+    ''' PageSearchEvent. One page or none disables every control.
     ''' </summary>
     Public Sub Inital(ByVal iPageCount As Integer)
         m_iPageCount = iPageCount
@@ -56,7 +56,7 @@ Public Class FCPageControl
             .EndUpdate()
         End With
         Me.lblPageCount.Text = String.Format("/{0}页", m_iPageCount)
-        If m_iPageCount = 1 Then
+        If m_iPageCount <= 1 Then
             SetBtnEnable("00000")
         Else
             SetBtnEnable("00111")
