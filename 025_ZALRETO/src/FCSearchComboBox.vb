@@ -62,9 +62,10 @@ Public Class FCSearchComboBox
         End Get
         Set(ByVal Value As String)
             m_strUserDataDir = Value
-            ' History loads as soon as a directory is set with AutoComplete on. Turning
-            ' AutoComplete back on later does not reload it.
-            If IsAutoComplete() Then SetAutoComplete()
+            ' History loads as soon as a directory is set with AutoComplete on, or when the control
+            ' is created if the box is not yet on a form. Turning AutoComplete back on later does
+            ' not reload it.
+            If IsAutoComplete() AndAlso Me.TopLevelControl IsNot Nothing Then SetAutoComplete()
         End Set
     End Property
     Private m_bAutoComplete As Boolean = True
@@ -142,7 +143,7 @@ Public Class FCSearchComboBox
         End With
     End Sub
     Public Sub SaveInputValue()
-        If IsAutoComplete() Then
+        If IsAutoComplete() AndAlso Not (Me.Text = m_strTipText AndAlso Me.ForeColor = Drawing.Color.DarkGray) Then
             Dim sFileName As String = GetInputValuesFileName()
             Dim sInputValue As String = Me.Text
 
@@ -152,6 +153,10 @@ Public Class FCSearchComboBox
             ' in suggestions.
             SetAutoComplete()
         End If
+    End Sub
+    Protected Overrides Sub OnCreateControl()
+        MyBase.OnCreateControl()
+        If IsAutoComplete() AndAlso Me.TopLevelControl IsNot Nothing Then SetAutoComplete()
     End Sub
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
         SetTipText()
