@@ -414,7 +414,10 @@ Public Class FCTreeView
 
             Me.BeginUpdate()
             Me.Nodes.Clear()
-            XmlNode2TreeNode(xNodeList, Me.Nodes, bLoadDocumentOnly)
+            If Not XmlNode2TreeNode(xNodeList, Me.Nodes, bLoadDocumentOnly) Then
+                Me.EndUpdate()
+                Return False
+            End If
             ' Shortening runs after loading, so the tooltips set from Title are overwritten with
             ' the same full text before any cut.
             CutLeafNodesText()
@@ -449,7 +452,9 @@ Public Class FCTreeView
                     tnNode.SelectedImageIndex = CInt(tnNode.Tag(0))
                 End If
                 If Xmlnd.HasChildNodes Then
-                    XmlNode2TreeNode(Xmlnd.ChildNodes, tnNode.Nodes, bLoadDocumentOnly)
+                    If Not XmlNode2TreeNode(Xmlnd.ChildNodes, tnNode.Nodes, bLoadDocumentOnly) Then
+                        Return False
+                    End If
 
                 End If
                 treeNodes.Add(tnNode)
@@ -478,7 +483,9 @@ Public Class FCTreeView
             ' Any existing file at the path is overwritten.
             xmlD.InsertBefore(xmlD.CreateXmlDeclaration("1.0", "utf-8", "yes"), xmlE)
 
-            TreeNode2XmlNode(Me.Nodes, xmlE)
+            If Not TreeNode2XmlNode(Me.Nodes, xmlE) Then
+                Return False
+            End If
             xmlD.Save(Me.m_strXMLPath)
             Return True
         Catch ex As Exception
@@ -513,7 +520,9 @@ Public Class FCTreeView
 
                 XmlNode.AppendChild(x)
                 If tnNode.Nodes.Count > 0 Then
-                    TreeNode2XmlNode(tnNode.Nodes, x)
+                    If Not TreeNode2XmlNode(tnNode.Nodes, x) Then
+                        Return False
+                    End If
 
                 End If
             Next
@@ -583,7 +592,7 @@ Public Class FCTreeView
 #End Region
 #Region "3.0.2添加节点"
     ''' <summary>
-    ''' Element 0 only chooses the start. Empty means under TopNode; anything else means the root
+    ''' Element 0 only chooses the start. Empty means under the first root node; anything else means the root
     ''' collection. Elements 1 and up are the path, matched level by level on Text.
     ''' </summary>
     Public Sub AddNodeToTree(ByVal strNodeVal As String(), ByVal strNodeTag As Object(,))
@@ -601,7 +610,7 @@ Public Class FCTreeView
 
         Dim tvCurNodeCol As TreeNodeCollection
         If strNodeVal(0) = String.Empty Then
-            tvCurNodeCol = Me.TopNode.Nodes
+            If Me.Nodes.Count > 0 Then tvCurNodeCol = Me.Nodes(0).Nodes
 
         Else
             tvCurNodeCol = Nodes
@@ -1210,8 +1219,8 @@ Public Class FCTreeView
     End Property
 #Region "9.3.1添加记录"
     Public Function AddAllDataRow() As Boolean
-        If Me.m_cboFilter.Enabled Then
-            Dim dt As DataTable = Me.GetComboxDataSource()
+        If Me.m_cboFilter Is Nothing OrElse Me.m_cboFilter.Enabled Then
+            Dim dt As DataTable = If(Me.m_cboFilter Is Nothing, Nothing, Me.GetComboxDataSource())
             If Not (m_cboFilter Is Nothing OrElse dt Is Nothing) Then
                 ' The new row stays empty except for the display member, so it carries no filter
                 ' value. BindByCboFilter recognises it only by its display text.
