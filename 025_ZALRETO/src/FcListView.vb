@@ -227,6 +227,7 @@ Public Class FCListView
         Me.BackColor = ZALRETOCommon.BACKCOLOR
         Dim it As ListViewItem = Nothing
         Dim itPre As ListViewItem = Nothing
+        Dim bUpdating As Boolean = False
 
         ' The rows are cleared before the Try, so an empty or failing source always leaves the
         ' list empty.
@@ -236,6 +237,7 @@ Public Class FCListView
                 Dim dvTmp As DataView = dv
                 Dim drItem As DataRow
                 BeginUpdate()
+                bUpdating = True
                 drItem = Nothing
                 Dim i, j As Integer
                 For i = 0 To dvTmp.Count - 1
@@ -274,6 +276,7 @@ Public Class FCListView
 
                 Next
                 EndUpdate()
+                bUpdating = False
                 Me.Refresh()
                 dvTmp = Nothing
 
@@ -288,7 +291,9 @@ Public Class FCListView
                 End If
             End If
         Catch ex As Exception
+            m_strLastError = ex.ToString
             Debug.WriteLine(String.Format("FCListView: {0}", ex.ToString))
+            If bUpdating Then EndUpdate()
         End Try
     End Sub
 
@@ -435,7 +440,9 @@ Public Class FCListView
         ' The flag is reset before the progress form starts, so a cancel from an earlier export
         ' does not stop this one.
         m_bIsCancelExp = False
-        If frmExp.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim dlgResult As Windows.Forms.DialogResult = frmExp.ShowDialog
+        frmExp.Dispose()
+        If dlgResult = Windows.Forms.DialogResult.OK Then
             '标记写入XLS导出日志
             If sharedParasLib.IsWriteExpXlsLog Then
                 Dim bContent() As Byte = Nothing
@@ -459,9 +466,10 @@ Public Class FCListView
 
     '不通过EXCEL导出数据
     Public Function Exp2ExcelNoByExcel(ByVal FileName As String, ByVal pb As ProgressBar) As Boolean
+        Dim exlFile As cExcelFile = Nothing
+        Dim bIsOpen As Boolean = False
         Try
             Dim iCol As Integer
-            Dim exlFile As cExcelFile
             iCol = 0
             pb.Minimum = 0
             ' One step per header cell and per body cell, plus 5 before the headers and 5 after
@@ -473,6 +481,7 @@ Public Class FCListView
             End If
             exlFile = New cExcelFile
             exlFile.CreateFile(FileName)
+            bIsOpen = True
             With exlFile
                 .SetMargin(cExcelFile.MarginTypes.xlsLeftMargin, 1.5)
                 .SetMargin(cExcelFile.MarginTypes.xlsRightMargin, 1.5)
@@ -547,6 +556,7 @@ Public Class FCListView
                     Return False
                 End If
                 .CloseFile()
+                bIsOpen = False
                 pb.Value += 5
             End With
 
@@ -554,6 +564,8 @@ Public Class FCListView
         Catch ex As Exception
             m_strLastError = "导出失败!" & vbCrLf & ex.ToString
             Return False
+        Finally
+            If bIsOpen Then exlFile.CloseFile()
         End Try
     End Function
 
@@ -577,6 +589,7 @@ Public Class FCListView
             '从原来的Listview中删除
             Items.RemoveAt(iIndex)
         Next
+        Return True
     End Function
 
 #End Region
@@ -687,6 +700,10 @@ Public Class FCListView
     '翻页
     Public Function GotoPage(ByVal iPage As Integer, ByVal ds As DataSet, Optional ByVal strCol() As String = Nothing) As Boolean
         RefreshPageParams(iPage, ds)
+        If ds Is Nothing Then
+            AddItemToLv(CType(Nothing, DataView), strCol)
+            Return True
+        End If
         ' Clone copies only the table structure, so the new set starts empty.
         Dim nds As DataSet = ds.Clone
         ' Example: page 2 at 20 per page copies rows 20 to 39. Pages below 1 start at row 0, while
@@ -707,6 +724,7 @@ Public Class FCListView
             End Try
         Next
         AddItemToLv(nds, strCol)
+        Return True
     End Function
 
 #End Region
