@@ -104,10 +104,15 @@ Public Class Frm批替代值
                 ' A programmatic selection does not raise SelectionChangeCommitted, so
                 ' ShowValue is called explicitly below.
                 .SelectedValue = m_dgSrc.TableStyles(0).GridColumnStyles(m_iSelColIndex).MappingName
+                If .SelectedIndex < 0 AndAlso .Items.Count > 0 Then
+                    .SelectedIndex = 0
+                End If
             End With
 
 
-            ShowValue()
+            If Me.ComBoxCol.SelectedIndex >= 0 Then
+                ShowValue()
+            End If
 
         End If
     End Sub
@@ -125,8 +130,10 @@ Public Class Frm批替代值
         ' Looked up by mapping name, which is the DBWORD value of the chosen item.
         dgClmStyle = m_dgSrc.TableStyles(0).GridColumnStyles(strDBColName)
 
-        Dim strCurValue As String
-        strCurValue = m_dv(m_iSelRowIndex).Row(strDBColName).ToString
+        Dim strCurValue As String = String.Empty
+        If m_iSelRowIndex >= 0 Then
+            strCurValue = m_dv(m_iSelRowIndex).Row(strDBColName).ToString
+        End If
 
         ' The four input controls share one location; BringToFront shows the one matching the
         ' column style. m_iCtlType records which of them GetInputVal must read.
@@ -176,6 +183,7 @@ Public Class Frm批替代值
                 Dim dgComBox As DataGridNBComboBox
                 dgComBox = CType(dgClmStyle, DataGridNBComboBoxColumn).Combo
 
+                .DataSource = Nothing
                 .BeginUpdate()
                 .Items.Clear()
 
@@ -192,6 +200,8 @@ Public Class Frm批替代值
 
     Public Sub GetInputVal()
         Dim strActValue As String = Nothing
+        Dim aRows() As DataRow = Nothing
+        Dim aOldVals() As Object = Nothing
 
         Try
             Select Case m_iCtlType
@@ -216,11 +226,23 @@ Public Class Frm批替代值
             strDBColName = CStr(Me.ComBoxCol.SelectedValue)
 
             '修改替代值
+            ReDim aRows(m_dv.Count - 1)
+            ReDim aOldVals(m_dv.Count - 1)
             For idx As Integer = 0 To m_dv.Count - 1
+                aOldVals(idx) = m_dv(idx).Row(strDBColName)
+                aRows(idx) = m_dv(idx).Row
                 m_dv(idx).Row(strDBColName) = strActValue
 
             Next
         Catch ex As Exception
+            If aRows IsNot Nothing Then
+                For idx As Integer = 0 To aRows.Length - 1
+                    If aRows(idx) IsNot Nothing Then
+                        aRows(idx)(CStr(Me.ComBoxCol.SelectedValue)) = aOldVals(idx)
+                    End If
+                Next
+            End If
+            Me.DialogResult = System.Windows.Forms.DialogResult.None
 
             ShowMsg("批替代数据失败!", MsgStyle.Err)
         End Try
@@ -243,7 +265,7 @@ Public Class Frm批替代值
     End Sub
 
     ''' <summary>
-    ''' ButOK's DialogResult is OK, so the dialog closes after this even if the write failed.
+    ''' ButOK's DialogResult is OK; a failed write resets it so the dialog stays open.
     ''' </summary>
     Private Sub ButOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButOK.Click
         GetInputVal()
