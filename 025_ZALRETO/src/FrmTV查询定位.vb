@@ -18,16 +18,24 @@ Public Class FrmTV查询定位
 #End Region
 
     Private m_pCurNode As TreeNode
+    Private m_bRestart As Boolean
     Private Sub SearchTV(ByRef tv As TreeView, ByVal strVal As String)
         If tv.Nodes Is Nothing OrElse tv.Nodes.Count = 0 Then
             Return
         End If
         Try
-            ' Kept between clicks, so each search resumes after the previous match. The start node
-            ' itself is never tested, only the nodes after it.
-            If m_pCurNode Is Nothing Then
+            ' Kept between clicks, so each search resumes after the previous match until the end
+            ' of the tree is reached. The start node is tested only when starting at the first root node.
+            Dim bTestStart As Boolean = False
+            If m_bRestart Then
+                ZALRETOCommon.SetUnSelectedColor(m_pCurNode)
+                m_pCurNode = tv.Nodes(0)
+                bTestStart = True
+                m_bRestart = False
+            ElseIf m_pCurNode Is Nothing Then
                 If tv.SelectedNode Is Nothing Then
                     m_pCurNode = tv.Nodes(0)
+                    bTestStart = True
                 Else
                     m_pCurNode = tv.SelectedNode
                 End If
@@ -35,8 +43,13 @@ Public Class FrmTV查询定位
             ZALRETOCommon.SetUnSelectedColor(m_pCurNode)
             Dim pNode As TreeNode = m_pCurNode
             While True
-                pNode = Me.GetNexNode(pNode, True)
+                If bTestStart Then
+                    bTestStart = False
+                Else
+                    pNode = Me.GetNexNode(pNode, True)
+                End If
                 If pNode Is Nothing Then
+                    m_bRestart = True
                     Call DalteTia.MessageShow.ShowMsg("查找完毕!", DalteTia.MessageShow.MsgStyle.OK)
                     Exit While
                 End If
