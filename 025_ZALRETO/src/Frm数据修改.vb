@@ -255,6 +255,11 @@ Public Class Frm数据修改
 
         Next
 
+        If structShowControl Is Nothing Then
+            m_strLastError = "没有可显示的列!"
+            Return False
+        End If
+
         ' Fields are placed row by row, so field i lands in column i Mod iRowCtlCount. Each column
         ' takes the widest header in it. With 5 fields and 2 per row, fields 0, 2 and 4 share
         ' column 0 and fields 1 and 3 share column 1.
