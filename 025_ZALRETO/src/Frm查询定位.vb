@@ -143,7 +143,7 @@ Public Class Frm查询定位
                     End If
                 Next
             End If
-            If grid.CurrentRowIndex > 0 Then
+            If grid.CurrentRowIndex >= 0 Then
                 m_iCurIndex = grid.CurrentRowIndex
             Else
                 m_iCurIndex = -1
@@ -338,9 +338,13 @@ Public Class Frm查询定位
                     For iRowFrom = 0 To iRowCount - 1
                         dgCtl.Rows(iRowFrom).Selected = False
                     Next
-                    ' Making a cell current scrolls the grid to the match. Column 0 must be
-                    ' visible, since a hidden cell cannot become current.
-                    dgCtl.CurrentCell = dgCtl.Rows(iRow).Cells(0)
+                    ' Making a cell current scrolls the grid to the match. The first visible
+                    ' column is used, since a hidden cell cannot become current.
+                    Dim iCol As Integer = 0
+                    While Not dgCtl.Columns(iCol).Visible
+                        iCol += 1
+                    End While
+                    dgCtl.CurrentCell = dgCtl.Rows(iRow).Cells(iCol)
                     dgCtl.Rows(iRow).Selected = True
                     m_iCurIndex = iRow
                     Exit Sub
