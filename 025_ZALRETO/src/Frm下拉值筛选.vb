@@ -64,11 +64,10 @@ Public Class Frm下拉值筛选
             m_dvSource.Table.Columns.Add("PY", GetType(String))
         End If
 
-        ' PY is built from the value column, not the display column, so pinyin matches the value
-        ' text when the two differ.
+        ' PY is built from the display column, so pinyin matches the text shown in the list.
         For i As Integer = 0 To m_dvSource.Count - 1
             With m_dvSource.Item(i)
-                .Item("PY") = clsString.GetPYByZW(.Item(strValueMem).ToString)
+                .Item("PY") = clsString.GetPYByZW(.Item(lstValue.DisplayMember).ToString)
             End With
         Next
         Return True
@@ -76,8 +75,8 @@ Public Class Frm下拉值筛选
 
     Private Sub FilterData()
         ' Doubling single quotes keeps typed text inside the filter's string literal, e.g. O'Brien
-        ' becomes O''Brien.
-        Dim strText As String = Replace(txtValue.Text, "'", "''")
+        ' becomes O''Brien; wildcard and bracket characters are wrapped in brackets to match literally.
+        Dim strText As String = EscapeLikeText(txtValue.Text)
         Dim strFilter As String = String.Empty
         ' Empty text clears the filter and shows every row.
         If Not String.IsNullOrEmpty(strText) Then
@@ -86,6 +85,21 @@ Public Class Frm下拉值筛选
         End If
         m_dvSource.RowFilter = strFilter
     End Sub
+
+    Private Function EscapeLikeText(ByVal strText As String) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each c As Char In strText
+            Select Case c
+                Case "["c, "]"c, "*"c, "%"c
+                    sb.Append("[").Append(c).Append("]")
+                Case "'"c
+                    sb.Append("''")
+                Case Else
+                    sb.Append(c)
+            End Select
+        Next
+        Return sb.ToString
+    End Function
 
     Function GetSelectedText() As String
         Return lstValue.Text
