@@ -454,9 +454,14 @@ Public Class Frm定制高级查询
             Dim objSettings As New XmlReaderSettings()
             objSettings.DtdProcessing = DtdProcessing.Prohibit
             objSettings.XmlResolver = Nothing
-            Using objReader As XmlReader = XmlReader.Create(strFilePath, objSettings)
-                dsCXTJ.ReadXml(objReader, XmlReadMode.ReadSchema)
-            End Using
+            Try
+                Using objReader As XmlReader = XmlReader.Create(strFilePath, objSettings)
+                    dsCXTJ.ReadXml(objReader, XmlReadMode.ReadSchema)
+                End Using
+            Catch objException As Exception
+                MessageShow.ShowMsg(objException.Message, MessageShow.MsgStyle.Warning)
+                Return
+            End Try
             If dsCXTJ.GetXmlSchema() = m_dsCXTJ.GetXmlSchema() Then
                 '验证导入的表达式是否存在
                 If Not IsExpValidate(dsCXTJ) Then
@@ -498,10 +503,38 @@ Public Class Frm定制高级查询
                     MessageShow.ShowMsg(String.Format("表达式[{0}]不属于查询项目. ", strBDSM), MessageShow.MsgStyle.Warning)
                     Return False
                 End If
+                '验证逻辑关系、运算符和括号
+                If Not IsInTJFH(.Item("LJGX").ToString()) OrElse Not IsInTJFH(.Item("YSF").ToString()) OrElse _
+                  Not System.Text.RegularExpressions.Regex.IsMatch(.Item("ZKH").ToString(), "^\(*$") OrElse _
+                  Not System.Text.RegularExpressions.Regex.IsMatch(.Item("YKH").ToString(), "^\)*$") Then
+                    MessageShow.ShowMsg(String.Format("表达式[{0}]的条件格式不正确. ", strBDSM), MessageShow.MsgStyle.Warning)
+                    Return False
+                End If
             End With
         Next
 
         Return True
+    End Function
+
+    '判断值是否属于逻辑/运算符数据集
+    Private Function IsInTJFH(ByVal strValue As String) As Boolean
+        Dim objDT As DataTable
+        Dim objRow As DataRow
+        Dim objCol As DataColumn
+
+        If strValue = String.Empty Then
+            Return True
+        End If
+        For Each objDT In m_dsTJFH.Tables
+            For Each objRow In objDT.Rows
+                For Each objCol In objDT.Columns
+                    If objRow.Item(objCol).ToString() = strValue Then
+                        Return True
+                    End If
+                Next
+            Next
+        Next
+        Return False
     End Function
 
     Private Sub mbi删除条件_Activate(ByVal sender As Object, ByVal e As System.EventArgs) Handles mbi删除条件.Click
