@@ -1,6 +1,7 @@
 Public Class Frm自定义快捷方式
     Private m_strFileName As String
     Private m_dsData As New DataSet
+    Private m_blnSaved As Boolean
 
     Public Property FileName() As String
         Get
@@ -31,8 +32,10 @@ Public Class Frm自定义快捷方式
             If DalteTia.FileLib.IsFileExists(m_strFileName, DalteTia.FileLib.路径判断条件.文件) = True Then
                 ' ReadSchema restores the column types saved by SaveKJFS, so XH comes back as
                 ' Integer and sorts numerically rather than as text.
-                m_dsData.ReadXml(m_strFileName, XmlReadMode.ReadSchema)
-                If m_dsData Is Nothing Then
+                If New System.IO.FileInfo(m_strFileName).Length > 0 Then
+                    m_dsData.ReadXml(m_strFileName, XmlReadMode.ReadSchema)
+                End If
+                If m_dsData.Tables.Count = 0 Then
                     m_dsData = GetKJFSDS()
                 End If
             Else
@@ -66,6 +69,7 @@ Public Class Frm自定义快捷方式
     End Sub
 
     Private Sub SaveKJFS()
+        m_blnSaved = False
         '0.清空
         m_dsData.Tables(0).Clear()
         '1.转换为结果集
@@ -82,6 +86,7 @@ Public Class Frm自定义快捷方式
         DalteTia.FileLib.CreateDirectory(m_strFileName)
         ' The schema must be written for Beload's ReadSchema to restore the XH type.
         m_dsData.WriteXml(m_strFileName, System.Data.XmlWriteMode.WriteSchema)
+        m_blnSaved = True
     End Sub
 
     Private Sub btn增加_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn增加.Click
@@ -107,7 +112,9 @@ Public Class Frm自定义快捷方式
     Private Sub btn确定_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn确定.Click
         Cursor.Current = Cursors.WaitCursor
         Call SaveKJFS()
-        Me.Close()
+        If m_blnSaved Then
+            Me.Close()
+        End If
         Cursor.Current = Cursors.Default
     End Sub
 
