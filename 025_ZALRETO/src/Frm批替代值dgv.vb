@@ -126,7 +126,7 @@ Public Class Frm批替代值dgv
         End If
         Dim pCurValue As String = m_dv.Item(m_iSelRowIndex).Row.Item(pColNme).ToString
         ''如果不是下拉列表,显示文本输入控件
-        If pColumn Is Nothing OrElse TypeOf pColumn Is DataGridViewTextBoxColumn Then
+        If pColumn Is Nothing OrElse Not TypeOf pColumn Is DataGridViewComboBoxColumn Then
             m_iCtlType = 1
             With Me.TxtValue
                 ' All input controls share one location, so the front one is the one the user
@@ -175,6 +175,7 @@ Public Class Frm批替代值dgv
         Else
             ' Each selected grid row's Index is used as its position in m_dv.
             For Each rowView As DataGridViewRow In m_dgSrc.SelectedRows
+                If rowView.IsNewRow Then Continue For
                 Dim iIndex As Integer = rowView.Index
                 Me.m_dv.Item(iIndex).Row.Item(pColName) = pValue
             Next
