@@ -269,6 +269,15 @@ Public Class PeoPleSFZIDTextBox
         End If
         If month > 12 Or day > 31 Then tmp2 = False : GoTo n
 
+        ' The 18th character must match the check character derived from the weighted first 17 digits.
+        If Len(tmpID) = 18 Then
+            Dim sum As Integer = 0
+            For i As Integer = 0 To 16
+                sum += CInt(Mid(tmp, i + 1, 1)) * CInt(Arr(i))
+            Next
+            If UCase(Mid(tmpID, 18, 1)) <> ArrInt(sum Mod 11) Then tmp2 = False : GoTo n
+        End If
+
         tmp2 = True
 n:      Return tmp2
 
