@@ -150,6 +150,7 @@ Public Class PictureNavigation
             ' This keeps as many cells as fit between the side gaps. With Width 150, (150-10+5)/35
             ' gives 4. The lower count stays for later calls.
             m_iPerPageCount = Math.Floor((Me.Width - 2 * m_iCellSideSep + m_iCellSep) / (m_iCellWidth + m_iCellSep))
+            If m_iPerPageCount < 1 Then m_iPerPageCount = 1
             dblMargin = m_iCellSideSep
         End If
 
@@ -193,9 +194,17 @@ Public Class PictureNavigation
 
             Me.Controls.Add(ctl)
 
-            ' Removing the handler first means a cell shown again gets only one Click handler.
+            ' Removing the handler first means a cell shown again gets only one handler of each kind.
             RemoveHandler ctl.Click, AddressOf FCCellClick
             AddHandler ctl.Click, AddressOf FCCellClick
+            RemoveHandler ctl.DoubleClick, AddressOf FCCellDoubleClick
+            AddHandler ctl.DoubleClick, AddressOf FCCellDoubleClick
+            RemoveHandler ctl.MouseEnter, AddressOf FCCellMouseEnter
+            AddHandler ctl.MouseEnter, AddressOf FCCellMouseEnter
+            RemoveHandler ctl.MouseLeave, AddressOf FCCellMouseLeave
+            AddHandler ctl.MouseLeave, AddressOf FCCellMouseLeave
+            RemoveHandler ctl.MouseUp, AddressOf FCCellMouseUp
+            AddHandler ctl.MouseUp, AddressOf FCCellMouseUp
         Next
 
         Return True
@@ -262,9 +271,10 @@ Public Class PictureNavigation
             Return m_iPerPageCount
         End Get
         Set(ByVal value As Integer)
-            ' Values of zero or below are ignored. PageCount is only recomputed by AddRange.
+            ' Values of zero or below are ignored. PageCount is recomputed from the cell count.
             If value > 0 Then
                 m_iPerPageCount = value
+                If m_iCount > 0 Then m_iPageCount = Math.Ceiling(m_iCount / m_iPerPageCount)
             End If
         End Set
     End Property
