@@ -18,7 +18,9 @@ Public Class PictureSmallViewer
             Try
                 ' Any load failure is ignored. The picture stays empty, but FileName keeps the new
                 ' value.
+                Dim oldImage As System.Drawing.Image = Me.Image
                 Me.Image = Nothing
+                If oldImage IsNot Nothing Then oldImage.Dispose()
                 m_strFileName = value
                 Me.Image = Image.FromFile(value)
             Catch ex As Exception
