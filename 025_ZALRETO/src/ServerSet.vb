@@ -301,23 +301,24 @@ Public Class CheckComponent
         Try
             ' The viewer counts as installed only when this key exists and its Version value
             ' is exactly "2002-811". Any other state leads to the prompt.
-            Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Autodesk\Volo View\Installed", False)
-            If key Is Nothing OrElse key.GetValue("Version") Is Nothing OrElse _
-                    key.GetValue("Version").ToString <> "2002-811" Then
-                If DalteTia.MessageShow.ShowMsg("程序未安装dwg控件，是否现在安装?", MessageShow.MsgStyle.YesNo) = MsgBoxResult.Yes Then
-                    '打开dwg控件安装程序
-                    DalteTia.FileLib.ViewFileFromPath(iHandle, Application.StartupPath & "\DwgSetup.exe")
-                    Return False
-                Else
-                    ' Declining the install records the error for the caller.
-                    m_sLastError.Type = LogModule.消息类型.错误
-                    m_sLastError.Message = "没有安装dwg控件,打开附图出错!"
-                    m_sLastError.DetailMsg = m_sLastError.Message
-                    Return False
+            Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\Autodesk\Volo View\Installed", False)
+                If key Is Nothing OrElse key.GetValue("Version") Is Nothing OrElse _
+                        key.GetValue("Version").ToString <> "2002-811" Then
+                    If DalteTia.MessageShow.ShowMsg("程序未安装dwg控件，是否现在安装?", MessageShow.MsgStyle.YesNo) = MsgBoxResult.Yes Then
+                        '打开dwg控件安装程序
+                        DalteTia.FileLib.ViewFileFromPath(iHandle, Application.StartupPath & "\DwgSetup.exe")
+                        Return False
+                    Else
+                        ' Declining the install records the error for the caller.
+                        m_sLastError.Type = LogModule.消息类型.错误
+                        m_sLastError.Message = "没有安装dwg控件,打开附图出错!"
+                        m_sLastError.DetailMsg = m_sLastError.Message
+                        Return False
+                    End If
                 End If
-            End If
 
-            Return True
+                Return True
+            End Using
         Catch ex As Exception
             m_sLastError.Type = LogModule.消息类型.错误
             m_sLastError.Message = "验证dwg控件安装出现异常!"
@@ -357,6 +358,14 @@ Public Class FCDisableMaskControl
         Else
             myForm.Enabled = True
         End If
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso myTimer IsNot Nothing Then
+            myTimer.Stop()
+            myTimer.Dispose()
+        End If
+        MyBase.Dispose(disposing)
     End Sub
 
     '查询窗口是否有效
