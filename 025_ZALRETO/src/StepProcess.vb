@@ -114,9 +114,7 @@ Public Class StepProcess
             aryTemp.CopyTo(aryRes)
 
             m_pStepPageInfos(m_iCurSelPage + 1).InputParams = aryRes
-            m_iCurSelPage += 1
-            ' The ViewPage result is ignored, so the index advances even if OpenForm fails.
-            ViewPage(m_iCurSelPage)
+            GotoPage(m_iCurSelPage + 1)
             Return True
         Else
             ' On the last step, ReStart returns to step 0, which reopens with its stored input.
@@ -131,14 +129,23 @@ Public Class StepProcess
 
     Function GotoPre() As Boolean
         ' No output is passed back. The previous step reopens with its stored InputParams.
-        m_iCurSelPage -= 1
-        ViewPage(m_iCurSelPage)
+        If m_iCurSelPage <= 0 Then
+            Return False
+        End If
+        GotoPage(m_iCurSelPage - 1)
         Return True
     End Function
 
+    ''' <summary>
+    ''' The index moves before the step opens, so a process-load step sees it; a step whose tab
+    ''' is not shown puts it back.
+    ''' </summary>
     Sub GotoPage(ByVal iPage As Integer)
+        Dim iShownPage As Integer = m_iCurSelPage
         m_iCurSelPage = iPage
-        ViewPage(m_iCurSelPage)
+        If Not ViewPage(iPage) AndAlso Not m_pStepPageInfos(iPage).StepPageFun.IsProcessLoad Then
+            m_iCurSelPage = iShownPage
+        End If
     End Sub
 
     Function CloseProcess() As Boolean
