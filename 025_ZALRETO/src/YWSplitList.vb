@@ -90,6 +90,7 @@ Public Class YWSplitList
         Dim pItemDatas() As YWSplitDragData = pItem.GetListDatas, iRow As Integer = 0
         iRow = Me.tlpMain.GetRow(pItem)
         Me.tlpMain.Controls.Remove(pItem)
+        pItem.Dispose()
         Dim arrList As New ArrayList
         If Not Me.m_pItems Is Nothing Then
             arrList.AddRange(Me.m_pItems)
