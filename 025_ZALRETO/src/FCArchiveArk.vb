@@ -270,18 +270,24 @@ Public Class FCArchiveArk2
             recPercent.X = recDwar.Width - recPercent.Width - 1
             recPercent.Y = 1
         End If
-        g.FillRectangle(New System.Drawing.SolidBrush(m_clrPercentBackColor), recPercent)
+        Using br As New System.Drawing.SolidBrush(m_clrPercentBackColor)
+            g.FillRectangle(br, recPercent)
+        End Using
         Return True
     End Function
 
     Private Function PaintLbl(ByVal g As Drawing.Graphics, ByVal sX As Single, ByVal sY As Single, ByVal sWidth As Single, ByVal sHeight As Single) As Boolean
         Dim rectF As New Drawing.RectangleF(sX, sY, sWidth, sHeight)
-        g.DrawString(m_strText, Me.Font, New Drawing.SolidBrush(Me.LabelFontColor), rectF, sf)
+        Using br As New Drawing.SolidBrush(Me.LabelFontColor)
+            g.DrawString(m_strText, Me.Font, br, rectF, sf)
+        End Using
     End Function
 
     Private Function PaintLableTag(ByVal g As Drawing.Graphics, ByVal sX As Single, ByVal sY As Single, ByVal sWidth As Single, ByVal sHeight As Single) As Boolean
         Dim rectF As New Drawing.RectangleF(sX, sY, sWidth, sHeight)
-        g.DrawString(m_strLableTag, Me.Font, New Drawing.SolidBrush(m_clrAliasFontColor), rectF, sf)
+        Using br As New Drawing.SolidBrush(m_clrAliasFontColor)
+            g.DrawString(m_strLableTag, Me.Font, br, rectF, sf)
+        End Using
     End Function
 
     Private Sub m_lbl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_lbl.Click
@@ -456,7 +462,9 @@ Public Class FCArchiveCell2
             recPercent.X = Me.Width - recPercent.Width - 1
             recPercent.Y = 1
         End If
-        g.FillRectangle(New System.Drawing.SolidBrush(m_clrPercentBackColor), recPercent)
+        Using br As New System.Drawing.SolidBrush(m_clrPercentBackColor)
+            g.FillRectangle(br, recPercent)
+        End Using
         Return True
     End Function
 End Class
