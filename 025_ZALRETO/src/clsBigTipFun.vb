@@ -162,7 +162,7 @@ Public Class clsBigTipFun
     '控件获得焦点时
     Private Sub CtrlEnter(ByVal sender As Object, ByVal e As EventArgs)
         ' Focus events raised while the form is not yet visible are ignored.
-        If Not m_frmControl.Visible Then
+        If Not m_frm.Visible Then
             Exit Sub
         End If
         ' The label is hidden before any early exit, so a label left over from the previous field
@@ -226,7 +226,7 @@ Public Class clsBigTipFun
                 ctl = dg.EditingControl
                 If ctl Is Nothing Then
                     Dim cellbound As Rectangle = dg.GetCellDisplayRectangle(dgCurrentCell.ColumnIndex, dgCurrentCell.RowIndex, False)
-                    ctrlLoc = New Point(cellbound.X, cellbound.Y)
+                    ctrlLoc = m_frm.PointToClient(dg.PointToScreen(New Point(cellbound.X, cellbound.Y)))
                     strText = Convert.ToString(dgCurrentCell.Value)
                 Else
                     RemoveHandler ctl.TextChanged, AddressOf CtrlTextBoxValueChange
@@ -282,9 +282,9 @@ Public Class clsBigTipFun
         End If
 
         ' strText is never empty here, so the label always shows the text and its length. For
-        ' example, "ABC" becomes "ABC(3)".
+        ' example, "ABC" becomes "ABC(3)", and an empty field's NullValue counts as 0.
         If Not String.IsNullOrEmpty(strText) Then
-            strText = String.Format("{0}({1})", strText, strText.Length)
+            strText = String.Format("{0}({1})", strText, If(String.Equals(strText, NullValue), 0, strText.Length))
         End If
 
         m_labBigTip.Text = strText
