@@ -425,8 +425,8 @@ Public Class clsControlFun
                 End If
                 '保持到初始目录中
                 m_InitFilePath = Path.GetDirectoryName(strFileName)
-                .Dispose()
             End If
+            .Dispose()
         End With
 
     End Sub
@@ -467,7 +467,7 @@ Public Class clsControlFun
         With pDataFilter
             .BindComboBox = pCbo
             ' When Beloaded is False the dialog is never shown.
-            If Not .Beloaded Then Exit Sub
+            If Not .Beloaded Then .Dispose() : Exit Sub
 
             If .ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' A DropDownList combo takes the chosen value. A DropDown combo takes the chosen
