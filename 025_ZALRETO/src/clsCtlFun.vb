@@ -168,6 +168,7 @@ Public Class clsCtlFun
                 End If
 
             Next
+            Return True
 
         Finally
         End Try
@@ -269,7 +270,7 @@ Public Class clsCtlFun
                             str = GetIniKey(strFileName, SECTION, TextContrl.Name)
                             ' An empty stored value leaves the current text as it is.
                             If Not String.IsNullOrEmpty(str) Then
-                                TextContrl.Text = str
+                                TextContrl.Text = Replace(str, "\\", "\")
                             End If
                             Call EndCurrentEdit(ctlChild)
                         End If
@@ -361,7 +362,7 @@ Public Class clsCtlFun
                                 Next
                                 '清除原有基础上值(仅清除行数据)
                                 iEndRow = dg.RowCount
-                                For ix = iRow To iEndRow - 1
+                                For ix = iEndRow - 1 To iRow Step -1
                                     dg.CurrentRowIndex = ix
                                     dg.Delete选定行()
                                 Next
@@ -456,9 +457,9 @@ Public Class clsCtlFun
             For i = 0 To dgDes.Rows.Count - 1
                 For ix = 0 To dgDes.Columns.Count - 1
 
-                    ' Every existing row takes the values saved for row 0, and no rows are added
-                    ' on this path.
-                    str = GetIniKey(strFileName, dgDes.Name, String.Format("{0},{1}", 0, ix))
+                    ' Every existing row takes the values saved for the same row, and no rows are
+                    ' added on this path.
+                    str = GetIniKey(strFileName, dgDes.Name, String.Format("{0},{1}", i, ix))
                     varValue = DBNull.Value
                     If Not String.IsNullOrEmpty(str) Then
                         varValue = str
