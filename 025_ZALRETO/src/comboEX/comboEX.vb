@@ -31,9 +31,8 @@ Namespace comboEX
             e.DrawBackground()
             e.DrawFocusRectangle()
             Dim i As New ComboBoxExItem()
-            ' An image list must be assigned before any item draws; this read is outside the Try.
-            Dim IS_1 As Size = _imageList.ImageSize
             Dim rt As Rectangle = e.Bounds
+            Dim br As New SolidBrush(e.ForeColor)
             Try
                 ' Items that are not ComboBoxExItem, and index -1, fail here and take the text
                 ' fallback below.
@@ -43,14 +42,16 @@ Namespace comboEX
                     ' side, e.g. a 16 px item draws 14 px high.
                     e.Graphics.DrawImage(_imageList.Images(i.Imageindex), rt.Left + 1, rt.Top + 1, rt.Width - 2, rt.Height - 2)
                 Else
-                    e.Graphics.DrawString(i.text, e.Font, New SolidBrush(e.ForeColor), rt.Left, rt.Top)
+                    e.Graphics.DrawString(i.text, e.Font, br, rt.Left, rt.Top)
                 End If
             Catch ee As Exception
                 If Not e.Index = -1 Then
-                    e.Graphics.DrawString(Me.Items(e.Index).ToString, e.Font, New SolidBrush(e.ForeColor), rt.Left, rt.Top)
+                    e.Graphics.DrawString(Me.Items(e.Index).ToString, e.Font, br, rt.Left, rt.Top)
                 Else
-                    e.Graphics.DrawString(Me.Text, e.Font, New SolidBrush(e.ForeColor), rt.Left, rt.Top)
+                    e.Graphics.DrawString(Me.Text, e.Font, br, rt.Left, rt.Top)
                 End If
+            Finally
+                br.Dispose()
             End Try
         End Sub
     End Class
