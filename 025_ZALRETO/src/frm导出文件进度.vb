@@ -42,16 +42,22 @@ Public Class frm导出文件进度
     End Sub
 
     Private Sub tSub()
+        Dim result As Windows.Forms.DialogResult
         If CBool(m_object.Exp2ExcelNoByExcel(Me.m_sFilename, Me.pbFile)) = True Then
-            Me.DialogResult = Windows.Forms.DialogResult.OK
+            result = Windows.Forms.DialogResult.OK
         Else
-            Me.DialogResult = Windows.Forms.DialogResult.Abort
+            result = Windows.Forms.DialogResult.Abort
         End If
+        Me.Invoke(New Action(Of Windows.Forms.DialogResult)(AddressOf FinishExport), result)
+    End Sub
+
+    Private Sub FinishExport(ByVal result As Windows.Forms.DialogResult)
+        Me.DialogResult = result
         Me.Close()
     End Sub
 
     Private Sub frm导出文件进度_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Only OK or Abort, set by tSub, lets the form close; any other close raises the cancel
+        ' Only OK or Abort, chosen by tSub, lets the form close; any other close raises the cancel
         ' flag and keeps the form open.
         If Me.DialogResult <> Windows.Forms.DialogResult.OK AndAlso Me.DialogResult <> Windows.Forms.DialogResult.Abort Then
             m_object.IsCancelExp = True
