@@ -7,8 +7,8 @@ Namespace SouthCameraScan
 ''' </summary>
 Public Class LocalPathFileManage
     ''' <summary>
-    ''' Set only when ReplaceLocalFile or DeleteFiles fails and never cleared on success, so read it
-    ''' only after a False result.
+    ''' Set only when ReplaceLocalFile, RenameLocalFile or DeleteFiles fails and never cleared on
+    ''' success, so read it only after a False result.
     ''' </summary>
     Private m_strLastError As String
     ''' <summary>
@@ -279,6 +279,14 @@ Public Class LocalPathFileManage
         ' Existing files are copied out and the item folder cleared before renumbering, because
         ' target names such as 1.jpg or 2.jpg may be files still waiting to be read.
         FileLib.CopyFiles(strFileDir, strDir, True)
+        ' A file skipped in the copy's error dialog is missing from the staging folder; the item
+        ' folder is then kept as it is.
+        For Each strStaged As String In FileLib.GetFiles(strFileDir, "")
+            If Not File.Exists(String.Format("{0}\{1}", strDir, FileLib.GetPathProperty(strStaged, FileLib.路径属性.文件名))) Then
+                m_strLastError = "复制文件失败:" & strStaged
+                Return False
+            End If
+        Next
         FileLib.DelDirectoryFiles(strFileDir)
         Dim strFileName As String = String.Empty
         For i As Integer = 1 To aryFiles.Count
@@ -358,12 +366,13 @@ Public Class LocalPathFileManage
         Dim strFileDir As String = GetLocalFileDir(strCLBH)
         Dim aryFiles As String() = FileLib.GetFiles(strFileDir, "") '取得目录下所有的文件
         Dim intFileNO As Integer = 1
+        Dim blnOverwrite As Boolean = False
         If aryFiles IsNot Nothing AndAlso aryFiles.Length > 0 Then
             ' Yes replaces all pages, No appends after them, and any other answer returns False
             ' without copying.
             Select Case MessageShow.ShowMsg("已存在文件,请选择?" & vbCrLf & "选择是覆盖现有文件,选择否追加文件.", MessageShow.MsgStyle.是否键)
                 Case MsgBoxResult.Yes
-                    FileLib.DelDirectoryFiles(strFileDir) '删除原有文件
+                    blnOverwrite = True '选择文件后删除原有文件
                 Case MsgBoxResult.No
                     ' Appending assumes existing pages are numbered 1..n without gaps. With 3
                     ' files, new pages start at 4.jpg. Copies overwrite, so with a gap an existing
@@ -394,6 +403,7 @@ Public Class LocalPathFileManage
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                 Dim files As String() = .FileNames
                 m_strLastPath = Path.GetDirectoryName(.FileName)
+                If blnOverwrite Then FileLib.DelDirectoryFiles(strFileDir) '删除原有文件
                 Dim strFilePath As String = String.Empty
                 For i As Integer = 0 To files.Length - 1
                     strFilePath = GetFilePath(strFileDir, intFileNO)
@@ -403,6 +413,7 @@ Public Class LocalPathFileManage
                 .Dispose()
                 Return True
             Else
+                .Dispose()
                 Return False
             End If
         End With
