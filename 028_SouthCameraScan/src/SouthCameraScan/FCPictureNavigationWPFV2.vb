@@ -135,6 +135,8 @@ Namespace SouthCameraScan
             pCell.Image = CType(objImgReduce, Image)
             If IsModified((pCell.Tag)) Then
                 Me.SetModifiedStyle(pCell)
+            Else
+                pCell.BackgroundImage = Nothing
             End If
         End Sub
         Private Sub SetModifiedStyle(ByVal pCell As PictureBox)
