@@ -262,13 +262,13 @@ Public Class CellOperation
                 Select Case Op
                     Case 操作方法.插入
                         For Each dr As DataRow In m_dsSet.Tables(2).Rows
-                            If dr.Item("BYXH") >= GetCurSheet() And dr.Item("HH") >= Start Then
+                            If dr.Item("BYXH") = GetCurSheet() And dr.Item("HH") >= Start Then
                                 dr.Item("HH") = dr.Item("HH") + count
                             End If
                         Next
                     Case 操作方法.删除
-                        For Each dr As DataRow In m_dsSet.Tables(2).Rows
-                            If dr.Item("BYXH") >= GetCurSheet() And dr.Item("HH") >= Start Then
+                        For Each dr As DataRow In m_dsSet.Tables(2).Select()
+                            If dr.Item("BYXH") = GetCurSheet() And dr.Item("HH") >= Start Then
                                 If dr.Item("HH") <= Start + count - 1 Then
                                     dr.Delete()
                                 Else
@@ -281,13 +281,13 @@ Public Class CellOperation
                 Select Case Op
                     Case 操作方法.插入
                         For Each dr As DataRow In m_dsSet.Tables(2).Rows
-                            If dr.Item("BYXH") >= GetCurSheet() And dr.Item("LH") >= Start Then
+                            If dr.Item("BYXH") = GetCurSheet() And dr.Item("LH") >= Start Then
                                 dr.Item("LH") = dr.Item("LH") + count
                             End If
                         Next
                     Case 操作方法.删除
-                        For Each dr As DataRow In m_dsSet.Tables(2).Rows
-                            If dr.Item("BYXH") >= GetCurSheet() And dr.Item("LH") >= Start Then
+                        For Each dr As DataRow In m_dsSet.Tables(2).Select()
+                            If dr.Item("BYXH") = GetCurSheet() And dr.Item("LH") >= Start Then
                                 If dr.Item("LH") <= Start + count - 1 Then
                                     dr.Delete()
                                 Else
@@ -311,7 +311,7 @@ Public Class CellOperation
                             End If
                         Next
                     Case 操作方法.删除
-                        For Each dr As DataRow In m_dsSet.Tables(2).Rows
+                        For Each dr As DataRow In m_dsSet.Tables(2).Select()
                             If dr.Item("BYXH") >= Start Then
                                 If dr.Item("BYXH") <= Start + count - 1 Then
                                     dr.Delete()
@@ -320,7 +320,7 @@ Public Class CellOperation
                                 End If
                             End If
                         Next
-                        For Each dr As DataRow In m_dsSet.Tables(1).Rows
+                        For Each dr As DataRow In m_dsSet.Tables(1).Select()
                             If dr.Item("BYXH") >= Start Then
                                 If dr.Item("BYXH") <= Start + count - 1 Then
                                     dr.Delete()
@@ -551,7 +551,7 @@ Public Class CellOperation
 
         strFileName = UICommon.LocalSel.SaveFile(FileType, FileFilter)
         If strFileName <> String.Empty Then
-            FileSheetSaveAs(strFileName)
+            Return FileSheetSaveAs(strFileName)
         Else
             Return True
         End If
@@ -1024,8 +1024,8 @@ Public Class CellOperation
             .Text = "列宽"
             .LabelHeight.Text = "列宽"
 
-            .m_sizepx = m_myCell.GetColWidth(0, GetCurRow, GetCurSheet()) / 10
-            .m_sizemm = m_myCell.GetColWidth(1, GetCurRow, GetCurSheet())
+            .m_sizepx = m_myCell.GetColWidth(0, GetCurCol, GetCurSheet()) / 10
+            .m_sizemm = m_myCell.GetColWidth(1, GetCurCol, GetCurSheet())
             .TxtHeight.Text = .m_sizepx
             .ComDW.SelectedIndex = 0
 
@@ -1157,8 +1157,8 @@ Public Class CellOperation
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                 If Val(.TxtStart.Text) > 0 And Val(.TxtEnd.Text) <= MyCell.GetTotalSheets() Then
                     MyCell.DeleteSheet(Val(.TxtStart.Text) - 1, Val(.TxtEnd.Text) - Val(.TxtStart.Text) + 1)
+                    ReSetDs(位置.表, 操作方法.删除, Val(.TxtStart.Text) - 1, Val(.TxtEnd.Text) - Val(.TxtStart.Text) + 1)
                 End If
-                ReSetDs(位置.表, 操作方法.删除, Val(.TxtStart.Text) - 1, Val(.TxtEnd.Text) - Val(.TxtStart.Text) + 1)
             End If
             .Dispose()
         End With
@@ -1174,9 +1174,10 @@ Public Class CellOperation
                     m_myCell.InsertSheet(MyCell.GetTotalSheets(), Val(.Txtsheet.Text))
                 ElseIf .RadCur.Checked Then
                     Dim curSheets As Integer = GetCurSheet
-                    m_myCell.InsertSheet(MyCell.GetTotalSheets(), Val(.Txtsheet.Text))
+                    Dim iFirstNewSheet As Integer = MyCell.GetTotalSheets()
+                    m_myCell.InsertSheet(iFirstNewSheet, Val(.Txtsheet.Text))
                     For i As Integer = 0 To Val(.Txtsheet.Text) - 1
-                        m_myCell.CopySheet(GetCurSheet() + i, curSheets)
+                        m_myCell.CopySheet(iFirstNewSheet + i, curSheets)
                     Next
                 ElseIf .RadFile.Checked Then
                     m_myCell.AppendSheetFromFile(.TxtAdd.Text.Trim(), 0, Val(.Txtsheet.Text))
@@ -1443,7 +1444,8 @@ Public Class CellOperation
             If iCol = lCol AndAlso iRow = lRow Then
                 isone = True
             Else
-                Dim iret As Integer = m_myCell.GetMergeRange(iCol, iRow, iCol, iRow, lCol, lRow)
+                Dim mFirstCol, mFirstRow, mLastCol, mLastRow As Integer
+                Dim iret As Integer = m_myCell.GetMergeRange(iCol, iRow, mFirstCol, mFirstRow, mLastCol, mLastRow)
                 If iret = 1 Then isone = True
             End If
 
@@ -1994,7 +1996,9 @@ Public Class CellOperation
                 For iLoop = 0 To iCount - 1
                     m_objCellParamValue(iLoop) = oTxt(iLoop).Text
                 Next
+                frm.Dispose()
             Else
+                frm.Dispose()
                 m_objCellParamValue = Nothing
                 m_strLastError = String.Empty
                 Return False
@@ -2064,6 +2068,7 @@ Public Class CellOperation
             For iRowLoop As Integer = 0 To iSheetSQLCount - 1
                 oSheetSetRows = dsSheetSet.Tables(1).Rows(iRowLoop)
                 sheetSQLs(iRowLoop) = clsString.Replace(oSheetSetRows.Item("BSQL").ToString, vbCrLf, " ")
+                sheetSQLTypes(iRowLoop) = CInt(oSheetSetRows.Item("BLX"))
                 If Not bMultiPageFill Then
                     If oSheetSetRows.Table.Columns.Contains("DYTC") Then
                         bMultiPageFill = CBool(IIf(oSheetSetRows.IsNull("DYTC"), False, oSheetSetRows.Item("DYTC")))
@@ -2075,7 +2080,12 @@ Public Class CellOperation
             Next
 
             sheetData = GetDataBySQLs(sheetSQLs, sheetSQLTypes)
-            If sheetData Is Nothing Then Return False
+            If sheetData Is Nothing Then
+                m_sLastError.Type = 消息类型.错误
+                m_sLastError.Message = m_strLastError
+                m_sLastError.DetailMsg = m_strLastError
+                Return False
+            End If
 
             If m_bReplaceWhenEmpty Then ClearSheetData(dsSheetSet)
             If bMultiPageFill Then
@@ -2194,7 +2204,10 @@ Public Class CellOperation
                     iCurSheet, _
                     m_myCell.AddImage(strFileName), 0, 2, 2)
                 Catch ex As Exception
-
+                    m_sLastError.Type = 消息类型.错误
+                    m_sLastError.Message = "填充图片数据出现异常!"
+                    m_sLastError.DetailMsg = ex
+                    Return False
                 End Try
 
             Else
@@ -2639,7 +2652,8 @@ Public Class CellOperation
                                             sheetIndexes(iRowLoop), _
                                             m_myCell.AddImage(strFileName), 0, 2, 2)
                                         Catch ex As Exception
-
+                                            m_strLastError = String.Format("填充图片数据出现异常!" & vbCrLf & "{0}", ex.ToString)
+                                            Return False
                                         End Try
                                     Else
                                         SetCellValue(sheetIndexes(iRowLoop), _
@@ -2955,6 +2969,7 @@ Public Class CellOperation
         My.Computer.FileSystem.CreateDirectory(strDir)
         Dim strFilePath As String = IO.Path.Combine(strDir, "temptimbre.bmp")
         img.Save(strFilePath, System.Drawing.Imaging.ImageFormat.Bmp)
+        img.Dispose()
         Return strFilePath
     End Function
 
