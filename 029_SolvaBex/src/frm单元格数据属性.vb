@@ -55,6 +55,7 @@ Public Class frm单元格数据属性
     End Sub
 
     Private Sub SaveData()
+        If m_drCurSel Is Nothing AndAlso comboSJYB.SelectedValue Is Nothing Then Exit Sub
         If m_drCurSel Is Nothing Then
             With m_dsDataSrc.Tables(2)
                 ' The new row is added to the table before its fields are set, so it stays in
