@@ -244,7 +244,7 @@ Partial Public Class SolvaBex
         If m_clsCell.FileClose() Then
             m_clsCell = Nothing
         Else
-            e.Cancel = False
+            e.Cancel = True
         End If
     End Sub
 
