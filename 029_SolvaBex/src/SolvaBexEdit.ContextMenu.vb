@@ -210,14 +210,14 @@ Partial Public Class SolvaBexEdit
     End Sub
     Private Sub SolvaBexEdit_Closing(ByVal sender As Object, ByVal e As CancelEventArgs) Handles MyBase.Closing
         ' Closing only closes the cell file when the current file name differs from the one held
-        ' in m_fileName. If FileClose returns False, e.Cancel is still set to False, so the form
-        ' closes anyway and m_clsCell is kept.
+        ' in m_fileName. If FileClose returns False, e.Cancel is set to True, so the form stays
+        ' open and m_clsCell is kept.
         If m_fileName <> m_clsCell.FileName Then
             Dim bln As Boolean = m_clsCell.FileClose
             If bln Then
                 m_clsCell = Nothing
             Else
-                e.Cancel = False
+                e.Cancel = True
             End If
         End If
     End Sub
