@@ -274,7 +274,7 @@ Partial Public Class SolvaBexI
         If m_clsCell.FileClose Then
             m_clsCell = Nothing
         Else
-            e.Cancel = False
+            e.Cancel = True
         End If
     End Sub
 
