@@ -560,6 +560,7 @@ Partial Public Class SolvaBexI
         ' not run. The list is cleared by hand instead, since the new folder has no templates.
         Me.comTJLB.SelectedItem = newTJLB
         Me.lst统计表.Items.Clear()
+        m_iLastSelIndex = -1
     End Sub
 
     Private Sub DelTJLB()
@@ -572,6 +573,7 @@ Partial Public Class SolvaBexI
         ' The open template may lie in this folder, so it is closed before the folder's files are
         ' removed.
         m_clsCell.FileClose()
+        m_iLastSelIndex = -1
         Dim dirs As String = m_sCellPath & tjlb
         DalteTia.FileLib.DelDirectoryFiles(dirs)
         Me.comTJLB.Items.Remove(tjlb)
@@ -618,6 +620,8 @@ Partial Public Class SolvaBexI
             DalteTia.FileLib.RenameFile(fle_n & ".cll", fle_m & ".cll")
             DalteTia.FileLib.RenameFile(fle_n & ".xml", fle_m & ".xml")
             Me.lst统计表.Items(idx) = newTJD
+            m_iLastSelIndex = -1
+            OpenSelCell()
         End If
     End Sub
 
@@ -630,6 +634,7 @@ Partial Public Class SolvaBexI
         Dim tjd As String = Me.lst统计表.Items(idx).ToString
         If ShowMsg("确定要删除表单" & tjd & "吗？", DalteTia.MessageShow.MsgStyle.YesNo) = MsgBoxResult.No Then Exit Sub
         m_clsCell.FileClose()
+        m_iLastSelIndex = -1
         Dim fle As String = m_sCellPath & Me.comTJLB.SelectedItem.ToString & "\" & tjd
         ' A template is the .cll and .xml pair with the same base name, so both are deleted.
         DalteTia.FileLib.DeleteFile(fle & ".cll")
