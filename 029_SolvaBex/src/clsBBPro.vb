@@ -224,10 +224,12 @@ Public Class clsBBPro
         Dim strFTable, strBTable As String
         strFTable = astrFTMC(0).ToString : strBTable = astrBTMC(0).ToString
 
-        ' Both lists are walked by the BZWM count, so BYWM needs at least as many distinct names.
+        ' Each list is walked by its own count of distinct names.
         ' Tables are comma-joined, so any join must come from the condition.
         For k As Integer = 1 To astrFTMC.Length - 1
             strFTable &= String.Format(", {0}", astrFTMC(k).ToString)
+        Next
+        For k As Integer = 1 To astrBTMC.Length - 1
             strBTable &= String.Format(", {0}", astrBTMC(k).ToString)
         Next
 
