@@ -65,6 +65,7 @@ Partial Public Class frm表页SQL
             strCS = frm.txtCSM.Text.Trim
             iLX = frm.cboLX.SelectedIndex
         End If
+        frm.Dispose()
         ' A cancelled dialog leaves the index at 0. An unselected type (-1) is also treated as 0,
         ' which is the string type.
         If iLX = -1 Then iLX = 0
@@ -187,6 +188,10 @@ Partial Public Class frm表页SQL
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub ModiSQL()
+        If m_lvCurSelItem Is Nothing Then
+            MessageShow.ShowMsg("没有要修改的项目!", MessageShow.MsgStyle.错误)
+            Exit Sub
+        End If
         m_EditMode = 修改模式.修改
         SetModiStau("1001101")
     End Sub
