@@ -464,10 +464,15 @@ Public Class IDCardReader
     Public Shared Function ClosePort() As Boolean
         Dim lngTmp As Integer = 0
         ' No port argument is needed, because this closes whatever port InitComm opened.
-        lngTmp = IDCardReader.CloseComm()
-        If (lngTmp <> 1) Then
+        Try
+            lngTmp = IDCardReader.CloseComm()
+            If (lngTmp <> 1) Then
+                Return False
+            End If
+        Catch ex As Exception
+            lngTmp = 0
             Return False
-        End If
+        End Try
         Return True
     End Function
 #End Region
