@@ -92,7 +92,9 @@ Public Class SynCardReader
         Dim s(0 To 127) As Byte
         If iPort = 0 Then Return "没有连接读卡器"
         If Syn_OpenPort(iPort) <> 0 Then Return "打开端口错误"
-        If Syn_GetSAMIDToStr(iPort, s(0), 0) = 0 Then
+        Dim iRet As Integer = Syn_GetSAMIDToStr(iPort, s(0), 0)
+        Syn_ClosePort(iPort)
+        If iRet = 0 Then
             Dim asc As New System.Text.ASCIIEncoding
             Dim strID As String = asc.GetString(s)
             Return String.Empty
@@ -156,10 +158,14 @@ Public Class SynCardReader
                     info.PhotoPath = IDCard.PhotoFileName.Trim
 
                     FileInputStream = File.Open(IDCard.PhotoFileName, FileMode.Open)
-                    info.PhotoOfImage = Bitmap.FromStream(FileInputStream)
-
-                    '关闭文件
-                    FileInputStream.Close()
+                    Try
+                        Using tmpImage As Image = Bitmap.FromStream(FileInputStream)
+                            info.PhotoOfImage = New Bitmap(tmpImage)
+                        End Using
+                    Finally
+                        '关闭文件
+                        FileInputStream.Close()
+                    End Try
 
                     Dim fiImage As New FileInfo(IDCard.PhotoFileName)
 
