@@ -250,7 +250,7 @@ Public Class frm打印设置
             If strParam = String.Empty Then
                 MessageShow.ShowMsg("打印比例不能为空!", MessageShow.MsgStyle.Warning)
                 Exit Sub
-            ElseIf Not System.Text.RegularExpressions.Regex.IsMatch(strParam, "(^0\.\d{1,2}$)|^1$") Then
+            ElseIf Not System.Text.RegularExpressions.Regex.IsMatch(strParam, "(^0\.(0[1-9]|[1-9]\d?)$)|^1$") Then
                 MessageShow.ShowMsg("打印比例应为大于0小于1的小数，小数点后两位!", MessageShow.MsgStyle.Warning)
                 Exit Sub
             End If
