@@ -76,11 +76,11 @@ Public Class frm扫描参数2
                     SetNumericUpDown(m_picScanner, numDBD)
                 End If
 
-                ' This runs after the ranges above are set, so the saved value is checked against
-                ' the scanner's limits. Without the ini file, the values set above stay.
+                ' This runs after the ranges above are set, so a saved value outside the scanner's
+                ' limits is taken as the nearer limit. Without the ini file, the values above stay.
                 If FileLib.IsFileExists(m_strScanSetFile) Then
-                    numLD.Value = Obj2Number(ScanProParam.GetParamValue(Me.m_strScanSection, ScanProParam.扫描参数.亮度))
-                    numDBD.Value = Obj2Number(ScanProParam.GetParamValue(Me.m_strScanSection, ScanProParam.扫描参数.对比度))
+                    numLD.Value = Math.Min(numLD.Maximum, Math.Max(numLD.Minimum, Convert.ToDecimal(Obj2Number(ScanProParam.GetParamValue(Me.m_strScanSection, ScanProParam.扫描参数.亮度)))))
+                    numDBD.Value = Math.Min(numDBD.Maximum, Math.Max(numDBD.Minimum, Convert.ToDecimal(Obj2Number(ScanProParam.GetParamValue(Me.m_strScanSection, ScanProParam.扫描参数.对比度)))))
                 End If
 
             End With
@@ -121,7 +121,11 @@ Public Class frm扫描参数2
                 ' Only a numeric saved value is applied. Otherwise nothing is selected, and
                 ' nothing is saved for this combo on OK.
                 If IsNumeric(strVal) Then
-                    .SelectedValue = strVal
+                    If .DataSource Is Nothing Then
+                        .SelectedIndex = .FindStringExact(strVal)
+                    Else
+                        .SelectedValue = strVal
+                    End If
                 Else
                     .SelectedIndex = -1
                 End If
