@@ -242,18 +242,19 @@ Public Class FCGrid2
     Public Function SetCellValue(ByVal iRow As Integer, ByVal iCol As Integer, ByVal strDisplay As String, ByVal objValue As Object) As Boolean
         Dim cell1 As FCCell
         cell1 = GetCell(iRow, iCol)
-        Dim blR As Boolean
+        If cell1 Is Nothing Then Return False
         With cell1
             .Text = strDisplay
             .Data = objValue
         End With
 
-        Return blR
+        Return True
     End Function
     '设置格子颜色
     Public Function SetCellColor(ByVal iRow As Integer, ByVal iCol As Integer, ByVal color1 As Color, ByVal bSel As Boolean) As Boolean
         Dim cell1 As FCCell
         cell1 = GetCell(iRow, iCol)
+        If cell1 Is Nothing Then Return False
         Return SetCellsColor(New FCCell() {cell1}, color1, bSel)
     End Function
     Public Function SetCellColor(ByVal cell1 As FCCell, ByVal color1 As Color, ByVal bSel As Boolean) As Boolean
@@ -285,8 +286,7 @@ Public Class FCGrid2
 
     '获取格子
     Public Function GetCell(ByVal iRow As Integer, ByVal iCol As Integer) As FCCell
-        ' When no cell matches, the loop ends holding the last cell scanned, so that cell is
-        ' returned. The result is Nothing only when the grid is empty.
+        ' When no cell matches, the result is Nothing.
         Dim cell1 As FCCell
         cell1 = Nothing
         Dim count As Integer = Me.m_aryLabs.Count
@@ -294,10 +294,10 @@ Public Class FCGrid2
         For i = 0 To count - 1
             cell1 = Me.m_aryLabs(i)
             If (cell1.Row = iRow) And (cell1.Col = iCol) Then
-                Exit For
+                Return cell1
             End If
         Next
-        Return cell1
+        Return Nothing
     End Function
     '获取选择的所有格子
     Public Function GetSelCells() As FCCell()

@@ -843,11 +843,12 @@ Public Class FCGridYT
     ''' <remarks></remarks>
     Public Function SetCellValue(ByVal iRow As Integer, ByVal iCol As Integer, ByVal strDisplay As String, ByVal objValue As Object) As Boolean
         Dim tmpCell As FCCell = GetCell(iRow, iCol)
-
+        If tmpCell Is Nothing Then Return False
         With tmpCell
             .Text = strDisplay
             .Data = objValue
         End With
+        Return True
     End Function
 
     ''' <summary>
@@ -861,6 +862,7 @@ Public Class FCGridYT
     ''' <remarks></remarks>
     Public Function SetCellColor(ByVal iRow As Integer, ByVal iCol As Integer, ByVal color1 As System.Drawing.Color, ByVal bUnSel As Boolean) As Boolean
         Dim tmpCell As FCCell = GetCell(iRow, iCol)
+        If tmpCell Is Nothing Then Return False
         Return SetCellsColor(New FCCell() {tmpCell}, color1, bUnSel)
     End Function
 
@@ -1008,10 +1010,10 @@ Public Class FCGridYT
             If Not tmpCell.Col = iCol Then
                 Continue For
             Else
-                Exit For
+                Return tmpCell
             End If
         Next
-        Return tmpCell
+        Return Nothing
     End Function
 
     ''' <summary>
