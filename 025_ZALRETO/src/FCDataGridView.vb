@@ -698,7 +698,9 @@ Public Class FCDataGridView
 
         ' Reset so a cancel from an earlier export does not stop this one at its first check.
         m_bIsCancelExp = False
-        If fProcess.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim bOK As Boolean = (fProcess.ShowDialog = Windows.Forms.DialogResult.OK)
+        fProcess.Dispose()
+        If bOK Then
             '写入导出操作日志
             If sharedParasLib.IsWriteExpXlsLog Then
                 Dim bytBuff() As Byte = Nothing
@@ -727,6 +729,7 @@ Public Class FCDataGridView
         Dim bVisible As Boolean
         Dim [cstr] As String, ds As String
         Dim celalign As cExcelFile.CellAlignment
+        Dim ef As cExcelFile = Nothing
 
         Try
             Dim DataRowView As DataView = FCDataSource
@@ -757,7 +760,7 @@ Public Class FCDataGridView
                 Return False
             End If
 
-            Dim ef As New cExcelFile
+            ef = New cExcelFile
             ef.CreateFile(FileName)
             With ef
                 .SetMargin(cExcelFile.MarginTypes.xlTopMargin, 1.5)
@@ -868,6 +871,9 @@ Public Class FCDataGridView
         Catch ex As Exception
             m_strLastError = "导出失败!" & vbCrLf & ex.ToString
             Return False
+        Finally
+            ' CloseFile does nothing once the file is closed; a cancel or an error closes it here.
+            If ef IsNot Nothing Then ef.CloseFile()
         End Try
     End Function
 
@@ -1968,6 +1974,7 @@ Public Class FCDataGridView
         dre = drvs.GetEnumerator
         While dre.MoveNext
             dgr = CType(dre.Current, DataGridViewRow)
+            If dgr.IsNewRow Then Continue While
             ' Each grid row index is used as a view index, so this assumes the grid follows the
             ' view's order.
             ldr.Add(FCDataSource(dgr.Index).Row)
