@@ -688,11 +688,11 @@ Public Class FCDataGrid
                     nOutputColCount += 1
                 End If
             Next
-            pb.Minimum = 0
+            pb.Invoke(New MethodInvoker(Sub() pb.Minimum = 0))
             ' The progress bar advances 5 after setup, 1 per header and per cell, and 5 at close.
             ' For example, 3 visible columns and 4 rows give 3 × (4 + 1) + 10 = 25, which equals 5
             ' + 3 + 12 + 5.
-            pb.Maximum = nOutputColCount * (dvs.Count + 1) + 10
+            pb.Invoke(New MethodInvoker(Sub() pb.Maximum = nOutputColCount * (dvs.Count + 1) + 10))
             If m_bIsCancelExp = True Then
                 m_strLastError = "用户取消!"
                 Return False
@@ -716,7 +716,7 @@ Public Class FCDataGrid
                 .SetFont("宋体", "12", cExcelFile.FontFormatting.xlBold)
 
 
-                pb.Value = 5
+                pb.Invoke(New MethodInvoker(Sub() pb.Value = 5))
                 If m_bIsCancelExp = True Then
                     m_strLastError = "用户取消!"
                     Return False
@@ -744,7 +744,7 @@ Public Class FCDataGrid
                                 alignment = cExcelFile.CellAlignment.xlHAlignRight
                         End Select
                         .WriteValue(cExcelFile.ValueTypes.xlText, cExcelFile.CellFont.xlFont6, alignment, cExcelFile.CellHiddenLocked.xlLocked, 1, n + 1, TableStyles.Item(0).GridColumnStyles(col).HeaderText, 0)
-                        pb.Value += 1
+                        pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                         colName = TableStyles.Item(0).GridColumnStyles(col).MappingName
                         If m_bIsCancelExp = True Then
                             m_strLastError = "用户取消!"
@@ -789,7 +789,7 @@ Public Class FCDataGrid
                                     .WriteValue(cExcelFile.ValueTypes.xlText, cExcelFile.CellFont.xlFont0, alignment, cExcelFile.CellHiddenLocked.xlLocked, row + 2, n + 1, s, 0)
                                 End If
 
-                                pb.Value += 1
+                                pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                             Next row
 
                         End If
@@ -804,7 +804,7 @@ Public Class FCDataGrid
                 End If
                 .CloseFile()
                 xlsOpen = Nothing
-                pb.Value += 5
+                pb.Invoke(New MethodInvoker(Sub() pb.Value += 5))
             End With
             Return True
 

@@ -749,11 +749,11 @@ Public Class FCDataGridView
                 If bVisible Then iVisCol += 1
             Next
 
-            pb.Minimum = 0
+            pb.Invoke(New MethodInvoker(Sub() pb.Minimum = 0))
             ' Each visible column adds one step for its header and one per row, and the 10 covers
             ' the 5 steps after setup and the 5 after closing. For example, 3 visible columns and
             ' 20 rows give 3*(20+1)+10 = 73.
-            pb.Maximum = iVisCol * (DataRowView.Count + 1) + 10
+            pb.Invoke(New MethodInvoker(Sub() pb.Maximum = iVisCol * (DataRowView.Count + 1) + 10))
 
             If m_bIsCancelExp Then
                 m_strLastError = "用户取消!"
@@ -770,7 +770,7 @@ Public Class FCDataGridView
                 .SetFont("宋体", "12", cExcelFile.FontFormatting.xlFormat)
                 .SetFont("宋体", "12", cExcelFile.FontFormatting.xlUnderlin)
             End With
-            pb.Value = 5
+            pb.Invoke(New MethodInvoker(Sub() pb.Value = 5))
             If m_bIsCancelExp Then
                 m_strLastError = "用户取消!"
                 Return False
@@ -810,7 +810,7 @@ Public Class FCDataGridView
                     ef.WriteValue(cExcelFile.ValueTypes.xllntValues, cExcelFile.CellFont.xlCellBold, celalign, 0, 1, iColr + 1, _
                     Columns(j).HeaderText, 0)
                     ' The header goes in row 1, so data row i is written to row i+2.
-                    pb.Value += 1
+                    pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                     '写数据
                     ds = Columns(j).DataPropertyName
                     If m_bIsCancelExp Then
@@ -856,7 +856,7 @@ Public Class FCDataGridView
                             Else
                                 ef.WriteValue(cExcelFile.ValueTypes.xllntValues, 0, celalign, 0, i + 2, iColr + 1, [cstr], 0)
                             End If
-                            pb.Value += 1
+                            pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                         Next
                     End If
                 End If
@@ -866,7 +866,7 @@ Public Class FCDataGridView
                 Return False
             End If
             ef.CloseFile()
-            pb.Value += 5
+            pb.Invoke(New MethodInvoker(Sub() pb.Value += 5))
             Return True
         Catch ex As Exception
             m_strLastError = "导出失败!" & vbCrLf & ex.ToString

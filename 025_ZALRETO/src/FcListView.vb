@@ -471,10 +471,10 @@ Public Class FCListView
         Try
             Dim iCol As Integer
             iCol = 0
-            pb.Minimum = 0
+            pb.Invoke(New MethodInvoker(Sub() pb.Minimum = 0))
             ' One step per header cell and per body cell, plus 5 before the headers and 5 after
             ' closing. Example: 3 columns and 4 rows give 3 * (4 + 1) + 10 = 25.
-            pb.Maximum = Columns.Count * (Items.Count + 1) + 10
+            pb.Invoke(New MethodInvoker(Sub() pb.Maximum = Columns.Count * (Items.Count + 1) + 10))
             If m_bIsCancelExp Then
                 m_strLastError = "用户取消!"
                 Return False
@@ -494,7 +494,7 @@ Public Class FCListView
                 .SetFont("宋体", "12", cExcelFile.FontFormatting.Bold)
 
 
-                pb.Value = 5
+                pb.Invoke(New MethodInvoker(Sub() pb.Value = 5))
                 If m_bIsCancelExp Then
                     m_strLastError = "用户取消!"
                     Return False
@@ -512,7 +512,7 @@ Public Class FCListView
                     .SetColumnWidth(colIdx + 1, colIdx + 1, CShort(Columns(colIdx).Width / 6))
                     .WriteValue(cExcelFile.ValueTypes.xlsString, cExcelFile.CellFont.Header, _
                         cExcelFile.CellAlignment.xlsCenterAligned, cExcelFile.CellHiddenLocked.NoChange, 1, colIdx + 1, Columns(colIdx).Text)
-                    pb.Value += 1
+                    pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                 Next
 
                 '写入内容
@@ -547,7 +547,7 @@ Public Class FCListView
                             End If
 
                             iCol = iCol + 1
-                            pb.Value += 1
+                            pb.Invoke(New MethodInvoker(Sub() pb.Value += 1))
                         Loop
                     Next
                 End If
@@ -557,7 +557,7 @@ Public Class FCListView
                 End If
                 .CloseFile()
                 bIsOpen = False
-                pb.Value += 5
+                pb.Invoke(New MethodInvoker(Sub() pb.Value += 5))
             End With
 
             Return True
