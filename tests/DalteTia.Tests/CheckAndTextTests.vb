@@ -105,6 +105,14 @@ Public Class CommonFunTests
     End Sub
 
     <Fact>
+    Public Sub SmallRoundAndHundredsAmountsAreWrittenInWords()
+        Assert.Equal("伍角整", CommonFun.ChineseFormat("0.5"))
+        Assert.Equal("壹亿元整", CommonFun.ChineseFormat("100000000"))
+        Assert.Equal("壹亿零伍仟元整", CommonFun.ChineseFormat("100005000"))
+        Assert.Equal("一百二十五", CommonFun.CHSLong("125"))
+    End Sub
+
+    <Fact>
     Public Sub QuickDateRangesCoverWholePeriods()
         Dim d() As Date = CommonFun.GetQuickDateInfo(快速填充日期区间.上月)
         Dim firstOfMonth As Date = New Date(Date.Today.Year, Date.Today.Month, 1)

@@ -24,6 +24,18 @@ Public Class ClsDataSourceTests
     End Sub
 
     <Fact>
+    Public Sub RowsMoveByEditInFilteredViewsAndPastNewRows()
+        Dim dt As DataTable = NewTable()
+        Dim dv As New DataView(dt, "MC = '甲'", "", DataViewRowState.CurrentRows)
+        Assert.Equal(2, clsDataSource.MoveRowEdit(1, dv, clsDataSource.移动方向.下移))
+        dt.Rows.Add(4, "丁")
+        dt.Rows.Add(5, "戊")
+        dt.Rows.Add(6, "己")
+        Assert.Equal(3, clsDataSource.MoveRowEdit(4, dt.DefaultView, clsDataSource.移动方向.上移))
+        Assert.Equal(New Object() {3, 1, 2, 5, 4, 6}, (From r As DataRow In dt.Rows Select r("XH")).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub FiltersDeleteKeepAndDistinct()
         Dim dt As DataTable = NewTable()
         Assert.Equal(New Object() {"甲", "乙"}, clsDataSource.GetDistinctColValue(dt, "MC"))
