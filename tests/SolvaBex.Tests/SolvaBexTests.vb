@@ -139,6 +139,23 @@ Public Class SolvaBexTests
     End Sub
 
     <Fact>
+    Public Sub FillWithOver900HouseIdsKeepsEveryBatchsRecords()
+        Dim co As CellOperation = Nothing
+        Dim strFile As String = NewReport("多房屋", co)
+        co.ConfigData.Tables(0).Rows.Add(":房屋ID")
+        co.ConfigData.Tables(1).Rows(0)("BSQL") &= " where FWBH in (:房屋ID)"
+        Assert.True(co.FileOpen(strFile) AndAlso co.FileSave(strFile), co.LastError)
+        Dim data As New TestData(m_dsHouses.Tables(0))
+        DataAccess.MyDataAccess = data
+        Using t As Timer = AnswerDialogs(New List(Of String), DialogResult.OK, String.Join(",", Enumerable.Range(1, 901)))
+            Assert.True(co.SheetFillData(True), co.LastError)
+        End Using
+        ' The IDs go in two batches of 900 and 1; the list table keeps both batches' records, not one summed row.
+        Assert.Equal(2, data.Asked.Count)
+        Assert.Equal({"007", "012", "015", "007", "012", "015", "合计"}, Enumerable.Range(5, 7).Select(Function(r) co.MyCell.GetCellString(1, r, 0)))
+    End Sub
+
+    <Fact>
     Public Sub BarValueBecomesPdf417Image()
         Dim co As CellOperation = Nothing
         NewReport("条码", co)
@@ -150,6 +167,51 @@ Public Class SolvaBexTests
             Dim reader As New ZXing.BarcodeReader With {.Options = New ZXing.Common.DecodingOptions With {.PossibleFormats = {ZXing.BarcodeFormat.PDF_417}, .TryHarder = True}}
             Assert.Equal("房屋007", reader.Decode(bmp)?.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub RowDeleteAndInsertMoveOnlyTheCurrentSheetsBindings()
+        Dim co As CellOperation = Nothing
+        Dim strFile As String = NewReport("两页", co)
+        Assert.True(co.FileOpen(strFile), co.LastError)
+        ' A second sheet bound at row 5, and a binding on the first sheet's row 3, both added since the last save.
+        co.MyCell.InsertSheet(1, 1)
+        Dim dtCells As DataTable = co.ConfigData.Tables(2)
+        dtCells.Rows.Add(1, 5, "1", "1", "FWBH")
+        dtCells.Rows.Add(0, 3, "1", "1", "MJ")
+        Dim rowsOf = Function(iSheet As Integer) dtCells.Select("BYXH=" & iSheet).Select(Function(dr) CInt(dr("HH"))).ToArray()
+
+        co.MyCell.SelectRange(1, 3, 1, 3)
+        co.SheetOperator(CellOperation.操作.删除, CellOperation.对象.行)
+        Assert.Equal({4, 4}, rowsOf(0))
+        Assert.Equal({5}, rowsOf(1))
+        co.MyCell.SelectRange(1, 1, 1, 2)
+        co.SheetOperator(CellOperation.操作.插入, CellOperation.对象.行)
+        Assert.Equal({6, 6}, rowsOf(0))
+        Assert.Equal({5}, rowsOf(1))
+    End Sub
+
+    <Fact>
+    Public Sub AppendedCopiesOfTheCurrentSheetLeaveTheOtherSheets()
+        Dim co As CellOperation = Nothing
+        NewReport("追加", co)
+        Dim cell As AxCell = co.MyCell
+        cell.InsertSheet(1, 1)
+        cell.S(1, 1, 1, "第二页")
+        ' Two sheets appended as copies of the current (first) one.
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                   CType(f.Controls.Find("RadCur", True)(0), RadioButton).Checked = True
+                                   f.Controls.Find("Txtsheet", True)(0).Text = "2"
+                                   f.DialogResult = DialogResult.OK
+                               Next
+                           End Sub
+        t.Start()
+        co.SheetOperator(CellOperation.操作.追加, CellOperation.对象.表页)
+        t.Stop()
+        Assert.Equal(4, cell.GetTotalSheets())
+        Assert.Equal({"FWBH", "第二页", "FWBH", "FWBH"}, {cell.GetCellString(1, 4, 0), cell.GetCellString(1, 1, 1), cell.GetCellString(1, 4, 2), cell.GetCellString(1, 4, 3)})
     End Sub
 
     <Fact>
