@@ -129,9 +129,242 @@ Public Class ZalretoTests
             box.Text = "110105194913310018"
             Invoke(box, "OnLostFocus", EventArgs.Empty)
             Assert.Equal(String.Empty, box.Text)
+            ' A wrong last character: the first 17 digits give X.
+            box.Text = "110105194912310021"
+            Invoke(box, "OnLostFocus", EventArgs.Empty)
+            Assert.Equal(String.Empty, box.Text)
             box.Text = "11010519491231002X"
             Invoke(box, "OnLostFocus", EventArgs.Empty)
             Assert.Equal("11010519491231002X", box.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PictureStripPagesThroughEveryCell()
+        Using frm As New Form
+            Dim nav As New PictureNavigation With {.Width = 200, .Height = 30}
+            frm.Controls.Add(nav)
+            frm.Show()
+            Dim cells(11) As Control
+            For i As Integer = 0 To 11
+                cells(i) = New PictureSmallViewer
+            Next
+            nav.AddRange(cells)
+            Assert.Equal(3, nav.PageCount)
+            ' Ten a page once the cells are in: the second page is the last, with two cells.
+            nav.PerPageCount = 10
+            Assert.True(nav.GotoNextPage())
+            Assert.Equal(2, nav.Controls.Count)
+            ' A strip narrower than one cell shows one a page.
+            nav.Width = 20
+            nav.AddRange(cells)
+            Assert.Equal(12, nav.PageCount)
+        End Using
+    End Sub
+
+    Private Class WizardStep
+        Implements IStepPageFun
+        Public Opens As Boolean = True
+        Public Function IsProcessLoad() As Boolean Implements IStepPageFun.IsProcessLoad
+            Return False
+        End Function
+        Public Function OpenForm(ByVal args() As Object) As Boolean Implements IStepPageFun.OpenForm
+            Return Opens
+        End Function
+        Public Function FinishForm() As Object() Implements IStepPageFun.FinishForm
+            Return New Object() {"done"}
+        End Function
+        Public Function CloseForm() As Boolean Implements IStepPageFun.CloseForm
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub WizardStaysOnTheStepItShows()
+        Using frm As New Form
+            Dim tabs As New TabControl
+            tabs.TabPages.Add("p0")
+            tabs.TabPages.Add("p1")
+            Dim btnPre As New Button, btnNext As New Button
+            frm.Controls.AddRange(New Control() {tabs, btnPre, btnNext})
+            frm.Show()
+            Dim second As New WizardStep With {.Opens = False}
+            Dim wizard As New StepProcess(New StepPageInfo() {New StepPageInfo("第一步", New WizardStep), New StepPageInfo("第二步", second)}, tabs, btnPre, btnNext)
+            wizard.GotoPage(0)
+            ' The previous button shows on the first step too.
+            Assert.False(wizard.GotoPre())
+            Assert.Equal(0, wizard.CurSelPage)
+            ' The second step will not open, so the first stays shown and current.
+            Assert.True(wizard.GotoNext())
+            Assert.Equal(0, wizard.CurSelPage)
+            Assert.Equal("第一步", tabs.SelectedTab.Text)
+            second.Opens = True
+            Assert.True(wizard.GotoNext())
+            Assert.Equal(1, wizard.CurSelPage)
+            Assert.Equal("第二步", tabs.SelectedTab.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HouseGridSetsValuesOnTheNamedRoomOnly()
+        Using frm As New Form With {.Size = New Size(400, 300)}
+            Dim grid As New FCGrid With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(grid)
+            frm.Show()
+            ' Two floors under one header column, with three rooms and two.
+            grid.Rows = 2
+            grid.Cols = New Integer(,) {{3}, {2}}
+            grid.RowSplitByFirstRow = New Boolean() {True, True}
+            grid.CellHeight = 20
+            Assert.True(grid.CreateGrid())
+            Assert.True(grid.SetCellValue(2, 2, "101", "FW101"))
+            Assert.Equal("101", grid.GetCell(2, 2).Text)
+            ' Floor 3 has rooms in columns 2 and 3 only.
+            Assert.False(grid.SetCellValue(3, 9, "309", "FW309"))
+            Assert.DoesNotContain(grid.GetAllCells(), Function(c) c.Text = "309")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ArchivePanelNarrowerThanOneCellShowsOneCellAPage()
+        Using frm As New Form
+            Dim pnl As New FCArchivePanel With {.Size = New Size(30, 60)}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            pnl.AddRange(New Control() {New Label, New Label})
+            Assert.Equal(2, pnl.PageCount)
+            Assert.Equal(1, pnl.Controls.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RecentValuesComboKeepsNoMoreThanMaxValues()
+        Dim file As String = Path.Combine(Path.GetTempPath(), "zalreto_cxz_" & Guid.NewGuid().ToString("N") & ".xml")
+        Using frm As New Form
+            Dim combo As New FCCXZComboBox With {.CXZFileName = file, .MaxValues = 3}
+            frm.Controls.Add(combo)
+            frm.Show()
+            combo.SetComboBoxDataSource("CX", "ZL")
+            For Each v As String In New String() {"a", "b", "c", "d"}
+                Assert.True(combo.SaveUserValue("CX", "ZL", v))
+            Next
+            Assert.Equal(New Object() {"d", "c", "b"}, combo.Items.Cast(Of Object)().ToArray())
+            ' A lower limit drops every value past it at the next save.
+            combo.MaxValues = 2
+            Assert.True(combo.SaveUserValue("CX", "ZL", "e"))
+            combo.SetComboBoxDataSource("CX", "ZL")
+            Assert.Equal(New Object() {"e", "d"}, combo.Items.Cast(Of Object)().ToArray())
+        End Using
+        System.IO.File.Delete(file)
+    End Sub
+
+    <Fact>
+    Public Sub SplitGridPlacesEachHeaderColumnAfterThePrevious()
+        Using frm As New Form With {.Size = New Size(600, 300)}
+            ' One floor split 2, 1 and 1 under three header columns, so the first column is twice as wide.
+            Dim grid As New FCGrid3 With {.Size = New Size(500, 200), .Rows = 1, .FirstRowColNum = 3, .CellHeight = 20, _
+                                          .Cols = New Integer(,) {{2, 1, 1}}, .RowSplitByFirstRow = New Boolean() {True}}
+            frm.Controls.Add(grid)
+            frm.Show()
+            Assert.True(grid.CreateGrid())
+            Dim h2 As FCCell = grid.GetCell(1, 2), h3 As FCCell = grid.GetCell(1, 3), h4 As FCCell = grid.GetCell(1, 4)
+            Assert.Equal(h2.Right + 2, h3.Left)
+            Assert.Equal(h3.Right + 2, h4.Left)
+            ' The room under the last column starts where its header does.
+            Assert.Equal(h4.Left, grid.GetCell(2, 5).Left)
+            Assert.True(grid.SetCellValue(2, 5, "103", 0))
+            ' Headers hold no data, so value 0 finds the room, not a header.
+            Assert.Same(grid.GetCell(2, 5), grid.GetCell(0))
+            Assert.Null(grid.GetCell(2, 9))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DropDownFilterFindsShownNamesByPinyinAndTakesWildcardsAsText()
+        Dim old As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("zh-CN")
+        Try
+            Dim dt As New DataTable
+            dt.Columns.Add("DM")
+            dt.Columns.Add("MC")
+            dt.Rows.Add("01", "张三")
+            dt.Rows.Add("02", "李四")
+            dt.Rows.Add("03", "A*B")
+            Using frm As New Form, dlg As New Frm下拉值筛选
+                Dim cbo As New ComboBox
+                frm.Controls.Add(cbo)
+                frm.Show()
+                cbo.DataSource = dt
+                cbo.ValueMember = "DM"
+                cbo.DisplayMember = "MC"
+                dlg.BindComboBox = cbo
+                Assert.True(dlg.Beloaded())
+                dlg.Show()
+                Dim txt As TextBox = Field(dlg, "txtValue"), lst As ListBox = Field(dlg, "lstValue")
+                ' Pinyin initials of the shown name, not of its code.
+                txt.Text = "ls"
+                Assert.Equal(1, lst.Items.Count)
+                Assert.Equal("李四", lst.GetItemText(lst.Items(0)))
+                ' A star inside the text is matched as itself.
+                txt.Text = "A*B"
+                Assert.Equal(1, lst.Items.Count)
+                Assert.Equal("03", dlg.GetSelectedValue())
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = old
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PictureStripRaisesOneClickAfterPagingBackAndHasNoPageOnceCleared()
+        Using frm As New Form
+            Dim nav As New FCPictureNavigation With {.Width = 400, .Height = 80}
+            frm.Controls.Add(nav)
+            frm.Show()
+            Dim dir As String = Path.Combine(Path.GetTempPath(), "zalreto_nav_" & Guid.NewGuid().ToString("N"))
+            Dim names(11) As String
+            For i As Integer = 0 To 11
+                names(i) = Path.Combine(dir, (i + 1).ToString("00") & ".jpg")
+            Next
+            nav.AddFiles(names)
+            Assert.Equal(3, nav.PageCount)
+            Dim clicks As Integer = 0
+            AddHandler nav.CellClick, Sub(s, p, e) clicks += 1
+            Assert.True(nav.GotoNextPage())
+            Assert.True(nav.GotoPrePage())
+            Invoke(nav.Items(0), "OnClick", EventArgs.Empty)
+            Assert.Equal(1, clicks)
+            ' A folder with no files clears the strip, which then has no next page.
+            nav.AddFiles(New String() {})
+            Assert.False(nav.GotoNextPage())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridAllRowsLeavesOutTheNewRowLine()
+        Using frm As New Form
+            Dim dgv As New DataGridView
+            frm.Controls.Add(dgv)
+            frm.Show()
+            Dim dt As DataTable = HouseTable()
+            dgv.DataSource = dt.DefaultView
+            Assert.Equal(New DataRow() {dt.Rows(0), dt.Rows(1)}, DataGridViewFun.GetAllRows(dgv))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FlowPanelSelectsALinkClickedBesideItsFarEnd()
+        Using frm As New Form With {.Size = New Size(500, 250)}
+            Dim pnl As New ActPanel With {.Dock = DockStyle.Fill, .CurActOperation = ActPanel.ActOperation.SelectNode}
+            frm.Controls.Add(pnl)
+            frm.Show()
+            Dim a As New ActNode With {.Location = New Point(0, 0)}, b As New ActNode With {.Location = New Point(300, 100)}
+            pnl.Controls.AddRange(New Control() {a, b})
+            a.NextActNode = b
+            ' Three pixels off the link from (33,18) to (333,118), just left of the far node.
+            Invoke(pnl, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 290, 107, 0))
+            Invoke(pnl, "OnClick", EventArgs.Empty)
+            Assert.True(a.LineSelected)
         End Using
     End Sub
 End Class
