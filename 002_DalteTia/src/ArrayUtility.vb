@@ -7,19 +7,19 @@ Public Class ArrayUtility
     ''' </summary>
     ''' <param name="aArray">二维数组</param>
     ''' <param name="Obj">要查找的信息</param>
-    ''' <param name="iRank">指定第几层进行查找</param>
+    ''' <param name="iCol">指定第几层进行查找</param>
     ''' <returns>返回索引(未查到到返回-1)</returns>
     Public Overloads Shared Function IndexOfTwoRankArray(ByVal aArray(,) As Object, _
                                                          ByVal Obj As Object, _
-                                                         ByVal iRank As Integer) As Integer
+                                                         ByVal iCol As Integer) As Integer
 
         Dim iTemp As Integer
         Dim iCount As Integer
         Dim intIndex As Integer
 
-        ' iRank is used as the column index. A negative value or one past the last column returns
+        ' iCol is used as the column index. A negative value or one past the last column returns
         ' -1 without scanning.
-        If iRank > aArray.GetLength(1) - 1 OrElse iRank < 0 Then
+        If iCol > aArray.GetLength(1) - 1 OrElse iCol < 0 Then
             iTemp = 1
         Else
             iTemp = 0
@@ -32,7 +32,7 @@ Public Class ArrayUtility
         ' Rows are scanned in order, so a duplicate value returns the lowest row. An empty
         ' array returns -1.
         For intIndex = 0 To iCount
-            If aArray(intIndex, iRank) = Obj Then
+            If aArray(intIndex, iCol) = Obj Then
                 Return intIndex
             End If
         Next
