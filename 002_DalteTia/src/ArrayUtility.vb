@@ -1,5 +1,3 @@
-Imports VB = Microsoft.VisualBasic
-
 Public Class ArrayUtility
 
     ''' <summary>
