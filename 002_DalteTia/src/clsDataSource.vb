@@ -476,15 +476,15 @@ Public Class clsDataSource
         Dim bKeep As Boolean()
         Dim i As Integer
         Dim j As Integer
-        Dim drsDelete() As DataRow
-        ' drsDelete holds the rows to keep. Every row not matched by identity is deleted, and
+        Dim drsKeep() As DataRow
+        ' drsKeep holds the rows to keep. Every row not matched by identity is deleted, and
         ' the cost grows with rows times matches.
-        drsDelete = dt.Select(strFilter)
+        drsKeep = dt.Select(strFilter)
         ReDim bKeep(dt.Rows.Count - 1)
         For j = 0 To bKeep.Length - 1
             bKeep(j) = False
         Next
-        For Each dr As DataRow In drsDelete
+        For Each dr As DataRow In drsKeep
             For i = 0 To dt.Rows.Count - 1
                 If dr Is dt.Rows(i) Then
                     bKeep(i) = True
