@@ -95,8 +95,6 @@ Public Class SynCardReader
         Dim iRet As Integer = Syn_GetSAMIDToStr(iPort, s(0), 0)
         Syn_ClosePort(iPort)
         If iRet = 0 Then
-            Dim asc As New System.Text.ASCIIEncoding
-            Dim strID As String = asc.GetString(s)
             Return String.Empty
         End If
         Return "获得安全模块ID错误"
