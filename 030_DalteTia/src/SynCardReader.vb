@@ -103,8 +103,7 @@ Public Class SynCardReader
     ''' Always returns True, whatever Syn_ClosePort reports.
     ''' </summary>
     Public Shared Function ClosePort() As Boolean
-        Dim i As Integer = 0
-        i = Syn_ClosePort(iPort)
+        Syn_ClosePort(iPort)
         Return True
     End Function
 
