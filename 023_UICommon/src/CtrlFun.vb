@@ -448,21 +448,21 @@ Public Class CtrlFun
     ''' </summary>
     Public Shared Function PrintScreen(ByVal pointStart As Point, _
      ByVal iWidth As Integer, ByVal iHeight As Integer) As Drawing.Bitmap
-        Dim hWnd As Integer
+        Dim hScreenDC As Integer
         Dim hMemDC As Integer
         Dim hBitmap As Integer
         Dim hOldBitmap As Integer
         'get the entire screen's dc
-        hWnd = GetDC(0)
+        hScreenDC = GetDC(0)
         'create a memory dc
-        hMemDC = CreateCompatibleDC(hWnd)
+        hMemDC = CreateCompatibleDC(hScreenDC)
         'create the bitmap for the picture.hdc
-        hBitmap = CreateCompatibleBitmap(hWnd, iWidth, iHeight)
+        hBitmap = CreateCompatibleBitmap(hScreenDC, iWidth, iHeight)
         'pick the picture's bitmap into the memorydc
         'store the pervious bitmap
         hOldBitmap = SelectObject(hMemDC, hBitmap)
         'capture the screen and point to the desktop's dc
-        BitBlt(hMemDC, 0, 0, iWidth, iHeight, hWnd, _
+        BitBlt(hMemDC, 0, 0, iWidth, iHeight, hScreenDC, _
          pointStart.X, pointStart.Y, SRCCOPY)
         'renew the bitmap
         hBitmap = SelectObject(hMemDC, hOldBitmap)
@@ -470,7 +470,7 @@ Public Class CtrlFun
         Dim bmpResult As Drawing.Bitmap = System.Drawing.Image.FromHbitmap(h)
         GdiDeleteObject(hBitmap)
         GdiDeleteDC(hMemDC)
-        UserReleaseDC(0, hWnd)
+        UserReleaseDC(0, hScreenDC)
         Return bmpResult
     End Function
     ''' <summary>
