@@ -466,8 +466,7 @@ Public Class CtrlFun
          pointStart.X, pointStart.Y, SRCCOPY)
         'renew the bitmap
         hBitmap = SelectObject(hMemDC, hOldBitmap)
-        Dim h As New IntPtr(hBitmap)
-        Dim bmpResult As Drawing.Bitmap = System.Drawing.Image.FromHbitmap(h)
+        Dim bmpResult As Drawing.Bitmap = System.Drawing.Image.FromHbitmap(New IntPtr(hBitmap))
         GdiDeleteObject(hBitmap)
         GdiDeleteDC(hMemDC)
         UserReleaseDC(0, hScreenDC)
