@@ -10,9 +10,9 @@ Public Class CtrlFun
     ''' Passed to BitBlt as the raster operation.
     ''' </summary>
     Private Const SRCCOPY As Integer = 13369376
-    Private Declare Function GdiDeleteObject Lib "gdi32" Alias "DeleteObject" (ByVal hObject As Integer) As Integer
-    Private Declare Function GdiDeleteDC Lib "gdi32" Alias "DeleteDC" (ByVal hDC As Integer) As Integer
-    Private Declare Function UserReleaseDC Lib "user32" Alias "ReleaseDC" (ByVal hWnd As Integer, ByVal hDC As Integer) As Integer
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Integer) As Integer
+    Private Declare Function DeleteDC Lib "gdi32" (ByVal hDC As Integer) As Integer
+    Private Declare Function ReleaseDC Lib "user32" (ByVal hWnd As Integer, ByVal hDC As Integer) As Integer
 #End Region
 #Region "成员变量"
     ''' <summary>
@@ -467,9 +467,9 @@ Public Class CtrlFun
         'renew the bitmap
         hBitmap = SelectObject(hMemDC, hOldBitmap)
         Dim bmpResult As Drawing.Bitmap = System.Drawing.Image.FromHbitmap(New IntPtr(hBitmap))
-        GdiDeleteObject(hBitmap)
-        GdiDeleteDC(hMemDC)
-        UserReleaseDC(0, hScreenDC)
+        DeleteObject(hBitmap)
+        DeleteDC(hMemDC)
+        ReleaseDC(0, hScreenDC)
         Return bmpResult
     End Function
     ''' <summary>
