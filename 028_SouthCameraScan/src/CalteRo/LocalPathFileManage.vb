@@ -271,7 +271,6 @@ Public Class LocalPathFileManage
             End If
             Return True
         End If
-        strFilePath = String.Empty
         ' The staging folder sits at case level, outside the item folder. It is the same folder
         ' GetScanTempFolder returns, so the final clear also empties the scans kept for PDF
         ' merging.
@@ -315,7 +314,6 @@ Public Class LocalPathFileManage
             End If
             Return True
         End If
-        strFilePath = String.Empty
         ' Nothing is staged here. The files must already be in the case-level temp folder, and
         ' item files numbered above aryFiles.Count are left in place.
         Dim strDir As String = String.Format("{0}\temp\", GetLocalFileDir(String.Empty))
