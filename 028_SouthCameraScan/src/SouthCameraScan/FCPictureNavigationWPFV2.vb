@@ -59,7 +59,7 @@ Namespace SouthCameraScan
             m_lsImageInfo = lsImageInfo
             ' Sorts the caller's list in place by XH ascending, and m_lsImageInfo keeps that same
             ' list. List.Sort is unstable, so entries with equal XH may change order.
-            lsImageInfo.Sort(AddressOf SoutImgInfo)
+            lsImageInfo.Sort(AddressOf CompareByXH)
             Dim lsPaths As New List(Of String)
             For Each item As ImageInfo In lsImageInfo
                 ' Deleted images stay in m_lsImageInfo but get no thumbnail.
@@ -70,7 +70,7 @@ Namespace SouthCameraScan
             Me.AddFiles(lsPaths.ToArray())
         End Sub
 
-        Private Function SoutImgInfo(ByVal info1 As ImageInfo, ByVal info2 As ImageInfo) As Integer
+        Private Function CompareByXH(ByVal info1 As ImageInfo, ByVal info2 As ImageInfo) As Integer
             If info1.XH > info2.XH Then
                 Return 1
             ElseIf (info1.XH < info2.XH) Then
