@@ -116,7 +116,7 @@ Namespace SouthCameraScan
             SetFlag(pCell)
         End Sub
 
-        Private Function IsModified(ByVal strPath As Object) As Boolean
+        Private Function NeedsUpLoad(ByVal strPath As Object) As Boolean
             If m_lsImageInfo Is Nothing Then
                 Return False
             End If
@@ -133,7 +133,7 @@ Namespace SouthCameraScan
         Protected Overrides Sub SetFlag(ByVal pCell As PictureBox)
             Dim objImgReduce As Object = DalteTia.ImageClass.StaticGetReducedImage(48, 48, CStr(pCell.Tag))
             pCell.Image = CType(objImgReduce, Image)
-            If IsModified((pCell.Tag)) Then
+            If NeedsUpLoad((pCell.Tag)) Then
                 Me.SetModifiedStyle(pCell)
             Else
                 pCell.BackgroundImage = Nothing
