@@ -23,7 +23,7 @@ Namespace SouthCameraScan
                     Dim arrList As New ArrayList()
                     Dim pPictureBox As PictureBox
                     For Each pPictureBox In Me.SelectedItems
-                        arrList.Add(CType(pPictureBox, PictureBox).Tag.ToString())
+                        arrList.Add(pPictureBox.Tag.ToString())
                     Next
                     arrList.TrimToSize()
                     ' A count of 0 gives bounds of -1, which is an empty array.
