@@ -131,8 +131,8 @@ Namespace SouthCameraScan
             Return False
         End Function
         Protected Overrides Sub SetFlag(ByVal pCell As PictureBox)
-            Dim objImgReduce As Object = DalteTia.ImageClass.StaticGetReducedImage(48, 48, CStr(pCell.Tag))
-            pCell.Image = CType(objImgReduce, Image)
+            Dim objImgReduce As Image = DalteTia.ImageClass.StaticGetReducedImage(48, 48, CStr(pCell.Tag))
+            pCell.Image = objImgReduce
             If NeedsUpLoad((pCell.Tag)) Then
                 Me.SetModifiedStyle(pCell)
             Else
