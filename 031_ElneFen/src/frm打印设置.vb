@@ -295,12 +295,12 @@ Public Class frm打印设置
         SetPrintSet()
         Me.Close()
     End Sub
-    Private Sub SetPrintMargin(ByVal bStau As Boolean)
+    Private Sub SetPrintMargin(ByVal bEditable As Boolean)
         With Me
-            .txtLeft.ReadOnly = Not bStau
-            .txtRight.ReadOnly = Not bStau
-            .txtUp.ReadOnly = Not bStau
-            .txtDown.ReadOnly = Not bStau
+            .txtLeft.ReadOnly = Not bEditable
+            .txtRight.ReadOnly = Not bEditable
+            .txtUp.ReadOnly = Not bEditable
+            .txtDown.ReadOnly = Not bEditable
         End With
     End Sub
     Private Sub frm打印设置_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
