@@ -253,11 +253,11 @@ Public Class frm扫描参数2
         End If
     End Sub
 
-    Private Sub frm扫描参数_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm扫描参数2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Beloaded()
     End Sub
 
-    Private Sub frm扫描参数_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm扫描参数2_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
     End Sub
 
