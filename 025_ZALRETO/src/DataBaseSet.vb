@@ -39,22 +39,22 @@ Public Class DataBaseSet
                 Return Me.m_pGetFun(strSID, strUser, strPwd)
             Else
                 Using frm As New FrmDataBaseSet
-                frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
+                    frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
 
-                If frm.ShowDialog() = DialogResult.OK Then
-                    DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, SID, frm.SID)
-                    DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, USER, frm.User)
-                    strPwd = frm.Pwd
-                    If Not String.IsNullOrEmpty(strPwd) Then
-                        strPwd = DalteTia.SimpleEncrypt.DESEncrypt(strPwd)
+                    If frm.ShowDialog() = DialogResult.OK Then
+                        DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, SID, frm.SID)
+                        DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, USER, frm.User)
+                        strPwd = frm.Pwd
+                        If Not String.IsNullOrEmpty(strPwd) Then
+                            strPwd = DalteTia.SimpleEncrypt.DESEncrypt(strPwd)
+                        End If
+                        DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, PWD, strPwd)
+
+                        Return frm.DBAccessObject
+                    Else
+                        Me.m_sLastError = New YWMessage
+                        Return Nothing
                     End If
-                    DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, PWD, strPwd)
-
-                    Return frm.DBAccessObject
-                Else
-                    Me.m_sLastError = New YWMessage
-                    Return Nothing
-                End If
                 End Using
             End If
         Catch ex As Exception
@@ -75,21 +75,21 @@ Public Class DataBaseSet
             strPwd = DalteTia.SimpleEncrypt.DESDecrypt(strPwd)
         End If
         Using frm As New FrmDataBaseSet
-        frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
-        frm.ShowInTaskbar = False
-        If frm.ShowDialog() = DialogResult.OK Then
-            DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, SID, frm.SID)
-            DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, USER, frm.User)
-            strPwd = frm.Pwd
-            If Not String.IsNullOrEmpty(strPwd) Then
-                strPwd = DalteTia.SimpleEncrypt.DESEncrypt(strPwd)
-            End If
-            DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, PWD, strPwd)
+            frm.Beloaded(strSID, strUser, strPwd, Me.m_pTestFun, Me.m_pGetFun)
+            frm.ShowInTaskbar = False
+            If frm.ShowDialog() = DialogResult.OK Then
+                DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, SID, frm.SID)
+                DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, USER, frm.User)
+                strPwd = frm.Pwd
+                If Not String.IsNullOrEmpty(strPwd) Then
+                    strPwd = DalteTia.SimpleEncrypt.DESEncrypt(strPwd)
+                End If
+                DalteTia.FileLib.WriteIniKey(Me.m_strDataBaseSetFile, Section, PWD, strPwd)
 
-            Return True
-        Else
-            Return False
-        End If
+                Return True
+            Else
+                Return False
+            End If
         End Using
     End Function
     ''' <summary>
