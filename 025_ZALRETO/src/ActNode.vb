@@ -24,7 +24,6 @@ Partial Public Class ActNode
     Private m_iMDPointY As Integer
     Private m_pBeginPoint As Point
     Private m_pEndPoint As Point
-    Private m_pGraphics As Graphics
     Public Sub New()
         Me.BackColor = Color.DarkGray
         Me.Size = New Size(66, 36)
@@ -195,18 +194,17 @@ Partial Public Class ActNode
                     Me.Parent.Invalidate()
                 End If
             Case ActPanel.ActOperation.JoinNode
-                m_pGraphics = ParentPanel.CreateGraphics
+                Dim pGraphics As Graphics = ParentPanel.CreateGraphics
                 ' This erases the previous rubber band by redrawing it in the control colour,
                 ' which only blends in while the panel background is that colour. The line is
                 ' never kept across repaints.
-                m_pGraphics.DrawLine(SystemPens.Control, m_pBeginPoint, m_pEndPoint)
+                pGraphics.DrawLine(SystemPens.Control, m_pBeginPoint, m_pEndPoint)
                 ' While the button is held, this node keeps mouse capture, so e is relative to it
                 ' even over other nodes. Adding Location converts e to panel coordinates.
                 m_pEndPoint.X = e.X + Me.Location.X
                 m_pEndPoint.Y = e.Y + Me.Location.Y
-                m_pGraphics.DrawLine(SystemPens.Highlight, m_pBeginPoint, m_pEndPoint)
-                m_pGraphics.Dispose()
-                m_pGraphics = Nothing
+                pGraphics.DrawLine(SystemPens.Highlight, m_pBeginPoint, m_pEndPoint)
+                pGraphics.Dispose()
         End Select
     End Sub
 

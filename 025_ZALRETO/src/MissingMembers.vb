@@ -9,7 +9,6 @@ Partial Class ActNode
         m_iMDPointY = e.Y
         m_pBeginPoint = New Point(CenterX, CenterY)
         m_pEndPoint = m_pBeginPoint
-        m_pGraphics = Nothing
     End Sub
 End Class
 
