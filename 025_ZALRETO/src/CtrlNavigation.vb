@@ -571,8 +571,6 @@ Inherits Panel                                 '定义可视对象容器基类
                 Me.m_pLastPoint = Point.Empty
                 Me.m_iDragPos = -1
             Else
-                Dim g As Graphics = Graphics.FromHwnd(Me.Handle)
-                Dim pnBack As Pen = Nothing
                 Dim bOK As Boolean = True
                 ' The line is redrawn only when the mouse point changed. The old line is erased
                 ' first, so at most one marker is visible.
@@ -588,7 +586,6 @@ Inherits Panel                                 '定义可视对象容器基类
                 End If
                 Me.m_pLastPoint = pCurPoint
                 Me.m_iDragPos = CurPos
-                g.Dispose()
             End If
         End If
         MyBase.OnDragOver(e)
