@@ -852,8 +852,6 @@ Partial Public MustInherit Class CtrlNavigationV
             If iSel >= 0 Then iSel -= (m_iCurPage - 1) * m_iPerPageCount
             ' Gaps iSel and iSel + 1 border the last selected cell, so no marker is drawn there.
             If iBlank <> -1 AndAlso (iBlank < iSel OrElse iBlank > iSel + 1) Then
-                Dim g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(Me.Handle)
-                Dim pen As Pen = Nothing
                 Dim bDraw As Boolean = True
                 ' An empty last point means no marker is on screen. The line is redrawn only when
                 ' the point moves, which avoids flicker on repeated DragOver events.
@@ -869,7 +867,6 @@ Partial Public MustInherit Class CtrlNavigationV
                 End If
                 m_pLastPoint = p
                 m_iDragPos = iBlank
-                g.Dispose()
             Else
                 ClearLine()
                 m_pLastPoint = Point.Empty
