@@ -20,7 +20,7 @@ Public Class AreaTextBox
         Return False
     End Function
 
-    Private Sub MoneyTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
+    Private Sub AreaTextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Validating
         If Not IsNumber13d4(Text) Then
             MsgBox("输入的面积大于可以接受的精度(13.4),请重新输入!", MsgBoxStyle.Information, "提示")
             ' Cancel keeps focus in the box until the value fits.
