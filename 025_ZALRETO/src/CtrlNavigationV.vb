@@ -827,7 +827,7 @@ Partial Public MustInherit Class CtrlNavigationV
     End Sub
 
 
-    Private Sub CtrlNavigation_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
+    Private Sub CtrlNavigationV_SizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         SizeChange()
     End Sub
 #Region "Drag drop"
