@@ -376,7 +376,7 @@ Public Class DataGridComboBoxColumn
 
     Private Sub PaintText(ByVal g As Graphics, ByVal TextBounds As Rectangle, ByVal Text As String, ByVal BackBrush As Brush, ByVal ForeBrush As Brush, ByVal AlignToRight As Boolean)
         Dim rect As Rectangle = TextBounds
-        Dim layoutRectangle As RectangleF = rect
+        Dim layoutRectangle As RectangleF
         Dim format As New StringFormat
         If AlignToRight Then
             format.FormatFlags = StringFormatFlags.DirectionRightToLeft
