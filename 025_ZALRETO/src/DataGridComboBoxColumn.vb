@@ -238,15 +238,15 @@ Public Class DataGridComboBoxColumn
     End Function
 
     Protected Overrides Function GetPreferredHeight(ByVal g As Graphics, ByVal Value As Object) As Integer
-        Dim currentIndex As Integer = 0
-        Dim num2 As Integer = 0
+        Dim iCrLfIndex As Integer = 0
+        Dim iLineCount As Integer = 0
         Dim str As String = Me.GetText(Value)
-        While (currentIndex <> -1)
-            currentIndex = str.IndexOf(vbCrLf, currentIndex)
-            num2 = (num2 + 1)
-            If (currentIndex <> -1) Then currentIndex = (currentIndex + vbCrLf.Length)
+        While (iCrLfIndex <> -1)
+            iCrLfIndex = str.IndexOf(vbCrLf, iCrLfIndex)
+            iLineCount = (iLineCount + 1)
+            If (iCrLfIndex <> -1) Then iCrLfIndex = (iCrLfIndex + vbCrLf.Length)
         End While
-        Return ((Me.FontHeight * num2) + Me.yMargin)
+        Return ((Me.FontHeight * iLineCount) + Me.yMargin)
     End Function
 
     Protected Overrides Function GetPreferredSize(ByVal g As Graphics, ByVal Value As Object) As Size
