@@ -490,7 +490,7 @@ Public Class DataGridNBComboBoxColumn
          ByVal ForeBrush As Brush, _
          ByVal AlignToRight As Boolean)
         Dim r As Rectangle = TextBounds
-        Dim rf As RectangleF = CType(r, RectangleF)
+        Dim rf As RectangleF
 
         ' Setup the format string.
         Dim sf As StringFormat = New StringFormat
