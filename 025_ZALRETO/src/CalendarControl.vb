@@ -294,8 +294,8 @@ Public Class CalendarControl
     End Sub
     ''' 绘制说明
     Private Sub PaintLegend(ByVal e As Graphics)
-        Dim brushHoliday As Brush = New SolidBrush(Color.White)
-        Dim brushWeekDay As Brush = New SolidBrush(Color.Red)
+        Dim brushWeekDay As Brush = New SolidBrush(Color.White)
+        Dim brushHoliday As Brush = New SolidBrush(Color.Red)
         Dim brushText As Brush
         Dim penNull As Pen = New Pen(Color.Black, 1)
         brushText = New SolidBrush(Color.Black)
@@ -307,16 +307,16 @@ Public Class CalendarControl
         e.DrawLine(penNull, LegendRec.X, LegendRec.Y - 5, LegendRec.X + LegendRec.Width, LegendRec.Y - 5)
         e.DrawRectangle(penNull, rec)
         ' Red means holiday and white means working, the same colors PaintDays uses.
-        e.FillRectangle(brushWeekDay, rec)
+        e.FillRectangle(brushHoliday, rec)
         e.DrawString("假日", Me.Font, brushText, rec, strFmt)
 
         rec = New Rectangle(LegendRec.X + iPad + 2, LegendRec.Y, iPad, LegendRec.Height)
 
         e.DrawRectangle(penNull, rec)
-        e.FillRectangle(brushHoliday, rec)
+        e.FillRectangle(brushWeekDay, rec)
         e.DrawString("工作", Me.Font, brushText, rec, strFmt)
-        brushHoliday.Dispose()
         brushWeekDay.Dispose()
+        brushHoliday.Dispose()
         brushText.Dispose()
         penNull.Dispose()
         strFmt.Dispose()
