@@ -325,7 +325,7 @@ Public Class CalendarControl
     Private Sub PaintDays(ByVal e As Graphics)
         Dim iUnselect As Integer = -1
         Dim brushBK As Brush = New SolidBrush(Color.White)
-        Dim brushNoSelect As Brush = New SolidBrush(Color.Yellow)
+        Dim brushSelected As Brush = New SolidBrush(Color.Yellow)
         Dim brushT As Brush = New SolidBrush(Color.Purple)
         Dim brushWeekend As Brush = New SolidBrush(Color.Red)
         Dim pen2Border As Pen = New Pen(Color.Red, 2)
@@ -339,13 +339,13 @@ Public Class CalendarControl
 
             ' The holiday fill is painted after the selection fill, so a selected holiday shows
             ' red, not yellow. The day number is drawn over both.
-            If m_selectedIndex = i Then e.FillRectangle(brushNoSelect, allDays(i).Rec)
+            If m_selectedIndex = i Then e.FillRectangle(brushSelected, allDays(i).Rec)
             If allDays(i).IsHoliday Then e.FillRectangle(brushWeekend, allDays(i).Rec)
             e.DrawString(allDays(i).CurrentDate.Day.ToString(), Me.Font, brushT, allDays(i).Rec, strFmt)
 
         Next
         brushBK.Dispose()
-        brushNoSelect.Dispose()
+        brushSelected.Dispose()
         brushT.Dispose()
         brushWeekend.Dispose()
         pen2Border.Dispose()
