@@ -78,16 +78,16 @@ Public Class DataGridColorSet
             '单元格
             strExpress = "Row=" & rowNum.ToString() & " and Column='" & ColumnText & "' and Value='" & CellValue & "'"
         End If
-        Dim dtColorInfo As DataRow()
-        dtColorInfo = dtColorSetInfo.Select(strExpress)
-        If dtColorInfo.Length > 0 Then
+        Dim drsColorInfo As DataRow()
+        drsColorInfo = dtColorSetInfo.Select(strExpress)
+        If drsColorInfo.Length > 0 Then
             ' The first matching rule wins. Colours are stored as ARGB integer text, e.g.
             ' Color.Red is "-65536".
-            backBrush = New SolidBrush(Color.FromArgb(Convert.ToInt32(dtColorInfo(0).Item(3).ToString())))
-            foreBrush = New SolidBrush(Color.FromArgb(Convert.ToInt32(dtColorInfo(0).Item(4).ToString())))
+            backBrush = New SolidBrush(Color.FromArgb(Convert.ToInt32(drsColorInfo(0).Item(3).ToString())))
+            foreBrush = New SolidBrush(Color.FromArgb(Convert.ToInt32(drsColorInfo(0).Item(4).ToString())))
         End If
         MyBase.Paint(g, bounds, source, rowNum, backBrush, foreBrush, alignToRight)
-        If dtColorInfo.Length > 0 Then
+        If drsColorInfo.Length > 0 Then
             backBrush.Dispose()
             foreBrush.Dispose()
         End If
