@@ -259,7 +259,6 @@ Public Class ActPanel
         Next
         ' SetSelectedLine sets at most one flag, so one link is marked.
         If pSelLineStart IsNot Nothing Then
-            pPlane = New Rectangle
             myPen.Dispose()
             myPen = New Pen(Color.Red, 3)
             '绘制目标点
