@@ -240,8 +240,7 @@ Public Class FCGrid2
 
     '设置格子值
     Public Function SetCellValue(ByVal iRow As Integer, ByVal iCol As Integer, ByVal strDisplay As String, ByVal objValue As Object) As Boolean
-        Dim cell1 As FCCell
-        cell1 = GetCell(iRow, iCol)
+        Dim cell1 As FCCell = GetCell(iRow, iCol)
         If cell1 Is Nothing Then Return False
         With cell1
             .Text = strDisplay
@@ -252,8 +251,7 @@ Public Class FCGrid2
     End Function
     '设置格子颜色
     Public Function SetCellColor(ByVal iRow As Integer, ByVal iCol As Integer, ByVal color1 As Color, ByVal bSel As Boolean) As Boolean
-        Dim cell1 As FCCell
-        cell1 = GetCell(iRow, iCol)
+        Dim cell1 As FCCell = GetCell(iRow, iCol)
         If cell1 Is Nothing Then Return False
         Return SetCellsColor(New FCCell() {cell1}, color1, bSel)
     End Function
