@@ -8,7 +8,7 @@ Public Class DataGridViewStrCheckBoxCell
         If TypeOf (formattedValue) Is String Then
             ' Only the exact string "1" counts as checked. Any other string, including empty, is
             ' False, and non-strings pass through unchanged.
-            formattedValue = IIf(formattedValue = "1", True, False)
+            formattedValue = (formattedValue = "1")
         End If
         Return formattedValue
     End Function
@@ -16,7 +16,7 @@ Public Class DataGridViewStrCheckBoxCell
 
     Protected Overrides Function GetFormattedValue(ByVal value As Object, ByVal rowIndex As Integer, ByRef cellStyle As System.Windows.Forms.DataGridViewCellStyle, ByVal valueTypeConverter As System.ComponentModel.TypeConverter, ByVal formattedValueTypeConverter As System.ComponentModel.TypeConverter, ByVal context As System.Windows.Forms.DataGridViewDataErrorContexts) As Object
         If TypeOf (value) Is String Then
-            value = IIf(value.ToString = "1", True, False)
+            value = (value.ToString = "1")
         End If
         Return value
     End Function
@@ -34,7 +34,7 @@ Public Class DataGridViewStrCheckBoxCell
         Dim value As Object
         value = MyBase.GetValue(rowIndex)
         If TypeOf (value) Is String Then
-            value = IIf(value.ToString = "1", True, False)
+            value = (value.ToString = "1")
         End If
         Return value
     End Function
