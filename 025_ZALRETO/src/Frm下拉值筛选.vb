@@ -21,7 +21,6 @@ Public Class Frm下拉值筛选
         Dim iCount As Integer = m_comboBind.Items.Count
         If iCount = 0 Then Return False
 
-        Dim strValueMem As String = String.Empty
         ' For an unbound combo, each item's text goes into one column, MC, which serves as both
         ' display and value.
         If m_comboBind.DataSource Is Nothing Then
@@ -39,7 +38,6 @@ Public Class Frm下拉值筛选
                 .DisplayMember = "MC"
                 .ValueMember = "MC"
             End With
-            strValueMem = "MC"
         Else
             If TypeOf (m_comboBind.DataSource) Is BindingSource Then
                 Dim biSource As BindingSource = CType(m_comboBind.DataSource, BindingSource)
@@ -57,7 +55,6 @@ Public Class Frm下拉值筛选
                 .DisplayMember = m_comboBind.DisplayMember
                 .ValueMember = m_comboBind.ValueMember
             End With
-            strValueMem = m_comboBind.ValueMember
         End If
 
         If Not m_dvSource.Table.Columns.Contains("PY") Then
