@@ -134,7 +134,7 @@ Public Class Frm批替代值dgv
                 .BringToFront()
                 .Text = pCurValue
             End With
-        ElseIf TypeOf pColumn Is DataGridViewComboBoxColumn Then
+        Else
             m_iCtlType = 3
             With Me.comboVal
                 .BringToFront()
