@@ -190,7 +190,7 @@ Public Class Frm批替代值dgv
         ShowValue()
     End Sub
 
-    Private Sub Frm批替代值_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm批替代值dgv_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Beloaded1()
     End Sub
 
