@@ -143,11 +143,7 @@ Public Class Frm查询定位
                     End If
                 Next
             End If
-            If grid.CurrentRowIndex >= 0 Then
-                m_iCurIndex = grid.CurrentRowIndex
-            Else
-                m_iCurIndex = -1
-            End If
+            m_iCurIndex = grid.CurrentRowIndex
         ElseIf TypeOf m_uGrid Is ListView OrElse TypeOf m_uGrid Is FCListView Then
             Dim lv As ListView
             Dim col As ColumnHeader
