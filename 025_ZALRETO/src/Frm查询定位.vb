@@ -92,7 +92,7 @@ Public Class Frm查询定位
 #End Region
 
 #Region "窗体进入获得焦点时记录当前记录行号"
-    Private Sub frm查询设置表数值_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub Frm查询定位_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
 
         ' Records the selected row, or -1 when none, each time the dialog gets focus.
         m_iCurIndex = GetCtlCurSelIndex(m_uGrid)
@@ -374,7 +374,7 @@ Public Class Frm查询定位
 #End Region
 
 #Region "窗体加载"
-    Private Sub frm查询设置表数值_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm查询定位_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Call ShowCtlColumn(m_uGrid)
     End Sub
 #End Region
