@@ -21,7 +21,7 @@ Public Class FCListView
     ''' <summary>
     ''' Number of pages, set by RefreshPageParams.
     ''' </summary>
-    Private m_iPageNum As Integer = 1         '总页数
+    Private m_iPageCount As Integer = 1       '总页数
     Private m_iPerPageNum As Integer = 20     '每页行数
     ''' <summary>
     ''' Current page number, set by RefreshPageParams.
@@ -96,7 +96,7 @@ Public Class FCListView
     '总页数
     Public ReadOnly Property PageNum() As Integer
         Get
-            Return m_iPageNum
+            Return m_iPageCount
         End Get
     End Property
 
@@ -675,11 +675,11 @@ Public Class FCListView
     Private Sub RefreshPageParams(ByVal iPage As Integer, ByVal ds As DataSet)
         '计算总页数
         If ds Is Nothing OrElse ds.Tables(0) Is Nothing Then
-            m_iPageNum = 1
+            m_iPageCount = 1
         Else
             ' Example: 45 rows at 20 per page give Ceiling(2.25) = 3 pages. With 0 rows the count
             ' is 0, so page 1 is both the first and the last page.
-            m_iPageNum = CInt(Math.Ceiling(ds.Tables(0).Rows.Count / m_iPerPageNum))
+            m_iPageCount = CInt(Math.Ceiling(ds.Tables(0).Rows.Count / m_iPerPageNum))
         End If
 
         If iPage <= 1 Then
@@ -688,7 +688,7 @@ Public Class FCListView
             m_IsFirstPage = False
         End If
 
-        If iPage >= m_iPageNum Then
+        If iPage >= m_iPageCount Then
             m_IsLastPage = True
         Else
             m_IsLastPage = False
