@@ -115,7 +115,6 @@ Public Class FCPictureNavigation
 
     Public Overrides Sub RefreshCell(ByVal index As Integer)
         Dim image As PictureBox = CType(Items(index), PictureBox)
-        Dim strImageFilePath As String = image.Tag
         Dim oldImage As System.Drawing.Image = image.Image
         image.Image = StaticGetReducedImage(32, 48, image.Tag)
         If Not oldImage Is Nothing Then oldImage.Dispose()
