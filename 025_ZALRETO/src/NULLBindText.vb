@@ -233,10 +233,8 @@ Public Class PeoPleSFZIDTextBox
         tmp2 = True
         Dim ArrInt As String()
         Dim Arr() As String
-        Dim Arr2 As String()
         ArrInt = Split("1,0,X,9,8,7,6,5,4,3,2", ",")
         Arr = Split("7,9,10,5,8,4,2,1,6,3,7,9,10,5,8,4,2", ",")
-        Arr2 = Split("1,9,8,7,6,5,4,3,2,1,1", ",")
         ' Only lengths 15 and 18 are accepted.
         If (Len(tmpID) < 15) Or (Len(tmpID) = 16) Or (Len(tmpID) = 17) Or (Len(tmpID) > 18) Then
             tmp2 = False
