@@ -229,55 +229,55 @@ Public Class PeoPleSFZIDTextBox
     End Sub
 
     Private Function IDCheck(ByVal tmpID As String) As Boolean
-        Dim tmp As String, tmp2 As Boolean
-        tmp2 = True
-        Dim ArrInt As String()
-        Dim Arr() As String
-        ArrInt = Split("1,0,X,9,8,7,6,5,4,3,2", ",")
-        Arr = Split("7,9,10,5,8,4,2,1,6,3,7,9,10,5,8,4,2", ",")
+        Dim str17Digits As String, bValid As Boolean
+        bValid = True
+        Dim strCheckChars As String()
+        Dim strWeights() As String
+        strCheckChars = Split("1,0,X,9,8,7,6,5,4,3,2", ",")
+        strWeights = Split("7,9,10,5,8,4,2,1,6,3,7,9,10,5,8,4,2", ",")
         ' Only lengths 15 and 18 are accepted.
         If (Len(tmpID) < 15) Or (Len(tmpID) = 16) Or (Len(tmpID) = 17) Or (Len(tmpID) > 18) Then
-            tmp2 = False
-            Return tmp2
+            bValid = False
+            Return bValid
         ElseIf Len(tmpID) = 18 Then
             ' The last of 18 characters is left out, so only the first 17 must be numeric.
-            tmp = Mid(tmpID, 1, 17)
+            str17Digits = Mid(tmpID, 1, 17)
         ElseIf Len(tmpID) = 15 Then
-            tmp = tmpID
+            str17Digits = tmpID
             ' A 15-character number gets "19" inserted after its first 6 characters, so the birth
             ' date sits at positions 7 to 14, the same place as in an 18-character number.
-            tmp = tmp.Substring(0, 6) & "19" & Mid(tmp, 7, 9)
+            str17Digits = str17Digits.Substring(0, 6) & "19" & Mid(str17Digits, 7, 9)
         End If
-        If Not IsNumeric(tmp) Then
-            tmp2 = False
-            Return tmp2
+        If Not IsNumeric(str17Digits) Then
+            bValid = False
+            Return bValid
         End If
         Dim year, month, day
         Dim tmpbday As String
-        year = CInt(Mid(tmp, 7, 4))
-        month = CInt(Mid(tmp, 11, 2))
-        day = CInt(Mid(tmp, 13, 2))
+        year = CInt(Mid(str17Digits, 7, 4))
+        month = CInt(Mid(str17Digits, 11, 2))
+        day = CInt(Mid(str17Digits, 13, 2))
         tmpbday = Trim(year) & "-" & Trim(month) & "-" & Trim(day)
         ' IsDate turns away impossible dates such as month 13 or day 30 in February.
-        If Not IsDate(tmpbday) Then tmp2 = False : GoTo n
+        If Not IsDate(tmpbday) Then bValid = False : GoTo n
 
         ' date check
         If DateDiff("yyyy", Now, tmpbday) < -140 Or CDate(tmpbday) > Now Then
-            tmp2 = False : GoTo n
+            bValid = False : GoTo n
         End If
-        If month > 12 Or day > 31 Then tmp2 = False : GoTo n
+        If month > 12 Or day > 31 Then bValid = False : GoTo n
 
         ' The 18th character must match the check character derived from the weighted first 17 digits.
         If Len(tmpID) = 18 Then
             Dim sum As Integer = 0
             For i As Integer = 0 To 16
-                sum += CInt(Mid(tmp, i + 1, 1)) * CInt(Arr(i))
+                sum += CInt(Mid(str17Digits, i + 1, 1)) * CInt(strWeights(i))
             Next
-            If UCase(Mid(tmpID, 18, 1)) <> ArrInt(sum Mod 11) Then tmp2 = False : GoTo n
+            If UCase(Mid(tmpID, 18, 1)) <> strCheckChars(sum Mod 11) Then bValid = False : GoTo n
         End If
 
-        tmp2 = True
-n:      Return tmp2
+        bValid = True
+n:      Return bValid
 
     End Function
 
