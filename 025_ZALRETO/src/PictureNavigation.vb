@@ -34,7 +34,7 @@ Public Class PictureNavigation
     '第一个单元控件起始纵坐标
     Dim m_dblFirstCellY As Double
     '最后点击的单元控件
-    Dim m_labLastClickLable As Control
+    Dim m_ctlLastClickedCell As Control
     '最后点击的单元控件的原始颜色
     Dim m_clrLastClickColor As Color
     '单击时的填充色
@@ -53,18 +53,18 @@ Public Class PictureNavigation
     '设置点击式样
     Private Sub SetLabelClickStyle(ByVal ctl As Control)
         ' On the first click there is no earlier outline to clear.
-        If m_labLastClickLable Is Nothing Then
+        If m_ctlLastClickedCell Is Nothing Then
             SetLabClickStyle(ctl)
             Return
         End If
 
-        If m_labLastClickLable Is ctl Then
+        If m_ctlLastClickedCell Is ctl Then
             '点击同一个不做处理
             Return
         End If
         ' Clear the old outline before drawing the new one, so only one cell is outlined at a
         ' time.
-        If m_labLastClickLable IsNot ctl Then
+        If m_ctlLastClickedCell IsNot ctl Then
             SetLastLabStyle()
             SetLabClickStyle(ctl)
         End If
@@ -74,8 +74,8 @@ Public Class PictureNavigation
     Private Sub SetLastLabStyle()
         ' Only PictureSmallViewer cells have a click style; other controls are tracked but never
         ' restyled.
-        If TypeOf (m_labLastClickLable) Is PictureSmallViewer Then
-            Dim plabel As PictureSmallViewer = CType(m_labLastClickLable, PictureSmallViewer)
+        If TypeOf (m_ctlLastClickedCell) Is PictureSmallViewer Then
+            Dim plabel As PictureSmallViewer = CType(m_ctlLastClickedCell, PictureSmallViewer)
             plabel.ResetClickStyle()
             plabel = Nothing
         End If
@@ -90,14 +90,14 @@ Public Class PictureNavigation
         End If
         ' This is stored even for controls of other types, so clicking the same control again is
         ' still ignored.
-        m_labLastClickLable = ctl
+        m_ctlLastClickedCell = ctl
     End Sub
 
     '重置点击控件
     Public Sub ResetClickLabel()
-        If m_labLastClickLable IsNot Nothing Then
+        If m_ctlLastClickedCell IsNot Nothing Then
             SetLastLabStyle()
-            m_labLastClickLable = Nothing
+            m_ctlLastClickedCell = Nothing
         End If
     End Sub
 
