@@ -77,7 +77,6 @@ Public Class PictureNavigation
         If TypeOf (m_ctlLastClickedCell) Is PictureSmallViewer Then
             Dim plabel As PictureSmallViewer = CType(m_ctlLastClickedCell, PictureSmallViewer)
             plabel.ResetClickStyle()
-            plabel = Nothing
         End If
     End Sub
 
@@ -86,7 +85,6 @@ Public Class PictureNavigation
         If TypeOf (ctl) Is PictureSmallViewer Then
             Dim plabel As PictureSmallViewer = CType(ctl, PictureSmallViewer)
             plabel.SetClickStyle()
-            plabel = Nothing
         End If
         ' This is stored even for controls of other types, so clicking the same control again is
         ' still ignored.
