@@ -25,7 +25,7 @@ Public Class PictureNavigation
     Dim m_iCellSideSep As Int32 = 5
     '单元宽度
     Dim m_iCellWidth As Int32 = 30
-    '单元长度
+    '单元高度
     Dim m_iCellHeight As Int32 = 20
     '单元控件列表
     Dim m_pCells() As Control
