@@ -87,8 +87,7 @@ Public Class YWSplitList
     ''' Returns Nothing when the panel held no houses.
     ''' </summary>
     Public Function DeleteItem(ByRef pItem As YWSplitItem) As YWSplitDragData()
-        Dim pItemDatas() As YWSplitDragData = pItem.GetListDatas, iRow As Integer = 0
-        iRow = Me.tlpMain.GetRow(pItem)
+        Dim pItemDatas() As YWSplitDragData = pItem.GetListDatas
         Me.tlpMain.Controls.Remove(pItem)
         pItem.Dispose()
         Dim arrList As New ArrayList
