@@ -203,7 +203,7 @@ Public Class clsCtlFun
             Dim startRow As Integer
             Dim ix As Integer
             Dim iy As Integer
-            Dim bolReadOnly As Boolean
+            Dim bolCanEdit As Boolean
 
             For Each ctlChild In ctl.Controls
 
@@ -307,14 +307,14 @@ Public Class clsCtlFun
                     If Not dg.DataSource Is Nothing Then
                         dv = GetDesDataSrc(dg.DataSource, 数据源.DataView)
                         If dg.ReadOnly Then
-                            bolReadOnly = False
+                            bolCanEdit = False
                         Else
-                            bolReadOnly = dv.AllowEdit
+                            bolCanEdit = dv.AllowEdit
                         End If
 
-                        ' bolReadOnly is True only when the grid is not ReadOnly and the view
+                        ' bolCanEdit is True only when the grid is not ReadOnly and the view
                         ' allows edits. Only then is the grid loaded.
-                        If bolReadOnly Then
+                        If bolCanEdit Then
                             '将Ini中的内容读入DataGrid中
                             str = GetIniKey(strFileName, dg.Name, "MaxRow")
                             varRow = Str2Number(str)
