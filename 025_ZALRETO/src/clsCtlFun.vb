@@ -4,7 +4,6 @@ Imports DalteTia.FileLib
 Imports DalteTia.CommonFun
 Imports DalteTia.clsDataSource
 Imports DalteTia.clsDataSource.数据源
-Imports System.Data.SqlClient
 ''' <summary>
 ''' Text box and combo box values share the VALUE section, keyed by control Name. Names must
 ''' therefore be unique across the whole form, tab pages included, or a later control overwrites an
