@@ -89,7 +89,6 @@ Public Class clsCtlFun
                         ' "\", which the reader would take as a line count.
                         Call WriteIniKey(strFileName, SECTION, TextContrl.Name, Replace(TextContrl.Text, "\", "\\"))
                     End If
-                    TextContrl = Nothing
 
                 ElseIf TypeOf (ctlChild) Is ComboBox Then
 
@@ -104,7 +103,6 @@ Public Class clsCtlFun
                     Else
                         Call WriteIniKey(strFileName, SECTION, CombControl.Name, CombControl.Text)
                     End If
-                    CombControl = Nothing
                 ElseIf TypeOf (ctlChild) Is FCDataGrid Then
 
                     Dim myDt As FCDataGrid = ctlChild
@@ -128,8 +126,6 @@ Public Class clsCtlFun
                         Next ix
 
                     End If
-
-                    myDt = Nothing
 
                 ElseIf TypeOf (ctlChild) Is DataGridView Then
 
@@ -161,8 +157,6 @@ Public Class clsCtlFun
                         Next ix
 
                     End If
-
-                    myDt = Nothing
 
                 End If
 
@@ -275,7 +269,6 @@ Public Class clsCtlFun
                         End If
 
                     End If
-                    TextContrl = Nothing
 
                 ElseIf TypeOf (ctlChild) Is ComboBox Then
 
@@ -300,7 +293,6 @@ Public Class clsCtlFun
                             End If
                         End If
                     End If
-                    CombControl = Nothing
                 ElseIf TypeOf (ctlChild) Is FCDataGrid Then
                     Dim dg As FCDataGrid = ctlChild
                     If Not dg.DataSource Is Nothing Then
@@ -371,7 +363,6 @@ Public Class clsCtlFun
                             End If
                         End If
                     End If
-                    dg = Nothing
                 ElseIf TypeOf (ctlChild) Is DataGridView Then
 
                     Call ReadLoacToDataGridView(ctlChild, strFileName, lstCtlConfig)
