@@ -12,17 +12,17 @@ Public Class clsBigTipFun
     Public Shared FontColor As Color = Color.Black
 
     '要处理的窗体
-    Private m_frm As Windows.Forms.Control
+    Private m_ctlHost As Windows.Forms.Control
 
 
-    Private WithEvents m_frmControl As Form
+    Private WithEvents m_frmHost As Form
     Private WithEvents m_labBigTip As Label
 
     '构造方法,初始化放大提示标签
     Public Sub New(ByRef frm As Control)
-        m_frm = frm
+        m_ctlHost = frm
         If TypeOf frm Is Form Then
-            m_frmControl = frm
+            m_frmHost = frm
         End If
 
         m_labBigTip = New Label
@@ -38,7 +38,7 @@ Public Class clsBigTipFun
             .Location = New Point(-100, -100)
         End With
 
-        m_frm.Controls.Add(m_labBigTip)
+        m_ctlHost.Controls.Add(m_labBigTip)
     End Sub
 
     '设置窗体按钮
@@ -162,7 +162,7 @@ Public Class clsBigTipFun
     '控件获得焦点时
     Private Sub CtrlEnter(ByVal sender As Object, ByVal e As EventArgs)
         ' Focus events raised while the form is not yet visible are ignored.
-        If Not m_frm.Visible Then
+        If Not m_ctlHost.Visible Then
             Exit Sub
         End If
         ' The label is hidden before any early exit, so a label left over from the previous field
@@ -226,7 +226,7 @@ Public Class clsBigTipFun
                 ctl = dg.EditingControl
                 If ctl Is Nothing Then
                     Dim cellbound As Rectangle = dg.GetCellDisplayRectangle(dgCurrentCell.ColumnIndex, dgCurrentCell.RowIndex, False)
-                    ctrlLoc = m_frm.PointToClient(dg.PointToScreen(New Point(cellbound.X, cellbound.Y)))
+                    ctrlLoc = m_ctlHost.PointToClient(dg.PointToScreen(New Point(cellbound.X, cellbound.Y)))
                     strText = Convert.ToString(dgCurrentCell.Value)
                 Else
                     RemoveHandler ctl.TextChanged, AddressOf CtrlTextBoxValueChange
@@ -242,13 +242,13 @@ Public Class clsBigTipFun
 
         If IsDataGrid Then
             Dim GridPoint As Point = dgrid.Location
-            GetCtrlLocation(dgrid, m_frm, GridPoint)
+            GetCtrlLocation(dgrid, m_ctlHost, GridPoint)
             ctrlYLoc = GridPoint.Y
 
         End If
 
         If Not ctl Is Nothing Then
-            GetCtrlLocation(ctl, m_frm, ctrlLoc)
+            GetCtrlLocation(ctl, m_ctlHost, ctrlLoc)
         End If
 
         If String.IsNullOrEmpty(strText) Then
@@ -262,7 +262,7 @@ Public Class clsBigTipFun
         Dim labHeightScale As Integer
 
 
-        If ctrlLoc.X + txtWidth > m_frm.Width Then
+        If ctrlLoc.X + txtWidth > m_ctlHost.Width Then
             txtHeight = GetTextHeight(strText, m_labBigTip)
             ' A grid with no editing control leaves ctl as Nothing. The label then stays hidden
             ' when the text needs wrapping.
@@ -337,14 +337,14 @@ Public Class clsBigTipFun
 
     End Sub
 
-    Private Sub m_frmControl_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles m_frmControl.MouseWheel
+    Private Sub m_frmHost_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs) Handles m_frmHost.MouseWheel
         If Not m_labBigTip Is Nothing Then
             m_labBigTip.Visible = False
         End If
 
     End Sub
 
-    Private Sub m_frmControl_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles m_frmControl.Scroll
+    Private Sub m_frmHost_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs) Handles m_frmHost.Scroll
         If Not m_labBigTip Is Nothing Then
             m_labBigTip.Visible = False
         End If
