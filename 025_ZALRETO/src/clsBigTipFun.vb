@@ -92,7 +92,7 @@ Public Class clsBigTipFun
                 While TabIndex >= 0
                     ' Each page is selected while it is searched. Going from the last page to the
                     ' first leaves page 0 selected at the end.
-                    CType(ctl, TabControl).SelectedTab = TabControlTemp.TabPages.Item(TabIndex)
+                    TabControlTemp.SelectedTab = TabControlTemp.TabPages.Item(TabIndex)
                     SetControlsBigTip(TabControlTemp.TabPages.Item(TabIndex))
                     TabIndex -= 1
                 End While
@@ -198,7 +198,7 @@ Public Class clsBigTipFun
             Dim cbx As ComboBox = CType(ctl, ComboBox)
             If cbx.Enabled Then
 
-                Select Case CType(ctl, ComboBox).DropDownStyle
+                Select Case cbx.DropDownStyle
                     Case ComboBoxStyle.DropDownList
                         RemoveHandler cbx.SelectedIndexChanged, AddressOf CtrlTextBoxValueChange
                         AddHandler cbx.SelectedIndexChanged, AddressOf CtrlTextBoxValueChange
