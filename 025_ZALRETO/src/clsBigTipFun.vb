@@ -96,7 +96,6 @@ Public Class clsBigTipFun
                     SetControlsBigTip(TabControlTemp.TabPages.Item(TabIndex))
                     TabIndex -= 1
                 End While
-                TabControlTemp = Nothing
             Else
                 SetOneControlBigTip(ctl)
             End If
