@@ -30,7 +30,7 @@ Namespace comboEX
         Protected Overrides Sub OnDrawItem(ByVal e As System.Windows.Forms.DrawItemEventArgs)
             e.DrawBackground()
             e.DrawFocusRectangle()
-            Dim i As New ComboBoxExItem()
+            Dim i As ComboBoxExItem
             Dim rt As Rectangle = e.Bounds
             Dim br As New SolidBrush(e.ForeColor)
             Try
