@@ -990,8 +990,8 @@ Public Class CellOperation
 
     '行高设置
     Private Sub FormatRow()
-        Dim sRow, hRow, iSheet As Integer
-        Dim row, col, lheight As Long
+        Dim sCol, hCol, iSheet As Integer
+        Dim rowHeight, sRow, hRow As Long
         With New frm行列大小
             .Text = "行高"
             .LabelHeight.Text = "行高"
@@ -1001,14 +1001,14 @@ Public Class CellOperation
             .TxtHeight.Text = .m_sizepx
             .ComDW.SelectedIndex = 0
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-                row = Val(.TxtHeight.Text)
+                rowHeight = Val(.TxtHeight.Text)
                 If .ComDW.SelectedIndex = 1 Then
-                    row = row * 10
+                    rowHeight = rowHeight * 10
                 End If
-                m_myCell.GetSelectRange(sRow, col, hRow, lheight)
+                m_myCell.GetSelectRange(sCol, sRow, hCol, hRow)
                 iSheet = GetCurSheet()
-                For lRow As Long = col To lheight
-                    m_myCell.SetRowHeight(.ComDW.SelectedIndex Xor 1, CInt(row), lRow, iSheet)
+                For lRow As Long = sRow To hRow
+                    m_myCell.SetRowHeight(.ComDW.SelectedIndex Xor 1, CInt(rowHeight), lRow, iSheet)
                 Next
             End If
 
@@ -1018,8 +1018,8 @@ Public Class CellOperation
 
     '列宽设置
     Private Sub FormatCol()
-        Dim sRow, hRow, iSheet As Integer
-        Dim row, col, lheight As Long
+        Dim sCol, hCol, iSheet As Integer
+        Dim colWidth, sRow, hRow As Long
         With New frm行列大小
             .Text = "列宽"
             .LabelHeight.Text = "列宽"
@@ -1030,14 +1030,14 @@ Public Class CellOperation
             .ComDW.SelectedIndex = 0
 
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-                row = Val(.TxtHeight.Text)
+                colWidth = Val(.TxtHeight.Text)
                 If .ComDW.SelectedIndex = 1 Then
-                    row = row * 10
+                    colWidth = colWidth * 10
                 End If
-                m_myCell.GetSelectRange(sRow, col, hRow, lheight)
+                m_myCell.GetSelectRange(sCol, sRow, hCol, hRow)
                 iSheet = GetCurSheet()
-                For lRow As Long = sRow To hRow
-                    m_myCell.SetColWidth(.ComDW.SelectedIndex Xor 1, CInt(row), lRow, iSheet)
+                For lCol As Long = sCol To hCol
+                    m_myCell.SetColWidth(.ComDW.SelectedIndex Xor 1, CInt(colWidth), lCol, iSheet)
                 Next
             End If
 
