@@ -3136,8 +3136,8 @@ Public Class CellOperation
         Dim oColumn As DataColumn
         Dim oRow As DataRow
         Dim dsConfig As DataSet
-        Dim iSheet, iTempRow, iTempCol, iTempTable As Integer
-        Dim iStartRecordRow, iStartRecordCol, iCellStartCol, iCellEndCol As Integer
+        Dim iSheet, iCellCol, iTempCol, iTempTable As Integer
+        Dim iStartRecordRow, iStartRecordCol, iCellSumRow, iCellDataRow As Integer
         Dim oColumnNames As List(Of String)
         Dim strFieldName As String
         Dim iColumnCount As Integer
@@ -3153,30 +3153,30 @@ Public Class CellOperation
             m_myCell.InsertCol(1, iColumnCount, iSheet)
 
             iStartRecordRow = 4
-            iCellEndCol = 5         '增加一行用于设置汇总信息
-            iCellStartCol = 6
+            iCellDataRow = 5        '增加一行用于设置汇总信息
+            iCellSumRow = 6
             iStartRecordCol = 1
             iTempTable = 1
-            iTempRow = 0
+            iCellCol = 0
             oColumnNames = New List(Of String)
             For iTempCol = 0 To iColumnCount - 1
                 oColumn = dsUserData.Tables(0).Columns(iTempCol)
                 strFieldName = oColumn.ColumnName
                 oColumnNames.Add(String.Format("{0} as {0}", strFieldName))
-                iTempRow = iStartRecordCol + iTempCol
-                m_myCell.S(iTempRow, iStartRecordRow, iSheet, strFieldName)
-                m_myCell.SetCellAlign(iTempRow, iStartRecordRow, iSheet, 36)
+                iCellCol = iStartRecordCol + iTempCol
+                m_myCell.S(iCellCol, iStartRecordRow, iSheet, strFieldName)
+                m_myCell.SetCellAlign(iCellCol, iStartRecordRow, iSheet, 36)
                 If oColumn.DataType Is GetType(Decimal) OrElse oColumn.DataType Is GetType(Double) OrElse oColumn.DataType Is GetType(Single) Then
-                    m_myCell.SetCellAlign(iTempRow, iCellEndCol, iSheet, 34)
+                    m_myCell.SetCellAlign(iCellCol, iCellDataRow, iSheet, 34)
                 Else
-                    m_myCell.SetCellAlign(iTempRow, iCellEndCol, iSheet, 33)
+                    m_myCell.SetCellAlign(iCellCol, iCellDataRow, iSheet, 33)
                 End If
 
             Next
-            m_myCell.S(iStartRecordCol, iCellStartCol, iSheet, "合计")
-            m_myCell.SetCellAlign(iStartRecordCol, iCellStartCol, iSheet, 40)
+            m_myCell.S(iStartRecordCol, iCellSumRow, iSheet, "合计")
+            m_myCell.SetCellAlign(iStartRecordCol, iCellSumRow, iSheet, 40)
 
-            m_myCell.DrawGridLine(iStartRecordCol, iStartRecordRow, iStartRecordCol + iColumnCount, iCellEndCol, 0, 2, -1)
+            m_myCell.DrawGridLine(iStartRecordCol, iStartRecordRow, iStartRecordCol + iColumnCount, iCellDataRow, 0, 2, -1)
 
             m_myCell.PrintSetTopTitle(iTempTable, iStartRecordRow)
             m_myCell.PrintSetLeftTitle(iStartRecordCol, iStartRecordCol + iColumnCount)
@@ -3201,15 +3201,15 @@ Public Class CellOperation
             End With
             With dsConfig.Tables(2)
                 For iTempCol = 0 To iColumnCount - 1
-                    iTempRow = iStartRecordCol + iTempCol
+                    iCellCol = iStartRecordCol + iTempCol
                     oRow = .NewRow
 
                     oColumn = dsUserData.Tables(0).Columns(iTempCol)
                     strFieldName = oColumn.ColumnName
                     With oRow
                         .Item("BYXH") = iSheet
-                        .Item("HH") = iCellEndCol
-                        .Item("LH") = iTempRow
+                        .Item("HH") = iCellDataRow
+                        .Item("LH") = iCellCol
                         .Item("BXH") = iTempTable
                         .Item("BZDM") = strFieldName
                     End With
