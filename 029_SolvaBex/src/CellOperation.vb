@@ -1173,11 +1173,11 @@ Public Class CellOperation
                 If .RadClean.Checked Then
                     m_myCell.InsertSheet(MyCell.GetTotalSheets(), Val(.Txtsheet.Text))
                 ElseIf .RadCur.Checked Then
-                    Dim curSheets As Integer = GetCurSheet
+                    Dim iCurSheet As Integer = GetCurSheet
                     Dim iFirstNewSheet As Integer = MyCell.GetTotalSheets()
                     m_myCell.InsertSheet(iFirstNewSheet, Val(.Txtsheet.Text))
                     For i As Integer = 0 To Val(.Txtsheet.Text) - 1
-                        m_myCell.CopySheet(iFirstNewSheet + i, curSheets)
+                        m_myCell.CopySheet(iFirstNewSheet + i, iCurSheet)
                     Next
                 ElseIf .RadFile.Checked Then
                     m_myCell.AppendSheetFromFile(.TxtAdd.Text.Trim(), 0, Val(.Txtsheet.Text))
