@@ -288,21 +288,21 @@ Partial Public Class SolvaBex
             Case 25 '插入（删除）列分页线
                 ' The toggle button's Pushed state decides whether the column page break is
                 ' inserted or deleted.
-                If CType(e.Button, ToolBarButton).Pushed Then
+                If e.Button.Pushed Then
                     m_clsCell.ColPageBreak(CellOperation.分页线.插入)
                 Else
                     m_clsCell.ColPageBreak(CellOperation.分页线.删除)
                 End If
             Case 26
                 ' Same toggle rule for the row page break.
-                If CType(e.Button, ToolBarButton).Pushed Then
+                If e.Button.Pushed Then
                     m_clsCell.RowPageBreak(CellOperation.分页线.插入)
                 Else
                     m_clsCell.RowPageBreak(CellOperation.分页线.删除)
                 End If
             Case 27 '显示分页线
                 ' The pushed state switches page-break display on or off.
-                If CType(e.Button, ToolBarButton).Pushed Then
+                If e.Button.Pushed Then
                     m_clsCell.ShowPageBreak(CellOperation.显示分页线.显示)
                 Else
                     m_clsCell.ShowPageBreak(CellOperation.显示分页线.不显示)
