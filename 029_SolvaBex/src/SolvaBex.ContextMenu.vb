@@ -189,7 +189,7 @@ Partial Public Class SolvaBex
     ''' </summary>
     Private Sub ShowError()
         Dim s As String = m_clsCell.LastError
-        If s <> String.Empty Then MessageShow.ShowMsg(s, 2)
+        If s <> String.Empty Then MessageShow.ShowMsg(s, MessageShow.MsgStyle.Critical)
     End Sub
 
     ''' <summary>
