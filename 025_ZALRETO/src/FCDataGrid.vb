@@ -669,7 +669,6 @@ Public Class FCDataGrid
 
     Public Function Exp2ExcelNoByExcel(ByVal FileName As String, ByVal pb As ProgressBar) As Boolean
         Dim xls As cExcelFile, alignment As cExcelFile.CellAlignment
-        Dim xlsOpen As cExcelFile = Nothing
         Dim dvs As DataView = FCDataSource
         Dim col As Integer, row As Integer, i As Integer
         Dim nColCount As Integer, nOutputColCount As Integer
@@ -700,7 +699,6 @@ Public Class FCDataGrid
 
             xls = New cExcelFile
             xls.CreateFile(FileName)
-            xlsOpen = xls
 
             With xls
                 .SetMargin(cExcelFile.MarginTypes.TopMargin, 1.5)
@@ -803,7 +801,6 @@ Public Class FCDataGrid
                     Return False
                 End If
                 .CloseFile()
-                xlsOpen = Nothing
                 pb.Invoke(New MethodInvoker(Sub() pb.Value += 5))
             End With
             Return True
@@ -814,7 +811,8 @@ Public Class FCDataGrid
             m_strLastError = "导出失败!" + vbCrLf + ex.ToString
             Return False
         Finally
-            If xlsOpen IsNot Nothing Then xlsOpen.CloseFile()
+            ' CloseFile does nothing once the file is closed; a cancel or an error closes it here.
+            If xls IsNot Nothing Then xls.CloseFile()
         End Try
     End Function
 

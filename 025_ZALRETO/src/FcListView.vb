@@ -467,7 +467,6 @@ Public Class FCListView
     '不通过EXCEL导出数据
     Public Function Exp2ExcelNoByExcel(ByVal FileName As String, ByVal pb As ProgressBar) As Boolean
         Dim exlFile As cExcelFile = Nothing
-        Dim bIsOpen As Boolean = False
         Try
             Dim iCol As Integer
             iCol = 0
@@ -481,7 +480,6 @@ Public Class FCListView
             End If
             exlFile = New cExcelFile
             exlFile.CreateFile(FileName)
-            bIsOpen = True
             With exlFile
                 .SetMargin(cExcelFile.MarginTypes.xlsLeftMargin, 1.5)
                 .SetMargin(cExcelFile.MarginTypes.xlsRightMargin, 1.5)
@@ -556,7 +554,6 @@ Public Class FCListView
                     Return False
                 End If
                 .CloseFile()
-                bIsOpen = False
                 pb.Invoke(New MethodInvoker(Sub() pb.Value += 5))
             End With
 
@@ -565,7 +562,8 @@ Public Class FCListView
             m_strLastError = "导出失败!" & vbCrLf & ex.ToString
             Return False
         Finally
-            If bIsOpen Then exlFile.CloseFile()
+            ' CloseFile does nothing once the file is closed; a cancel or an error closes it here.
+            If exlFile IsNot Nothing Then exlFile.CloseFile()
         End Try
     End Function
 
