@@ -211,8 +211,8 @@ Public Class CommonFun
         strXXJE = CheckData.checkJE(strXXJE)
         Dim j As Integer, c As String
         If strXXJE = String.Empty Then strXXJE = 0
-        If CDbl(Format(CDbl(strXXJE), "0.00")) = 0 Then Return String.Empty
         c = Format(CDbl(strXXJE), "0.00")
+        If CDbl(c) = 0 Then Return String.Empty
         ' Scaling by 100 makes every digit, including jiao and fen, one character of c.
         c = (CDbl(c) * 100).ToString
         Dim y As Integer, iRmbDx As String = ""
