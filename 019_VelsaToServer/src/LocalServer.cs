@@ -115,7 +115,7 @@ namespace VelsaTo.Server
                  origin     请求者域名及端口；如果origin为空，将根据请求者的hostname和port组合成http://hostname:port
                  token      token字符串
                  user       用户名
-                 callback   可选参数    页面回调函数名，字符串；如果不提供，直接返回数据
+                 callback   可选参数    页面回调函数名，字符串；如果不提供或不是函数名，直接返回数据
                  */
                 string CurrentOrigin = string.IsNullOrEmpty(context.Request.QueryString["origin"]) ? "http://" + context.Request.QueryString["hostname"] + ":" + context.Request.QueryString["port"] : context.Request.QueryString["origin"];
                 CurrentUserInfo.instance.Origin = CurrentOrigin;
@@ -140,7 +140,7 @@ namespace VelsaTo.Server
                     context.Response.OutputStream,
                     Encoding.UTF8))
                 {
-                    if (!string.IsNullOrEmpty(context.Request.QueryString["callback"]))
+                    if (System.Text.RegularExpressions.Regex.IsMatch(context.Request.QueryString["callback"] ?? "", @"^[\w$.]+\z"))
                     {
                         writer.Write(context.Request.QueryString["callback"] + "(" + result + ")");
                     }
@@ -162,7 +162,7 @@ namespace VelsaTo.Server
                         Encoding.UTF8))
                     {
                         var formatResult = JsonConvert.SerializeObject(new { success = 0, lasterror = ex.Message, message = "" });
-                        if (!string.IsNullOrEmpty(context.Request.QueryString["callback"]))
+                        if (System.Text.RegularExpressions.Regex.IsMatch(context.Request.QueryString["callback"] ?? "", @"^[\w$.]+\z"))
                         {
                             writer.Write(context.Request.QueryString["callback"] + "(" + formatResult + ")");
                         }

@@ -91,6 +91,8 @@ namespace VelsaTo.Server.Tests
             JObject unknown = JObject.Parse(body.Substring(3, body.Length - 4));
             Assert.Equal(0, (int)unknown["success"]);
             Assert.Contains("未能找到命令【nosuch】的处理程序", (string)unknown["lasterror"]);
+            // A callback that is no script name is not written into the answer: the plain JSON comes back.
+            Assert.Equal(0, (int)JObject.Parse(Call("?cmd=nosuch&callback=my%20cb").body)["success"]);
 
             Assert.Equal((200, ""), Call("", "OPTIONS"));
         }
