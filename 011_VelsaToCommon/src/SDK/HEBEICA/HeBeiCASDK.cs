@@ -64,7 +64,7 @@ namespace VelsaTo.Common.SDK.HEBEICA
             void Callback(int ret, string backData, string img);
         }
         [System.Runtime.InteropServices.ComVisible(true)]
-        [System.Runtime.InteropServices.Guid("79EDDA1C-F243-47C5-8954-5DEF01FA3DEE")]
+        [System.Runtime.InteropServices.Guid("CE098B08-2A38-420A-BA8A-B92ECFDBA0B1")]
         [System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsDual)]
         public interface IReadIDCardAndCompareDispatch
         {
