@@ -230,8 +230,8 @@ namespace VelsaTo.Pages.Tools
                     winProgress.Dispatcher.Invoke(new Action(() =>
                     {
                         VelsaTo.Notify.MessageHelper.instanse.Warning("生成摘要失败", BJCA_ErrorCode.GetMsg(messageUpload.getStatusCode()));
+                        winProgress.DialogResult = false;
                     }));
-                    winProgress.DialogResult = false;
                     return;
                 }
                 winProgress.Dispatcher.Invoke(new Action(() =>
