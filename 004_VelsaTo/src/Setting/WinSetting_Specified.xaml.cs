@@ -60,12 +60,11 @@ namespace VelsaTo.Setting
             setting.IsScanDetail_Scan = IsScanDetail_Scan.IsChecked ?? false;
             setting.IsScanDetail_Project = IsScanDetail_Project.IsChecked ?? false;
 
-            // SelectedValue is null when nothing is selected, and then ToString throws. Text that
-            // does not match a ScanType name throws ArgumentException. In either case no settings
-            // are saved.
-            setting.ScanType_Phtoto = (ScanType)Enum.Parse(typeof(ScanType), ScanType_Phtoto.SelectedValue.ToString());
-            setting.ScanType_Scan = (ScanType)Enum.Parse(typeof(ScanType), ScanType_Scan.SelectedValue.ToString());
-            setting.ScanType_Project = (ScanType)Enum.Parse(typeof(ScanType), ScanType_Project.SelectedValue.ToString());
+            // A combo with no selection (nothing picked, or the stored value matched no item) keeps
+            // the stored ScanType.
+            setting.ScanType_Phtoto = Enum.TryParse(ScanType_Phtoto.SelectedValue?.ToString(), out ScanType scanPhoto) ? scanPhoto : setting.ScanType_Phtoto;
+            setting.ScanType_Scan = Enum.TryParse(ScanType_Scan.SelectedValue?.ToString(), out ScanType scanScan) ? scanScan : setting.ScanType_Scan;
+            setting.ScanType_Project = Enum.TryParse(ScanType_Project.SelectedValue?.ToString(), out ScanType scanProject) ? scanProject : setting.ScanType_Project;
             setting.CS_MQ_DEVICEID = TB_CSMQ_DEVICE.Text;
             setting.CS_MQ_IP = TB_CSMQ_IP.Text;
             setting.XT_MQ_IP = XT_MQ_IP.Text;
