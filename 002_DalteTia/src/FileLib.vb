@@ -720,8 +720,8 @@ Public Class FileLib
             ' Renaming to the same path does nothing and still returns True.
             If Not strOldName = strNewName Then
                 ' File.Move does not overwrite, so an existing file at the target is deleted
-                ' first.
-                DeleteFile(strNewName)
+                ' first, unless the names differ only in case: then the target is the source.
+                If Not strOldName.ToLower = strNewName.ToLower Then DeleteFile(strNewName)
                 IO.File.Move(strOldName, strNewName)
             End If
             Return True
