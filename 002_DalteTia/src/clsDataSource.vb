@@ -72,10 +72,6 @@ Public Class clsDataSource
                 dtChg.Columns.Add(.Columns(i).ColumnName, .Columns(i).DataType)
             Next
             .PrimaryKey = ColArr
-            ' This turns off constraint checking on the DataSet that owns dtAffect, and the
-            ' setting stays after return. The table must belong to a DataSet for this line to
-            ' run.
-            .DataSet.EnforceConstraints = False
         End With
         Return dtChg
     End Function

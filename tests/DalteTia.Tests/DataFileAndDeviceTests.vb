@@ -50,6 +50,16 @@ Public Class ClsDataSourceTests
     End Sub
 
     <Fact>
+    Public Sub EmptyCopyLeavesTheSourceTableAndItsDataSetAlone()
+        Dim dt As DataTable = NewTable()
+        Assert.Equal(New String() {"XH", "MC"}, (From c As DataColumn In clsDataSource.GetDTChg(dt).Columns Select c.ColumnName).ToArray())
+        Dim ds As New DataSet
+        ds.Tables.Add(dt)
+        Assert.Equal(0, clsDataSource.GetDTChg(dt).Rows.Count)
+        Assert.True(ds.EnforceConstraints)
+    End Sub
+
+    <Fact>
     Public Sub CompareDataSetReportsEachChange()
         Dim ds As New DataSet
         ds.Tables.Add(NewTable())
