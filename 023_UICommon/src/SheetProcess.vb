@@ -103,11 +103,10 @@ Public Class SheetProcess
 
     Public Function SelectXlsFile(Optional ByVal bFillData As Boolean = False) As DataSet
         m_strFileName = LocalSel.SelectFile(LocalSel.文件类型.Excel文件, LastFileName)
-        ' Overwritten even when the dialog was cancelled.
-        LastFileName = m_strFileName
-        ' SelectFile returns an empty string, not Nothing, on Cancel, so this branch still runs
-        ' with an empty name.
-        If Not m_strFileName Is Nothing Then
+        ' SelectFile returns an empty string, not Nothing, on Cancel: the last name is kept and
+        ' Nothing is returned.
+        If m_strFileName <> String.Empty Then
+            LastFileName = m_strFileName
             Dim ds As DataSet = OpenXlsFile(m_strFileName)
             If bFillData Then
                 AutoFillDataset(ds)
