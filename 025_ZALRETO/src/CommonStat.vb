@@ -102,8 +102,6 @@ Public Class FCChart
     ''' </summary>
     Private Function FCBeLoadData() As Boolean
         Try
-            ' The emptiness check uses the caller's view count, while the totals below use the
-            ' full copied table.
             If m_dsFCDataSource Is Nothing OrElse m_dsFCDataSource.Count = 0 Then
                 m_strLastError = "数据源不能是空!"
                 Return False
@@ -134,10 +132,9 @@ Public Class FCChart
                 Return False
             End If
 
-            ' Sorting is applied to a copy of the underlying table, so the caller's view is left
-            ' unchanged. The copy holds every table row, so the view's own row filter and sort are
-            ' not carried into the totals.
-            Dim DvAll As DataView = m_dsFCDataSource.Table.Copy.DefaultView
+            ' Sorting is applied to a copy of the rows the caller's view shows, so the caller's view
+            ' is left unchanged and its row filter holds for the totals.
+            Dim DvAll As DataView = m_dsFCDataSource.ToTable.DefaultView
             If m_strFcSort <> String.Empty Then
                 DvAll.Sort = m_strFcSort
             End If

@@ -117,6 +117,10 @@ Public Class ZalretoTests
             Assert.Equal(5.0, CDbl(result.Rows(0)("西区")))
             Assert.Equal("90%", result.Rows(1)("东区"))
             Assert.Equal("10%", result.Rows(1)("西区"))
+            ' Rows the view's filter hides are left out of the totals.
+            dt.DefaultView.RowFilter = "LX = '住宅'"
+            Assert.True(chart.FCChatBeLoadData())
+            Assert.Equal(25.0, CDbl(chart.FCGetStatResultDataTable(False).Rows(0)("东区")))
         End Using
     End Sub
 
