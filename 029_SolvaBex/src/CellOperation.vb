@@ -2870,7 +2870,7 @@ Public Class CellOperation
                                 strSQLs(i) = strSQLs(i).Replace("(" & strParams(j) & ")", clsSQL.GetMultiValCond(CType(arrBuildNumbers, Object()), clsSQL.字段类型.字符型))
                             Else
                                 '不是房屋
-                                strSQLs(i) = strSQLs(i).Replace(strParams(j), objParam(j))
+                                strSQLs(i) = strSQLs(i).Replace(strParams(j), Replace(objParam(j), "'", "''"))
                             End If
 
                         End If
@@ -2885,7 +2885,7 @@ Public Class CellOperation
                 For j = 0 To iParamLength - 1
                     If strParams(j) <> String.Empty AndAlso j <> iParamIDIndex Then
                         '不是房屋也不等于空
-                        strSQLs(i) = strSQLs(i).Replace(strParams(j), objParam(j))
+                        strSQLs(i) = strSQLs(i).Replace(strParams(j), Replace(objParam(j), "'", "''"))
                     End If
                 Next
             Next

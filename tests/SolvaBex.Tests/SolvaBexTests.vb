@@ -114,6 +114,12 @@ Public Class SolvaBexTests
             Assert.False(view.SheetFillData(True))
         End Using
         Assert.Empty(data.Asked)
+
+        ' A typed apostrophe stays part of the quoted value.
+        Using t As Timer = AnswerDialogs(shown, DialogResult.OK, "Xi'an")
+            Assert.True(view.SheetFillData(True), view.LastError)
+        End Using
+        Assert.Equal({"select FWBH as FWBH,MJ as MJ from dual where QH = 'Xi''an'"}, data.Asked)
     End Sub
 
     <Fact>
