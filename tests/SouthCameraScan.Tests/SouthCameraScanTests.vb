@@ -116,5 +116,17 @@ Public Class SouthCameraScanTests
             Assert.Equal(20, Width(pfm.GetFilePath(pfm.GetLocalFileDir("02"), "1")))
             Assert.Equal("2", dt.Rows(1)("YS"))
         End Using
+
+        ' Going back from the photo tab to the browse tab reads the pages again. The control is not
+        ' shown (the camera on the photo tab can't be here); the tab control only needs its handle.
+        Using scan2 As New SouthCameraScan_LPS()
+            scan2.SetArgs(New Object() {ds, pfm, True, New DalteTia.LogModule.YWMessage(), Nothing, False, False})
+            scan2.SetIndexValue(New Object() {1, 0, 1, "02", 0})
+            Dim tbc As TabControl = CType(scan2.Controls.Find("tbcMain", True)(0), TabControl)
+            Dim h As IntPtr = tbc.Handle
+            tbc.SelectedIndex = 1
+            tbc.SelectedIndex = 0
+            Assert.Equal(2, scan2.Controls.Find("pnlNavigate", True)(0).Controls.Count)
+        End Using
     End Sub
 End Class
