@@ -17,6 +17,9 @@ namespace VelsaTo.Server
 {
     public class LocalServer
     {
+        // A JSONP callback is written back only when it is a script name.
+        static readonly System.Text.RegularExpressions.Regex CallbackName = new System.Text.RegularExpressions.Regex(@"^[\w$.]+\z");
+
         static LocalServer()
         {
             m_strPort = string.Empty;
@@ -140,7 +143,7 @@ namespace VelsaTo.Server
                     context.Response.OutputStream,
                     Encoding.UTF8))
                 {
-                    if (System.Text.RegularExpressions.Regex.IsMatch(context.Request.QueryString["callback"] ?? "", @"^[\w$.]+\z"))
+                    if (CallbackName.IsMatch(context.Request.QueryString["callback"] ?? ""))
                     {
                         writer.Write(context.Request.QueryString["callback"] + "(" + result + ")");
                     }
@@ -162,7 +165,7 @@ namespace VelsaTo.Server
                         Encoding.UTF8))
                     {
                         var formatResult = JsonConvert.SerializeObject(new { success = 0, lasterror = ex.Message, message = "" });
-                        if (System.Text.RegularExpressions.Regex.IsMatch(context.Request.QueryString["callback"] ?? "", @"^[\w$.]+\z"))
+                        if (CallbackName.IsMatch(context.Request.QueryString["callback"] ?? ""))
                         {
                             writer.Write(context.Request.QueryString["callback"] + "(" + formatResult + ")");
                         }
