@@ -125,6 +125,7 @@ namespace VelsaTo
             {
                 this.LastError = "指定业务号进行扫描出现异常：" + ex.Message;
                 MyLog.Log("指定业务号进行扫描出现异常", ex);
+                mainWindow.EndWait();
                 return false;
             }
         }

@@ -161,6 +161,8 @@ namespace VelsaTo.infrastructure
                 }
 
                 MyLog.Log("工作调度出现异常", ex);
+                // A worker that throws after Wait skips its own EndWait, so the mask is lifted here.
+                m_mainWin.EndWait();
                 return false;
             }
         }
