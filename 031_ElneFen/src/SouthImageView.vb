@@ -413,14 +413,17 @@ Partial Public Class SouthImageView
     End Function
     ''' <summary>
     ''' The image is written to the temp working file and then copied to the target, so the temp
-    ''' file keeps matching what was saved.
+    ''' file keeps matching what was saved. A TIFF keeps every page: the image is saved alone and
+    ''' put in place of the current page of the temp file. A JPEG holds the image only.
     ''' </summary>
     Public Function SaveCurFile(ByVal strFileName As String) As Boolean
         Try
             With Me
                 SetSaveInfo()
                 .SaveFileName = m_strTempFileName
+                If .SaveFileType = enumSaveFileType.Tiff Then .SaveFileName = m_strInsFileName
                 .SaveFile()
+                If .SaveFileType = enumSaveFileType.Tiff Then ReplaceCurPageFile(m_strInsFileName, m_strTempFileName)
             End With
             If Not DalteTia.FileLib.CopyFile(m_strTempFileName, strFileName, True) Then
                 m_strLastError = DalteTia.FileLib.LastError

@@ -707,11 +707,13 @@ Partial Public Class SouthImageView2
 
     Public Function SaveCurFile(ByVal strFileName As String) As Boolean
         Try
-            ' The view is always written to the temp file first and then copied to the target. A
-            ' failed copy leaves the target as it was and puts FileLib's error in LastError.
-            SaveFileName = m_strTempFileName
+            ' The view is saved alone and put in place of the current page of the temp file, which
+            ' is then copied to the target. A failed copy leaves the target as it was and puts
+            ' FileLib's error in LastError.
+            SaveFileName = m_strInsFileName
 
             SaveFile()
+            ReplaceCurPageFile(m_strInsFileName, m_strTempFileName)
 
 
             If Not FileLib.CopyFile(m_strTempFileName, strFileName, True) Then

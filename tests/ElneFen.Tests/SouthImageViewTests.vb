@@ -89,6 +89,21 @@ Public Class SouthImageViewTests
         Using img As New Bitmap(New MemoryStream(File.ReadAllBytes(tif)))
             Assert.Equal(Imaging.ImageFormat.Tiff.Guid, img.RawFormat.Guid)
         End Using
+        ' Both pages are kept, the first one turned, in either viewer.
+        Assert.True(m_view.OpenFile(tif))
+        Assert.Equal(2, m_view.PageCount)
+        Assert.Equal(New Size(20, 40), m_view.Picture.Size)
+
+        ' SouthImageView2 keeps its working files in these folders beside the program.
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "ScanTmp"))
+        Directory.CreateDirectory(Path.Combine(Application.StartupPath, "InsImp"))
+        Dim view2 As New SouthImageView2
+        m_form.Controls.Add(view2)
+        tif = MakeTif("two2.tif", New Size(40, 20), New Size(60, 30))
+        Assert.True(view2.OpenFile(tif))
+        view2.RotatePIC(90)
+        Assert.True(view2.SaveCurFile())
+        Assert.Equal(2, view2.NumPages(tif))
     End Sub
 
     <Fact>
