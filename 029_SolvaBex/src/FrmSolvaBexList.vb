@@ -224,6 +224,7 @@ Public Class FrmSolvaBexList
                 Return False
             End If
         End If
+        ' The node whose form is loaded now; it is printed without loading it again.
         Dim pCurNode As TreeNode = tvList.SelectedNode
         '遍历树节点
         Dim intTotalSheets As Integer = -1
@@ -238,6 +239,7 @@ Public Class FrmSolvaBexList
                 If Not LoadCell() Then
                     Return False
                 End If
+                pCurNode = pItem
             End If
 
             '逐页打印

@@ -245,6 +245,39 @@ Public Class SolvaBexTests
         Assert.Contains("房屋.用途 = '住宅'", astrCond(0))
     End Sub
 
+    ''' <summary>Keeps the file of each form it is asked to print, and prints nothing.</summary>
+    Private Class PrintList
+        Inherits FrmSolvaBexList
+        Public ReadOnly Printed As New List(Of String)
+        Protected Overrides Function DoPrintCur() As Boolean
+            Printed.Add(Path.GetFileName(m_pCellOperation.FileName))
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub PrintAllPrintsEachCheckedFormWhenTheSelectedOneIsNotFirst()
+        Dim co As CellOperation = Nothing
+        For Each strName As String In {"甲", "乙"}
+            Dim strFile As String = NewReport(strName, co)
+            Assert.True(co.FileOpen(strFile) AndAlso co.FileSave(strFile), co.LastError)
+        Next
+        DataAccess.MyDataAccess = New TestData(m_dsHouses.Tables(0))
+        Dim frm As New PrintList With {.CellDir = Path.Combine(m_strDir, "报表")}
+        frm.Show()
+        Assert.True(frm.Beloaded(), frm.LastError.Message & " " & Convert.ToString(frm.LastError.DetailMsg))
+        Dim tv As TreeView = CType(frm.Controls.Find("tvList", True)(0), TreeView)
+        Dim nodes As TreeNode() = tv.Nodes(0).Nodes.Cast(Of TreeNode).ToArray()
+        ' The user clicks the second form, which loads it.
+        tv.SelectedNode = nodes(1)
+        GetType(TreeView).GetMethod("OnAfterSelect", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(tv, {New TreeViewEventArgs(nodes(1), TreeViewAction.ByMouse)})
+        Using t As Timer = AnswerDialogs(New List(Of String), DialogResult.Yes)
+            Assert.True(frm.PrintAllWithoutPreview(), frm.LastError.Message)
+        End Using
+        Assert.Equal(nodes.Select(Function(n) n.Text), frm.Printed)
+        frm.Close()
+    End Sub
+
     <Fact>
     Public Sub LocalManagerDeleteAsksAndHonoursCancel()
         Dim co As CellOperation = Nothing
