@@ -378,6 +378,11 @@ Public Class FCGrid
         ' header cells (1,j), then first-column cells (i,1) must exist before the room loop
         ' looks them up.
         m_aryLabs.Clear()
+        m_aryLastSelCells.Clear()
+        ' A rebuild disposes the earlier build's panels and cells, which takes them off the grid.
+        For Each ctlOld As SplitContainer In Me.Controls.OfType(Of SplitContainer)().ToArray()
+            ctlOld.Dispose()
+        Next
 
         iEndColPoint = Me.Width - m_iWidthMinus
         iEndRowPoint = Me.Height - m_iHeightMinus

@@ -135,7 +135,12 @@ Public Class FCGrid2
 
 
     Public Function CreateGrid() As Boolean
+        ' A rebuild disposes the earlier cells, which takes them off the panel, and drops their selection.
+        For Each cell1 As FCCell In Me.m_aryLabs
+            cell1.Dispose()
+        Next
         Me.m_aryLabs.Clear()
+        m_aryLastSelCells.Clear()
 
         Dim iCellHeight As Integer
         Dim iCellWidth As Integer
@@ -217,6 +222,7 @@ Public Class FCGrid2
                 Me.m_aryLabs.Add(tlabTemp)
             Next
         Next
+        Return True
     End Function
     ''' <summary>
     ''' These events carry no sender, so a handler must find the cell some other way, for example

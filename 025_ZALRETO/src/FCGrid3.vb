@@ -240,6 +240,11 @@ Public Class FCGrid3
         End If
 
         m_aryLabs.Clear()
+        m_aryLastSelCells.Clear()
+        ' A rebuild disposes the earlier build's panels and cells, which takes them off the grid.
+        For Each ctlOld As SplitContainer In Me.Controls.OfType(Of SplitContainer)().ToArray()
+            ctlOld.Dispose()
+        Next
 
         ' WidthMinus is taken off the panel width before columns are sized.
         iWidth = Width - m_iWidthMinus

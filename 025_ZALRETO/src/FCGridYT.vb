@@ -397,9 +397,14 @@ Public Class FCGridYT
             m_strLastError = "每行平分参数个数不等于总行数."
             Return False
         End If
-        ' Cells from an earlier build leave the lookup list here, so position and value lookups
-        ' see only the new grid.
+        ' Cells from an earlier build leave the lookup list and the selection here, so position and
+        ' value lookups see only the new grid.
         m_aryLabs.Clear()
+        m_aryLastSelCells.Clear()
+        ' A rebuild disposes the earlier build's panels and cells, which takes them off the grid.
+        For Each ctlOld As SplitContainer In Me.Controls.OfType(Of SplitContainer)().ToArray()
+            ctlOld.Dispose()
+        Next
 
         ' All widths below are sized from this layout width, which leaves out WidthMinus.
         Dim iPanelWidth As Integer = Me.Width - m_iWidthMinus

@@ -226,6 +226,20 @@ Public Class ZalretoTests
             ' Floor 3 has rooms in columns 2 and 3 only.
             Assert.False(grid.SetCellValue(3, 9, "309", "FW309"))
             Assert.DoesNotContain(grid.GetAllCells(), Function(c) c.Text = "309")
+            ' A rebuild after a selection leaves only the new build on each grid, and nothing selected.
+            Dim yt As New FCGridYT With {.Size = New Size(300, 200), .Rows = 2, .Cols = grid.Cols, .RowSplitByFirstRow = grid.RowSplitByFirstRow, .CellHeight = 20}
+            Dim g3 As New FCGrid3 With {.Size = New Size(300, 200), .Rows = 2, .Cols = grid.Cols, .RowSplitByFirstRow = grid.RowSplitByFirstRow, .CellHeight = 20}
+            Dim g2 As New FCGrid2 With {.Size = New Size(300, 200), .Rows = 2, .Cols = New Integer() {2, 2}}
+            frm.Controls.AddRange(New Control() {yt, g3, g2})
+            For Each g As Object In New Object() {grid, yt, g3, g2}
+                g.CreateGrid()
+                Dim old As FCCell = g.GetCell(2, 2)
+                g.SetCellColor(2, 2, Color.Red, True)
+                Assert.True(g.CreateGrid())
+                Assert.True(old.IsDisposed)
+                Assert.Empty(g.GetSelCells())
+                Assert.Equal(If(TypeOf g Is FCGrid2, g.CellCollection.Count, 1), g.Controls.Count)
+            Next
         End Using
     End Sub
 
