@@ -156,4 +156,21 @@ Public Class DeviceAndLogTests
         End Using
         Assert.Contains("[警告] 写日志" & strMark & " 细节", strLog)
     End Sub
+
+    Public Class Echo
+        Inherits MarshalByRefObject
+        Public Function Hello() As Integer
+            Return 42
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub RemoteObjectIsReachedOverIpc()
+        ' The IPC url takes host:port as its port name.
+        Dim strPort As String = Diagnostics.Process.GetCurrentProcess().Id.ToString()
+        System.Runtime.Remoting.Channels.ChannelServices.RegisterChannel(New System.Runtime.Remoting.Channels.Ipc.IpcChannel("localhost:" & strPort), False)
+        System.Runtime.Remoting.RemotingConfiguration.RegisterWellKnownServiceType(GetType(Echo), "echo", System.Runtime.Remoting.WellKnownObjectMode.Singleton)
+        Dim obj As Object = Render.NetInfo.GetReomteObject("IPC", "localhost", strPort, "echo", GetType(Echo), Function(o) CType(o, Echo).Hello() = 42)
+        Assert.True(obj IsNot Nothing, Render.NetInfo.LastError.Message)
+    End Sub
 End Class

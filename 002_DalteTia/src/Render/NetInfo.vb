@@ -152,7 +152,7 @@ Public Class NetInfo
                 Return Nothing
         End Select
         Try
-            Dim url As String = String.Format("{0}://{1}:{2}/{3}", chType.ToString(), strHost, Port, strServiceName)
+            Dim url As String = String.Format("{0}://{1}:{2}/{3}", chType.ToString().ToLower(), strHost, Port, strServiceName)
             ' Activator.GetObject returns a proxy without contacting the server. pCheckFun is
             ' therefore the first call that reaches it, and its exceptions land in the Catch.
             Dim obj As Object = Activator.GetObject(pServiceType, url)
