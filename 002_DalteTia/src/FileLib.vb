@@ -877,8 +877,8 @@ Public Class FileLib
         Dim fs1 As FileStream = Nothing
         Dim fs2 As FileStream = Nothing
         Try
-            fs1 = New FileStream(strFile1, FileMode.Open)
-            fs2 = New FileStream(strFile2, FileMode.Open)
+            fs1 = New FileStream(strFile1, FileMode.Open, FileAccess.Read, FileShare.Read)
+            fs2 = New FileStream(strFile2, FileMode.Open, FileAccess.Read, FileShare.Read)
 
             If fs1.Length <> fs2.Length Then
                 Return False
@@ -930,8 +930,8 @@ Public Class FileLib
         Dim fs1 As FileStream = Nothing
         Dim fs2 As FileStream = Nothing
         Try
-            fs1 = New FileStream(strFile1, FileMode.Open)
-            fs2 = New FileStream(strFile2, FileMode.Open)
+            fs1 = New FileStream(strFile1, FileMode.Open, FileAccess.Read, FileShare.Read)
+            fs2 = New FileStream(strFile2, FileMode.Open, FileAccess.Read, FileShare.Read)
             ' Files of different lengths return False without hashing.
             If fs1.Length <> fs2.Length Then
                 Return False

@@ -106,6 +106,9 @@ Public Class FileLibTests
             File.WriteAllBytes(strDes, New Byte(13 * 1024 * 1024) {})
             Assert.True(FileLib.WriteFile(blocks, strDes))
             Assert.True(FileLib.FileCompare(strSrc, strDes))
+            ' Both files are opened for reading only, so a file compared with itself is equal.
+            Assert.True(FileLib.FileCompare(strSrc, strSrc))
+            Assert.True(FileLib.FileCompare2(strSrc, strSrc))
             bytes(4096) = 0
             Assert.True(FileLib.WriteFile(bytes, strDes))
             Assert.False(FileLib.FileCompare(strSrc, strDes))
