@@ -91,7 +91,7 @@ Public Class clsSQL
     ''' <param name="ZDLX">字段类型</param>
     ''' <returns>条件</returns>
     Public Shared Function GetMultiValCond(ByVal strZDM As String, ByVal objVal() As Object, ByVal ZDLX As 字段类型) As String
-        If objVal Is Nothing Then Return String.Empty
+        If objVal Is Nothing OrElse objVal.Length = 0 Then Return String.Empty
         Dim iLen As Integer = objVal.Length
         Dim strReturn As String = String.Empty
         ' Values are split into chunks of 900 so that each IN list stays under Oracle's limit of

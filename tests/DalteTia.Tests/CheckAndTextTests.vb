@@ -85,6 +85,7 @@ Public Class ClsSQLTests
         Assert.EndsWith(",899)", parts(0))
         Assert.Equal("ID in (1800,", parts(2).Substring(0, 12))
         Assert.Equal("MC in ('a','b''c')", clsSQL.GetMultiValCond("MC", New Object() {"a", "b'c"}, clsSQL.字段类型.字符型))
+        Assert.Equal(String.Empty, clsSQL.GetMultiValCond("ID", New Object() {}, clsSQL.字段类型.数字型))
     End Sub
 
     <Fact>
