@@ -889,7 +889,7 @@ Partial Public Class SouthImageView
     End Function
     Public Function GotoPage2(ByVal iPage As Integer) As Boolean
         If m_bList = False Then
-            GotoPage(iPage)
+            GotoPage2 = GotoPage(iPage)
         Else
             ' iPage is one-based here, and values outside the list throw.
             m_iCurIndex = iPage - 1

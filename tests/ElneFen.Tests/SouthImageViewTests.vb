@@ -57,6 +57,7 @@ Public Class SouthImageViewTests
         Assert.True(m_view.OpenFile(MakeTif("two.tif", New Size(40, 20), New Size(60, 30))))
         Assert.Equal(2, m_view.PageCount)
         Assert.True(m_view.IsFirstPage)
+        Assert.True(m_view.GotoPage2(1))
 
         Assert.True(m_view.GotoNextPage())
         Assert.True(m_view.IsLastPage)
