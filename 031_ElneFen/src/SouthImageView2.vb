@@ -514,7 +514,7 @@ Partial Public Class SouthImageView2
             'show the Twain UI
             m_picScanner.ShowUI = True
             m_picScanner.StartSession()
-            Return False
+            Return True
         Catch exp As Exception
 
             m_strLastError = exp.Message
