@@ -490,7 +490,7 @@ Public Class SouthCameraScan
             Next
             ' Only the pages for this row are handed over. iIndexPage and iRestAllCount advance by
             ' the full YS even when fewer pages were left.
-            Me.m_LocalPathFileManage.RenameLocalFile2(m_strCurSelCLBH, alTmp)
+            Me.m_LocalPathFileManage.RenameLocalFile2(strCLBH, alTmp)
             iIndexPage += strYS
             iRestAllCount -= strYS
             If iRestAllCount < 0 Then
