@@ -115,6 +115,19 @@ Public Class SouthCameraScanTests
             CType(scan.Controls.Find("btnSavePic", True)(0), Button).PerformClick()
             Assert.Equal(20, Width(pfm.GetFilePath(pfm.GetLocalFileDir("02"), "1")))
             Assert.Equal("2", dt.Rows(1)("YS"))
+
+            ' F10 saves as the button does and reports success (a message box, shown on failure, is closed).
+            CType(scan.Controls.Find("btnRotate", True)(0), Button).PerformClick()
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToArray()
+                                           f.DialogResult = DialogResult.OK
+                                       Next
+                                   End Sub
+                t.Start()
+                Assert.True(scan.PerformScan(Keys.F10))
+            End Using
+            Assert.Equal(10, Width(pfm.GetFilePath(pfm.GetLocalFileDir("02"), "1")))
         End Using
 
         ' Going back from the photo tab to the browse tab reads the pages again. The control is not

@@ -873,6 +873,7 @@ Namespace SouthCameraScan
           bRslt = DelFile()
         Case Keys.F10
           Me.SavePIC()
+          bRslt = True
         Case Else
           bRslt = True
       End Select
