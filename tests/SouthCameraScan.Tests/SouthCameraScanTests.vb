@@ -141,5 +141,13 @@ Public Class SouthCameraScanTests
             tbc.SelectedIndex = 0
             Assert.Equal(2, scan2.Controls.Find("pnlNavigate", True)(0).Controls.Count)
         End Using
+
+        ' The other two capture controls have no scan-all or one-key scan to serve those buttons, so they offer neither.
+        For Each c As Control In New Control() {New SouthCameraScan_WPF(), New SouthCameraScanV_WPF()}
+            Using c
+                Dim bar As ToolStrip = CType(c.Controls.Find("tlpScan", True)(0), ToolStrip)
+                Assert.False(bar.Items("tspScanAll").Available OrElse bar.Items("tspScanOneKey").Available)
+            End Using
+        Next
     End Sub
 End Class

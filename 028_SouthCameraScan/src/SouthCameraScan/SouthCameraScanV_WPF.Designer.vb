@@ -419,6 +419,7 @@ Partial Class SouthCameraScanV_WPF
         Me.tspScanOneKey.Name = "tspScanOneKey"
         Me.tspScanOneKey.Size = New System.Drawing.Size(60, 22)
         Me.tspScanOneKey.Text = "一键扫描"
+        Me.tspScanOneKey.Visible = False
         '
         'tspScanAll
         '
@@ -428,6 +429,7 @@ Partial Class SouthCameraScanV_WPF
         Me.tspScanAll.Name = "tspScanAll"
         Me.tspScanAll.Size = New System.Drawing.Size(60, 22)
         Me.tspScanAll.Text = "全部扫描"
+        Me.tspScanAll.Visible = False
         '
         'tsbAddScan
         '

@@ -417,6 +417,7 @@ Partial Class SouthCameraScan_WPF
         Me.tspScanAll.Name = "tspScanAll"
         Me.tspScanAll.Size = New System.Drawing.Size(60, 22)
         Me.tspScanAll.Text = "全部扫描"
+        Me.tspScanAll.Visible = False
         '
         'tsbAddScan
         '
@@ -752,6 +753,7 @@ Partial Class SouthCameraScan_WPF
         Me.tspScanOneKey.Name = "tspScanOneKey"
         Me.tspScanOneKey.Size = New System.Drawing.Size(60, 22)
         Me.tspScanOneKey.Text = "一键扫描"
+        Me.tspScanOneKey.Visible = False
         '
         'SouthCameraScan_WPF
         '
