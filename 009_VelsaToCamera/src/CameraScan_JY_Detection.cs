@@ -18,7 +18,9 @@ namespace VelsaTo.Camera
         /// </summary>
         public bool IsLogin { get; private set; } = false;
         //状态
-        private bool m_bIsConnected = false;
+        private volatile bool m_bIsConnected = false;
+        // LoopTakePhoto's camera calls and DisConnectCam hold this, so the camera is not released under a detection.
+        private readonly object m_camLock = new object();
         private string m_strErrorMsg;
 
         public CameraScan_JY_Detection()
@@ -104,11 +106,14 @@ namespace VelsaTo.Camera
         /// <returns></returns>
         private bool DisConnectCam()
         {
-            m_camera.bUnInitLivingBody();//摄像头关闭——释放活体检测内存
-            m_camera.bStopPlay4();// 关红外摄像头
-            bool bStatus = m_camera.bStopPlay();// 关普通摄像头
-            m_bIsConnected = false;
-            return bStatus;
+            lock (m_camLock)
+            {
+                m_camera.bUnInitLivingBody();//摄像头关闭——释放活体检测内存
+                m_camera.bStopPlay4();// 关红外摄像头
+                bool bStatus = m_camera.bStopPlay();// 关普通摄像头
+                m_bIsConnected = false;
+                return bStatus;
+            }
         }
 
 
@@ -243,11 +248,17 @@ namespace VelsaTo.Camera
                 // Each pass runs one liveness check. With no live face it polls every 600 ms.
                 // After a failed login it waits 3000 ms plus the 600 ms pause, so retries are
                 // about 3.6 s apart.
-                bool bret = m_camera.bLivingBodyDetect(0.5f, 0.4f);
+                bool bret;
+                string base64Img = null;
+                // A disconnect that came in meanwhile has released the camera: no detection on it.
+                lock (m_camLock)
+                {
+                    bret = m_bIsConnected && m_camera.bLivingBodyDetect(0.5f, 0.4f);
+                    if (bret) base64Img = m_camera.sGetBase64();
+                }
                 if (bret)
                 {
                     ListBox_AddMsg("拍摄成功，正在上传数据...");
-                    string base64Img = m_camera.sGetBase64();
                     //登陆签到
                     if (Login(base64Img))
                     {

@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Reflection;
+using System.Threading;
 using Newtonsoft.Json.Linq;
 using VelsaTo.Camera;
 using VelsaTo.Camera.Config;
@@ -90,6 +91,41 @@ namespace VelsaTo.Camera.Tests
                 Assert.True((bool)login.Invoke(control, new object[] { "RkFDRQ==" }));
                 Assert.True(control.IsLogin);
             }
+        }
+
+        /// <summary>A liveness camera whose check takes a while; it notes a release that comes during a check.</summary>
+        class SlowLivenessCamera : AxDOCCAMERAOCXLib.AxDoccameraOcx
+        {
+            public readonly ManualResetEventSlim Detecting = new ManualResetEventSlim();
+            public bool ReleasedDuringDetect;
+            public override bool bLivingBodyDetect(float visThreshold, float nirThreshold)
+            {
+                Detecting.Set();
+                Thread.Sleep(500);
+                Detecting.Reset();
+                return false;
+            }
+            public override bool bUnInitLivingBody() { ReleasedDuringDetect |= Detecting.IsSet; return true; }
+            public override bool bStopPlay4() => true;
+            public override bool bStopPlay() => true;
+        }
+
+        [Fact]
+        public void LivenessLoop_DisconnectReleasesTheCameraOnlyAfterTheRunningDetection()
+        {
+            const BindingFlags priv = BindingFlags.NonPublic | BindingFlags.Instance;
+            var control = new CameraScan_JY_Detection();
+            var camera = new SlowLivenessCamera();
+            typeof(CameraScan_JY_Detection).GetField("m_camera", priv).SetValue(control, camera);
+            typeof(CameraScan_JY_Detection).GetField("m_bIsConnected", priv).SetValue(control, true);
+            var loop = new Thread(() => typeof(CameraScan_JY_Detection).GetMethod("LoopTakePhoto", priv).Invoke(control, null));
+            loop.Start();
+            Assert.True(camera.Detecting.Wait(5000));
+
+            // toolBtnDisConnect_Click
+            typeof(CameraScan_JY_Detection).GetMethod("DisConnectCam", priv).Invoke(control, null);
+            Assert.False(camera.ReleasedDuringDetect);
+            Assert.True(loop.Join(5000));
         }
     }
 }
