@@ -315,9 +315,8 @@ namespace VelsaTo.Common.Helpers
             catch (Exception ee)
             {
                 MyLog.Log(ee.Message);
-                // On failure the exception message is returned in place of a path, so callers
-                // cannot tell the two apart by type.
-                return ee.Message;
+                // On failure there is no path: null is returned and the message is only logged.
+                return null;
             }
         }
 
