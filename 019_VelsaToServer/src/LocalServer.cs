@@ -159,19 +159,26 @@ namespace VelsaTo.Server
                 MyLog.Log(ex);
                 if (context != null)
                 {
-                    context.Response.StatusCode = 500;
-                    using (StreamWriter writer = new StreamWriter(
-                        context.Response.OutputStream,
-                        Encoding.UTF8))
+                    try
                     {
-                        var formatResult = JsonConvert.SerializeObject(new { success = 0, lasterror = ex.Message, message = "" });
-                        if (CallbackName.IsMatch(context.Request.QueryString["callback"] ?? ""))
+                        context.Response.StatusCode = 500;
+                        using (StreamWriter writer = new StreamWriter(
+                            context.Response.OutputStream,
+                            Encoding.UTF8))
                         {
-                            writer.Write(context.Request.QueryString["callback"] + "(" + formatResult + ")");
+                            var formatResult = JsonConvert.SerializeObject(new { success = 0, lasterror = ex.Message, message = "" });
+                            if (CallbackName.IsMatch(context.Request.QueryString["callback"] ?? ""))
+                            {
+                                writer.Write(context.Request.QueryString["callback"] + "(" + formatResult + ")");
+                            }
+                            else
+                                writer.Write(formatResult);
+                            writer.Flush();
                         }
-                        else
-                            writer.Write(formatResult);
-                        writer.Flush();
+                    }
+                    catch (Exception)
+                    {
+                        // The client is gone or the answer is already sent: no error answer can follow.
                     }
                 }
 
