@@ -569,10 +569,11 @@ Public Class FCGridYT
                 End If
             Next
 
-            ' When no split row uses this header column, the previous column's width is reused;
-            ' the first column falls back to FirstCellWidth.
+            ' When no row is split, every header cell takes the even share worked out above.
+            ' Otherwise, when no split row uses this header column, the previous column's width is
+            ' reused; the first column falls back to FirstCellWidth.
             If iMaxCellRowNum = 0 Then
-                iColWidth = iColWidth
+                If iFirstCellMaxCol = 0 Then iColWidth = iCellWidth
             Else
                 ' A header cell spans the widest split of any split row under it, with the header
                 ' gap between sub-cells: 3 sub-cells of 95 give 3 * 95 + 2 * 2 = 289.

@@ -240,6 +240,10 @@ Public Class ZalretoTests
                 Assert.Empty(g.GetSelCells())
                 Assert.Equal(If(TypeOf g Is FCGrid2, g.CellCollection.Count, 1), g.Controls.Count)
             Next
+            ' With no row split, the header cell spans the layout width: 300 - 10 - 15 - 2.
+            yt.RowSplitByFirstRow = New Boolean() {False, False}
+            Assert.True(yt.CreateGrid())
+            Assert.Equal(273, yt.GetCell(1, 2).Width)
         End Using
     End Sub
 
