@@ -234,8 +234,8 @@ Public Class FCDataGridView
 
             dgr = CurrentRow
             If Not dgr Is Nothing AndAlso dgr.Index = value Then Exit Property
-            ' Making the first cell current is what moves the current row.
-            CurrentCell = Rows(value).Cells(0)
+            ' Making the first visible cell current is what moves the current row.
+            CurrentCell = Rows(value).Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
         End Set
     End Property
 
