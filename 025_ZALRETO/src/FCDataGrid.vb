@@ -78,8 +78,8 @@ Public Class FCDataGrid
             key = CType(keyPressed, Keys)
 
             ' When the current row is outside the table rows, the key skips the handling below and
-            ' the base command-key processing, and goes on as an unhandled key.
-            If CurrentRowIndex < 0 OrElse CurrentRowIndex >= 数据源表.Rows.Count Then Return False
+            ' goes straight to the base command-key processing.
+            If CurrentRowIndex < 0 OrElse CurrentRowIndex >= 数据源表.Rows.Count Then Exit Try
 
             If msg.Msg = WM_KEYDOWN Then
                 Select Case key
@@ -148,8 +148,8 @@ Public Class FCDataGrid
     Private m_dtChg As DataTable
     Private m_dtSrc As DataTable
     ''' <summary>
-    ''' The table is cached after the first lookup. Only EndEdit数据表格 clears the cache, so after
-    ''' DataSource is rebound this still returns the old table until that method runs.
+    ''' The table is cached after the first lookup. EndEdit数据表格 and a rebinding of DataSource
+    ''' clear the cache.
     ''' </summary>
     Private ReadOnly Property 数据源表() As DataTable
         Get
@@ -166,6 +166,12 @@ Public Class FCDataGrid
             Return m_dtSrc
         End Get
     End Property
+
+    Protected Overrides Sub OnDataSourceChanged(ByVal e As System.EventArgs)
+        ' A rebinding drops the cached table, so 数据源表 resolves the one now bound.
+        m_dtSrc = Nothing
+        MyBase.OnDataSourceChanged(e)
+    End Sub
 
     Private m_strNotNullCols As String()
     Public Property NotNullColumns() As String()
@@ -325,8 +331,8 @@ Public Class FCDataGrid
             End If
         Catch ex As Exception
             OutputLog(ex, Nothing)
-            ' An exception is logged and reported as success, so callers go ahead.
-            Return True
+            ' An exception is logged and counts as invalid data.
+            Return False
         End Try
 
     End Function

@@ -129,9 +129,8 @@ Public Class FCDataGridView
         Try
             ' For key messages the low 16 bits of WParam carry the virtual key code.
             keyCode = CType(msg.WParam.ToInt32() And 65535, Keys)
-            ' 数据源表 is cached, so this range check uses the table resolved before the last
-            ' EndEdit数据表格, not one bound since.
-            If CurrentRowIndex < 0 OrElse CurrentRowIndex >= 数据源表.Rows.Count Then Return False
+            ' Without a current table row the key goes straight to the base command-key processing.
+            If CurrentRowIndex < 0 OrElse CurrentRowIndex >= 数据源表.Rows.Count Then Exit Try
             ' The shadowed SelectedRows getter runs on every key because And does not
             ' short-circuit, and it selects the current row when nothing is selected. Returning
             ' True from the confirm path swallows Delete so the base grid never removes the row.
@@ -185,8 +184,8 @@ Public Class FCDataGridView
 
     Private ReadOnly Property 数据源表() As DataTable
         Get
-            ' The first table resolved is kept until EndEdit数据表格 clears it, even if DataSource
-            ' changes in between.
+            ' The first table resolved is kept until EndEdit数据表格 or a rebinding of DataSource
+            ' clears it.
             If Not m_dtSrc Is Nothing Then
                 Return m_dtSrc
             ElseIf DataSource Is Nothing Then
@@ -198,6 +197,12 @@ Public Class FCDataGridView
             End If
         End Get
     End Property
+
+    Protected Overrides Sub OnDataSourceChanged(ByVal e As System.EventArgs)
+        ' A rebinding drops the cached table, so 数据源表 resolves the one now bound.
+        m_dtSrc = Nothing
+        MyBase.OnDataSourceChanged(e)
+    End Sub
 
     ''' <summary>
     ''' 不可为空列
@@ -329,7 +334,7 @@ Public Class FCDataGridView
             Return CheckNotNullColumns() AndAlso IsColumnValueValidate()
         Catch ex As Exception
             OutputLog(ex)
-            Return True
+            Return False
         End Try
     End Function
 

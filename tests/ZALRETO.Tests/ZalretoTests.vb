@@ -86,6 +86,12 @@ Public Class ZalretoTests
             cond.Rows(1)("YSF") = "{0}>={1}"
             cond.Rows(1)("BDSZ") = "90"
             cond.Rows(1)("YKH") = ")"
+            ' A check that throws (a required column the data lacks) fails, so the dialog stays open.
+            Dim dg As FCDataGrid = Field(frm, "dgCXTJ"), notNull As String() = dg.NotNullColumns
+            dg.NotNullColumns = New String() {"NOPE"}
+            CType(Field(frm, "btn确定"), Button).PerformClick()
+            Assert.NotEqual(DialogResult.OK, frm.DialogResult)
+            dg.NotNullColumns = notNull
             CType(Field(frm, "btn确定"), Button).PerformClick()
             Assert.Equal(DialogResult.OK, frm.DialogResult)
             Assert.Equal("QLR like '%O''Neil%' and (MJ>=90)", frm.SQLCond)
@@ -359,6 +365,46 @@ Public Class ZalretoTests
             ' A folder with no files clears the strip, which then has no next page.
             nav.AddFiles(New String() {})
             Assert.False(nav.GotoNextPage())
+        End Using
+    End Sub
+
+    Private Class KeyForm
+        Inherits Form
+        Public Shortcuts As New List(Of Integer)
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+            Shortcuts.Add(keyData)
+            Return True
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub DataGridsWorkOnTheBoundTableAndPassShortcutsOn()
+        Using frm As New KeyForm
+            Dim dgv As New FCDataGridView, dg As New FCDataGrid
+            frm.Controls.AddRange(New Control() {dgv, dg})
+            frm.Show()
+            ' With no current row a form shortcut still reaches the form.
+            Dim cmdKey As MethodInfo = GetType(Control).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance)
+            For Each g As Control In New Control() {dgv, dg}
+                cmdKey.Invoke(g, New Object() {Message.Create(g.Handle, &H100, New IntPtr(Keys.S), IntPtr.Zero), Keys.Control Or Keys.S})
+            Next
+            Assert.Equal(New Integer() {Keys.Control Or Keys.S, Keys.Control Or Keys.S}, frm.Shortcuts)
+            Dim old As DataTable = HouseTable(), now As DataTable = HouseTable()
+            dgv.DataSource = old.DefaultView
+            Assert.True(dgv.SetDGStyle(dgv.GetDGStyleDS(), "0001"))
+            dg.DataSource = old.DefaultView
+            dgv.Insert行()
+            dg.InsertAfter()
+            ' After a rebinding, rows go into the table now shown.
+            dgv.DataSource = now.DefaultView
+            dg.DataSource = now.DefaultView
+            dgv.Insert行()
+            dg.InsertAfter()
+            Assert.Equal(4, old.Rows.Count)
+            Assert.Equal(4, now.Rows.Count)
+            ' A check that throws (a required column the data lacks) reports the data as invalid.
+            dgv.NotNullColumns = New String() {"NOPE"}
+            Assert.False(dgv.EndEdit数据表格())
         End Using
     End Sub
 
