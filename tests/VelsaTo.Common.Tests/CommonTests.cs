@@ -185,6 +185,13 @@ namespace VelsaTo.Common.Tests
         }
 
         [Fact]
+        public void MyIO_GetPostfixStr_GivesEmptyForANameWithoutExtension()
+        {
+            Assert.Equal(".jpg", MyIO.GetPostfixStr("scan.1.jpg"));
+            Assert.Equal(string.Empty, MyIO.GetPostfixStr("scan"));
+        }
+
+        [Fact]
         public void BJCA_ErrorCode_GetMsg_MatchesExactCodes()
         {
             Assert.Equal("连接服务器错误", VelsaTo.Common.Models.Project.XX_BJCA.BJCA_ErrorCode.GetMsg("400"));

@@ -96,9 +96,9 @@ namespace VelsaTo.Common.Helpers
         /// <returns></returns>
         public static string GetPostfixStr(string filename)
         {
-            // With no dot, LastIndexOf gives -1 and Substring throws; otherwise the result keeps
-            // the dot, for example ".jpg".
+            // With no dot the result is empty; otherwise it keeps the dot, for example ".jpg".
             int start = filename.LastIndexOf(".");
+            if (start < 0) return string.Empty;
             int length = filename.Length;
             string postfix = filename.Substring(start, length - start);
             return postfix;
