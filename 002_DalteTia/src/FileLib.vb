@@ -311,6 +311,7 @@ Public Class FileLib
                 GetDirFileNames(directory, aryFileName, strReplaceDir, bFullPath, strFilter)
             Next
         End If
+        Return True
     End Function
 
 

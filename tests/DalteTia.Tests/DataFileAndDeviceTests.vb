@@ -133,6 +133,7 @@ Public Class FileLibTests
             Assert.True(FileLib.IsFileExists(strConfig))
             Assert.True(FileLib.IsFileExists(m_strDir, FileLib.路径判断条件.任意))
             Assert.False(FileLib.IsFileExists(m_strDir, FileLib.路径判断条件.文件))
+            Assert.True(FileLib.GetDirFileNames(m_strDir, New ArrayList, m_strDir, True))
         Finally
             Directory.Delete(m_strDir, True)
         End Try
