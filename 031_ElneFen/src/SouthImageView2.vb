@@ -552,7 +552,8 @@ Partial Public Class SouthImageView2
             End If
 
             ' The session is closed before SaveFile, and the scanned pages are then written out.
-            ' Mode 0 overwrites the temp file, and mode 1 appends to it with SaveMultiPage.
+            ' Mode 0 overwrites the temp file and leaves no current file name, so an earlier opened
+            ' file is not saved over; mode 1 appends to the temp file with SaveMultiPage.
             m_picScanner.StartSession()
             m_picScanner.CloseSession()
             Select Case iScanMode
@@ -560,6 +561,7 @@ Partial Public Class SouthImageView2
                     m_picScanner.SaveMultiPage = False
                     m_picScanner.SaveFile(m_strTempFileName)
                     FileName = m_strTempFileName
+                    m_strCurFileName = String.Empty
                     GotoPage(1)
                 Case 1 '追加
                     m_picScanner.SaveMultiPage = True
