@@ -1155,15 +1155,15 @@ Public Class FCGridYT
 
         Dim iRoomWidth As Integer = m_pnlRoomIn.Width
         Dim iRoomHeight As Integer = m_pnlRoomIn.Height
-        ' After the body scrolls to the cell, the header panels are shifted by any non-zero scroll
-        ' amounts so they stay aligned.
+        ' After the body scrolls to the cell, the header panels are moved by the scroll amounts,
+        ' zero included, so they stay aligned.
         m_pnlRoomIn.ScrollControlIntoView(talCell)
         Dim iValue As Integer = m_pnlRoomIn.VerticalScroll.Value
-        If iValue > 0 Then
+        If iValue >= 0 Then
             SetFloorPanel(New System.Drawing.Point(0, 0 - iValue))
         End If
         Dim iValue2 As Integer = m_pnlRoomIn.HorizontalScroll.Value
-        If iValue2 > 0 Then
+        If iValue2 >= 0 Then
             SetCellPanel(New System.Drawing.Point(0 - iValue2, 0))
         End If
         Me.Parent.Refresh()

@@ -250,6 +250,11 @@ Public Class ZalretoTests
             yt.RowSplitByFirstRow = New Boolean() {False, False}
             Assert.True(yt.CreateGrid())
             Assert.Equal(273, yt.GetCell(1, 2).Width)
+            ' Bringing a top cell into view after a scroll down puts the header column back at the top.
+            yt.SetCellColor(2, 2, Color.Red, True)
+            yt.pnlScroll(50, ScrollOrientation.VerticalScroll)
+            yt.EnsureVisible()
+            Assert.Equal(0, CType(Field(yt, "m_pnlFloorIn"), Panel).Top)
         End Using
     End Sub
 
