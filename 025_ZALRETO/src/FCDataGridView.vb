@@ -2269,7 +2269,9 @@ Public Class FCDataGridView
                     End If
                 End If
 
-                If dec <> Color.Empty Then
+                ' With a colour source set, an empty colour resets a colour set on an earlier paint.
+                If dec <> Color.Empty OrElse GetRowColorFun IsNot Nothing OrElse GetRowColorFun2 IsNot Nothing _
+                    OrElse Not String.IsNullOrEmpty(m_strColorFieldName) Then
                     With Me.Rows(iRowIndex).DefaultCellStyle
                         ' IsSetBackColor False colours the text instead of the background.
                         If IsSetBackColor Then

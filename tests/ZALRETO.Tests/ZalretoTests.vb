@@ -407,6 +407,14 @@ Public Class ZalretoTests
             dg.InsertAfter()
             Assert.Equal(4, old.Rows.Count)
             Assert.Equal(4, now.Rows.Count)
+            ' A row coloured for its field value loses the colour once the value no longer matches
+            ' (rows 0 and 1 are the inserted ones).
+            dgv.ColorFieldName = "FWBH" : dgv.Value = "007" : dgv.Color = Color.Red
+            dgv.Refresh()
+            Assert.Equal(Color.Red, dgv.Rows(2).DefaultCellStyle.BackColor)
+            now.DefaultView(2)("FWBH") = "008"
+            dgv.Refresh()
+            Assert.Equal(Color.Empty, dgv.Rows(2).DefaultCellStyle.BackColor)
             ' A check that throws (a required column the data lacks) reports the data as invalid.
             dgv.NotNullColumns = New String() {"NOPE"}
             Assert.False(dgv.EndEdit数据表格())
