@@ -1884,7 +1884,8 @@ Public Class FCDataGrid
             Exit Sub
         End If
 
-        strTarget = clsSQL.ReplaceQuote(strTarget)
+        ' Quotes are doubled and wildcard and bracket characters bracketed, so the text matches literally.
+        strTarget = Frm下拉值筛选.EscapeLikeText(strTarget)
 
         sSourceFilter = String.Empty
         strFilter = String.Empty

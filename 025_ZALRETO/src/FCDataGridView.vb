@@ -1993,7 +1993,8 @@ Public Class FCDataGridView
             Exit Sub
         End If
 
-        strTarget = clsSQL.ReplaceQuote(strTarget)
+        ' Quotes are doubled and wildcard and bracket characters bracketed, so the text matches literally.
+        strTarget = Frm下拉值筛选.EscapeLikeText(strTarget)
 
         Dim strCondition As String = String.Empty
         Dim strCell As String = String.Empty

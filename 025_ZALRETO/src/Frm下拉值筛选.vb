@@ -83,7 +83,7 @@ Public Class Frm下拉值筛选
         m_dvSource.RowFilter = strFilter
     End Sub
 
-    Private Function EscapeLikeText(ByVal strText As String) As String
+    Friend Shared Function EscapeLikeText(ByVal strText As String) As String
         Dim sb As New System.Text.StringBuilder
         For Each c As Char In strText
             Select Case c

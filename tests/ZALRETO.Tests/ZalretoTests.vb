@@ -418,6 +418,11 @@ Public Class ZalretoTests
             ' A check that throws (a required column the data lacks) reports the data as invalid.
             dgv.NotNullColumns = New String() {"NOPE"}
             Assert.False(dgv.EndEdit数据表格())
+            ' Wildcard and bracket characters in a search are taken as text.
+            dgv.Filter("20号[")
+            Assert.Equal(0, now.DefaultView.Count)
+            dg.Filter("[")
+            Assert.Equal(0, now.DefaultView.Count)
         End Using
     End Sub
 
